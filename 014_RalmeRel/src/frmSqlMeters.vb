@@ -1,0 +1,152 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' Read-only list of every registered meter, loaded in the background and reloaded with Refresh.
+''' </summary>
+Public Class frmSqlMeters
+    Dim clsFunc As New ClassFunc
+    Dim dt As New DataTable
+    Public lstRows As New List(Of SqlMeter)
+    Dim bolDbVer As Boolean = False
+
+#Region "Form Events"
+    Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
+        Try
+            bgWork.CancelAsync()
+        Catch ex As Exception
+
+        End Try
+        Me.Close()
+    End Sub
+
+    Private Sub frmSqlEvtLog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ReadNewData()
+    End Sub
+
+    Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
+        ReadNewData()
+    End Sub
+#End Region
+
+#Region "Background Worker Events"
+    ''' <summary>
+    ''' Progress code 2 asks the UI thread to put the database version in the title. bolDbVer limits
+    ''' that to one update per form.
+    ''' </summary>
+    Private Sub bgWork_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWork.DoWork
+        'Get database version
+        If m_strDbVersion = "" Then
+            'Get database version because we don't have it yet
+            If clsFunc.GetDbVersion Then
+                bgWork.ReportProgress(2)
+                bolDbVer = True
+            End If
+        Else
+            If bolDbVer = False Then
+                'We have it, update the form
+                bgWork.ReportProgress(2)
+                bolDbVer = True
+            End If
+        End If
+
+        Try
+            Dim CN As New Data.SqlClient.SqlConnection
+            CN.ConnectionString = m_ReportDBConnectionString
+            Dim cmd As New Data.SqlClient.SqlCommand
+            Dim dataReader As Data.SqlClient.SqlDataReader
+            CN.Open()
+            cmd.Connection = CN
+
+            'Create command
+            cmd.CommandText = "SELECT * from tbMeter ORDER BY ID DESC"
+
+            'Execute command
+            dataReader = cmd.ExecuteReader()
+
+
+            'Clean data table
+            dt.Clear()
+
+            'Read the recordsets.
+            Do While dataReader.Read()
+                ' The eight values are copied by position, so tbMeter must return at least eight
+                ' columns in this table's order. The first must convert to Int32.
+                dt.Rows.Add(dataReader.Item(0), dataReader.Item(1), dataReader.Item(2), dataReader.Item(3), _
+                            dataReader.Item(4), dataReader.Item(5), dataReader.Item(6), dataReader.Item(7))
+            Loop
+
+            'Clean variables
+            dataReader.Close()
+            CN.Close()
+            CN.Dispose()
+
+        Catch ex As Exception
+            ' Code 1 carries the error text to the UI thread. The table keeps whatever it held
+            ' when the failure hit, and that is still bound on completion.
+            bgWork.ReportProgress(1, ex.Message)
+        End Try
+    End Sub
+
+    Private Sub bgWork_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles bgWork.ProgressChanged
+        If e.ProgressPercentage = 1 Then
+            MessageBox.Show(e.UserState, "Error reading data", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+        If e.ProgressPercentage = 2 Then
+            Me.Text = "EVBETIX Reports Agent Config - SQL Information - Meters - Db Version " & m_strDbVersion
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' This runs on the UI thread whether or not the read failed, so Refresh is always re-enabled
+    ''' here.
+    ''' </summary>
+    Private Sub bgWork_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWork.RunWorkerCompleted
+        dgvEvt.DataSource = dt
+        dgvEvt.ClearSelection()
+
+        For i As Integer = 0 To dgvEvt.Columns.Count - 1
+            dgvEvt.Columns(i).SortMode = DataGridViewColumnSortMode.Programmatic
+            dgvEvt.AutoResizeColumn(i, DataGridViewAutoSizeColumnMode.AllCells)
+            dgvEvt.Columns(i).Resizable = DataGridViewTriState.False
+        Next
+
+        dgvEvt.ClearSelection()
+        btnRefresh.Enabled = True
+    End Sub
+#End Region
+
+#Region "My Functions"
+    Private Sub CreateDataTable()
+        ' The table outlives each refresh and Clear keeps its columns, so they are added only
+        ' once.
+        If dt.Columns.Count <= 0 Then
+            'ID, GUID, LoggedEntityGUID, MPAN, MSN, UType, Name, Path
+
+            dt.Columns.Add("ID", Type.GetType("System.Int32"))
+            dt.Columns.Add("GUID", Type.GetType("System.String"))
+            dt.Columns.Add("LoggedEntityGUID", Type.GetType("System.String"))
+            dt.Columns.Add("MPAN", Type.GetType("System.String"))
+            dt.Columns.Add("MeterSerialNumber", Type.GetType("System.String"))
+            dt.Columns.Add("UtilityType", Type.GetType("System.String"))
+            dt.Columns.Add("Name", Type.GetType("System.String"))
+            dt.Columns.Add("Path", Type.GetType("System.String"))
+
+        End If
+    End Sub
+
+    Private Sub ReadNewData()
+        'Reset datagridview
+        dgvEvt.DataSource = Nothing
+
+        'Create the data table
+        CreateDataTable()
+
+        'Disable button
+        btnRefresh.Enabled = False
+
+        'Launch background worker
+        bgWork.RunWorkerAsync()
+    End Sub
+#End Region
+
+End Class
