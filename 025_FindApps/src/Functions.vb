@@ -395,7 +395,7 @@ Whoops:
     Friend Function ExtractStringFromString(ByVal lpName As String) As String
 
         Dim i As Integer
-        i = InStr(lpName, Chr$(0))
+        i = InStr(lpName, Chr(0))
         If i = 0 Then
             Return lpName
         Else

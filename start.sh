@@ -1,0 +1,58 @@
+#!/usr/bin/env bash
+# ./start.sh NNN [args]: builds part NNN's program if needed, starts what it needs from stubs/,
+# starts Xvfb if there is no DISPLAY, and runs the program under Mono with MONO_IOMAP=all.
+# Without arguments it lists the parts it can start.
+set -u
+cd "$(dirname "$0")"
+root=$PWD
+export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1 MONO_IOMAP=all
+
+# The program that each part belongs to (several folders can make one program).
+program() {
+    case "$1" in
+        002|024|029) echo 002 ;;
+        010|017|023) echo 023 ;;
+        030) echo 003 ;;
+        *) echo "$1" ;;
+    esac
+}
+project() {   # the program's project file, if it is in Suite.sln and builds an exe
+    local p
+    for p in "$1"_*/src/*.vbproj "$1"_*/src/*.csproj; do
+        [ -f "$p" ] || continue
+        grep -q "${p//\//\\\\}\|$p" Suite.sln || continue
+        grep -qE "<OutputType>(WinExe|Exe)</OutputType>" "$p" && { echo "$p"; return; }
+    done
+}
+
+if [ $# -eq 0 ]; then
+    echo "usage: ./start.sh NNN [args]"
+    echo "parts that can be started:"
+    for d in [0-9][0-9][0-9]_*; do
+        n=${d%%_*}; p=$(project "$(program "$n")")
+        [ -n "$p" ] && echo "  $n  $d  ($p)"
+    done
+    exit 0
+fi
+
+part=$(program "$1"); shift
+proj=$(project "$part")
+[ -n "$proj" ] || { echo "part $part has no program that can be started (see README)"; exit 1; }
+dotnet build "$proj" -nologo -v q -clp:ErrorsOnly >/dev/null || { echo "build of $proj failed"; exit 1; }
+exe=$(dotnet msbuild "$proj" -nologo -getProperty:TargetPath)
+
+if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :98 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+    XVFB_PID=$!
+    trap 'kill $XVFB_PID 2>/dev/null' EXIT
+    export DISPLAY=:98
+    sleep 1
+fi
+
+# What a part needs from stubs/ before it starts.
+case "$part" in
+    *) ;;
+esac
+
+cd "$(dirname "$exe")"
+mono "$exe" "$@"

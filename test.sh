@@ -1,0 +1,52 @@
+#!/usr/bin/env bash
+# Installs what is missing, builds Suite.sln, runs every test assembly under Mono (xunit.runner.console 2.9.3)
+# and ends with the line "N passed, N failed". Exits non-zero on a build error or a failed test.
+set -u
+cd "$(dirname "$0")"
+export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
+
+need=()
+command -v mono >/dev/null || need+=(mono-complete)
+command -v Xvfb >/dev/null || need+=(xvfb)
+command -v xauth >/dev/null || need+=(xauth)
+# packages the tests and stand-ins need (one line a package): add here
+if [ ${#need[@]} -gt 0 ]; then
+    apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null || { echo "0 passed, 1 failed"; exit 1; }
+fi
+
+if ! dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly; then
+    echo "build failed"; echo "0 passed, 1 failed"; exit 1
+fi
+
+export MONO_IOMAP=all
+if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :97 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+    XVFB_PID=$!
+    trap 'kill $XVFB_PID 2>/dev/null' EXIT
+    export DISPLAY=:97
+    sleep 1
+fi
+
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+passed=0; failed=0
+results=$(mktemp -d)
+for dll in tests/*/bin/Debug/*.Tests.dll; do
+    name=$(basename "$dll" .dll)
+    xml="$results/$name.xml"
+    timeout 900 mono "$runner" "$dll" -nologo -noshadow -parallel none -xml "$xml"
+    if [ -s "$xml" ]; then
+        read -r p f < <(python3 - "$xml" <<'PY'
+import sys, xml.etree.ElementTree as ET
+a = ET.parse(sys.argv[1]).getroot().find("assembly")
+t, fl, er, sk = (int(a.get(k, 0)) for k in ("total", "failed", "errors", "skipped"))
+print(t - fl - sk, fl + er)
+PY
+)
+        passed=$((passed + p)); failed=$((failed + f))
+    else
+        echo "$name: the runner gave no result"; failed=$((failed + 1))
+    fi
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ]
