@@ -51,6 +51,17 @@ fi
 
 # What a part needs from stubs/ before it starts.
 case "$part" in
+    008) export PATH="$root/stubs/WindowsShell:$PATH" ;;
+    001) eval "$(stubs/cups-raw-queue/queue.sh /tmp/file2printer-queue)"; export CUPS_SERVER ;;
+    026) [ $# -gt 0 ] && set -- "$(realpath -m -- "$1")" "${@:2}" ;;
+    014) for p in SqlServer SqlCmd; do dotnet build "stubs/$p/$p.vbproj" -nologo -v q -clp:ErrorsOnly >/dev/null || exit 1; done
+         port=${SQL_PORT:-14330}; db=$(mktemp -d)/ReportsDB.sqlite     # the SQL Server stand-in, fresh seeded database
+         (cd stubs/SqlServer/bin/Debug && exec mono SqlServer.exe "$port" "$db" seed.sql) & SQL_PID=$!
+         trap 'kill $SQL_PID ${XVFB_PID:-} 2>/dev/null' EXIT
+         export PATH="$root/stubs/SqlCmd/bin/Debug:$PATH"                 # SQLCMD.EXE stand-in
+         for i in $(seq 100); do (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break; sleep 0.2; done
+         [ $# -gt 0 ] || set -- "Data Source=127.0.0.1,$port;Initial Catalog=ReportsDB;User ID=appuser;Password=appuser" ;;
+    011) mkdir -p /etc/mono/registry/LocalMachine/software/microsoft/ole 2>/dev/null ;;   # the DCOM key every Windows host has
     *) ;;
 esac
 

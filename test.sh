@@ -34,7 +34,9 @@ results=$(mktemp -d)
 for dll in tests/*/bin/Debug/*.Tests.dll; do
     name=$(basename "$dll" .dll)
     xml="$results/$name.xml"
-    timeout 900 mono "$runner" "$dll" -nologo -noshadow -parallel none -xml "$xml"
+    # the runner runs from the test's own folder, so Application.StartupPath is the folder of the program under test
+    cp -n "$(dirname "$runner")"/xunit.* "$(dirname "$dll")"/
+    timeout 900 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
     if [ -s "$xml" ]; then
         read -r p f < <(python3 - "$xml" <<'PY'
 import sys, xml.etree.ElementTree as ET

@@ -393,7 +393,7 @@ Public Class baseForm
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuAbout.Click
-        boxAbout.Visible = True
+        frmAbout.Visible = True
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuHelp.Click

@@ -135,7 +135,7 @@ Public Class frmRPTBlocks
                     If reader.EndOfStream Then Exit While
                     str = SuperTrim(reader.ReadLine)
 
-                    If Strings.Left(str, 9) = "TORRIDOR File " Then
+                    If Strings.Left(str, 14) = "TORRIDOR File " Then
                         If reader.EndOfStream Then Exit While
                         str = SuperTrim(reader.ReadLine)
 
@@ -195,11 +195,11 @@ Public Class frmRPTBlocks
     End Function
 
     ''' <summary>
-    ''' Keeps the text after the last backslash and, unless Extension is True, drops everything from
-    ''' the last dot. For example, "C:\r\a.b.rpt" gives "a.b".
+    ''' Keeps the text after the last path separator and, unless Extension is True, drops everything
+    ''' from the last dot. For example, "C:\r\a.b.rpt" gives "a.b" on Windows.
     ''' </summary>
     Friend Function ExtractFileNameFromPath(ByVal FullPath As String, Optional ByVal Extension As Boolean = False) As String
-        Dim FoundAt As Integer = InStrRev(FullPath, "\")
+        Dim FoundAt As Integer = InStrRev(FullPath, IO.Path.DirectorySeparatorChar)
         If FoundAt > 0 Then FullPath = Strings.Right(FullPath, Len(FullPath) - FoundAt)
         If Not Extension Then
             FoundAt = InStrRev(FullPath, ".")

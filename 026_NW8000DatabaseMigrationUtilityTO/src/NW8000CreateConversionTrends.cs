@@ -931,9 +931,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 {
                     string FindWhat = String.Format("NW8Name = '{0}'", testForItem.Replace("'", "''"));       // could only be one because name is unique
                     validItem = dataTable.Select(FindWhat);
-                    // This compares against checkLine[2], which exists only for three-part links.
-                    // A two-part link that finds a match would throw here.
-                    if (!DBNull.Value.Equals(validItem) && validItem.Length >= 1 && String.Compare((string)validItem[0]["NW8Name"], checkLine[2], true, CultureInfo.CurrentCulture) == 0)
+                    if (!DBNull.Value.Equals(validItem) && validItem.Length >= 1 && String.Compare((string)validItem[0]["NW8Name"], testForItem, true, CultureInfo.CurrentCulture) == 0)
                     {
                         break;
                     }

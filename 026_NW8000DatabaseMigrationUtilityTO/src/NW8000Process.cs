@@ -221,14 +221,14 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 		{
 			// Every output goes next to the input file; for input "Site.dat" this gives
 			// SiteFull.htm, SiteCR.htm, Site.XML, Site.zip and so on.
-			this.HtmFileName = mainPath + "\\" + mainFile + "Full.htm";
-			this.CRFileName = mainPath + "\\" + mainFile + "CR.htm";
-			this.SummaryName = mainPath + "\\" + mainFile + "Summary.htm";
-			this.XMLFileName = mainPath + "\\" + mainFile + ".XML";
-			this.VEOReportFilename = mainPath + "\\" + mainFile + "VEO.htm";
-			this.Flo2ReportFilename = mainPath + "\\" + mainFile + "Flo2.htm";
-			this.PrintGroupFilename = mainPath + "\\" + mainFile + "PrintGroup.htm";
-			this.CompressedFileName = mainPath + "\\" + mainFile + ".zip";
+			this.HtmFileName = Path.Combine(mainPath, mainFile + "Full.htm");
+			this.CRFileName = Path.Combine(mainPath, mainFile + "CR.htm");
+			this.SummaryName = Path.Combine(mainPath, mainFile + "Summary.htm");
+			this.XMLFileName = Path.Combine(mainPath, mainFile + ".XML");
+			this.VEOReportFilename = Path.Combine(mainPath, mainFile + "VEO.htm");
+			this.Flo2ReportFilename = Path.Combine(mainPath, mainFile + "Flo2.htm");
+			this.PrintGroupFilename = Path.Combine(mainPath, mainFile + "PrintGroup.htm");
+			this.CompressedFileName = Path.Combine(mainPath, mainFile + ".zip");
 		}
 
 		/// <summary>

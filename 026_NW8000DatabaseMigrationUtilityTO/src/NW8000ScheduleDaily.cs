@@ -2,8 +2,7 @@ using System;
 using System.Collections.ObjectModel;
 using System.Data;
 using System.Globalization;
-using Constants;
-using Messages;
+using static NW8000DatabaseMigrationUtility.TORRIDOR_Conversion.Messages;
 
 namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 {
@@ -175,7 +174,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             reporter.InsertColumnBlank();
 
             BuildNW8TopRow(myVar, this.ScheduleName);
-            reporter.CreateTableGray(NW8000Schedules.ScheduleHeader, 5);
+            reporter.CreateTableGray(this.ScheduleHeader, 5);
 
             // f runs from 2 to 7, which skips UPTIM and UNITS. The index selects the same
             // attribute in selectItems, NSPNames and the switch cases, so all three must stay

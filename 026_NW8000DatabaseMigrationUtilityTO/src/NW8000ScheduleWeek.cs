@@ -130,7 +130,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             {
                 // An on time no later than the off time fits within a single day. Otherwise the
                 // period crosses midnight and is split over two days.
-                if (this.WeekScheduleOnTime <= this.WeekScheduleOffTime)
+                if ((ushort)this.WeekScheduleOnTime <= (ushort)this.WeekScheduleOffTime)
                 {
                     for (int day = 0; day < 7; day++)
                     {

@@ -2529,7 +2529,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <param name="offValue">The off value.</param>
         /// <param name="nDayOfWeek">The day of the week, 1 is Monday.</param>
         /// <param name="type">if set to <c>true</c> the values are written as given.</param>
-        public void CreateDay(int startTime, int stopTime, string onValue, string offValue, int nDayOfWeek, bool type)
+        public void CreateDay(int startTime, int stopTime, string onValue, string offValue, int nDayOfWeek, bool type = false)
         {
             string[] headDay = new[] { "system.schedulecommon.propertytypes.DailySchedule", "WS0000", "WeekDay", "Property.gif", "16535" };
             string[] dayNames = new[] { "", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday" };

@@ -17,7 +17,7 @@ Public Class baseForm
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        AboutBox1.Show()
+        frmAbout.Show()
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
@@ -125,9 +125,9 @@ Public Class baseForm
                 ' The parts are not zero-padded, so month 1 day 12 and month 11 day 2 both give
                 ' "112".
                 Dim timeStamp As String = CStr(Date.Now.Year) & CStr(Date.Now.Month) & CStr(Date.Now.Day) & CStr(Date.Now.Hour) & CStr(Date.Now.Minute) & CStr(Date.Now.Second)
-                If (Not Directory.Exists(sfilePath & "\TGML Image Extract " & timeStamp)) Then
+                If (Not Directory.Exists(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp))) Then
                     Try
-                        Directory.CreateDirectory(sfilePath & "\TGML Image Extract " & timeStamp)
+                        Directory.CreateDirectory(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp))
                     Catch ex As Exception
                     End Try
                 End If
@@ -145,7 +145,7 @@ Public Class baseForm
                         Dim strExtension As String = clsExtract.getImageType(imgFormat).ToString.Split("/"c)(1)
                         ' File names count from zero ("Image 0"), while the error title counts
                         ' from one.
-                        objImage.Save(sfilePath & "\TGML Image Extract " & timeStamp & "\Image " & imgInt & "." & strExtension, imgFormat)
+                        objImage.Save(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp, "Image " & imgInt & "." & strExtension), imgFormat)
                         imgInt += 1
                     Next
                 Catch ex As Exception

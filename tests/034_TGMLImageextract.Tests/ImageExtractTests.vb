@@ -1,0 +1,102 @@
+Imports System.IO
+Imports Xunit
+
+Public Class ImageExtractTests
+
+    Private Shared Function Base64Of(format As Imaging.ImageFormat) As String
+        Using bmp As New Bitmap(3, 2), ms As New MemoryStream()
+            bmp.SetPixel(1, 1, Color.Red)
+            bmp.Save(ms, format)
+            Return Convert.ToBase64String(ms.ToArray())
+        End Using
+    End Function
+
+    ' Starts Extract and pumps messages until the background read and the saving have finished.
+    Private Shared Sub Extract(w As TGML_Image_extract.baseForm, folder As String, ParamArray responders() As Action(Of Form))
+        w.FolderBrowserDialog.SelectedPath = folder
+        Answer(Sub()
+                   w.btnExtract.PerformClick()
+                   Dim deadline = Date.Now.AddSeconds(20)
+                   Do
+                       Application.DoEvents()
+                       Threading.Thread.Sleep(20)
+                   Loop Until (w.btnExtract.Enabled AndAlso Not w.bgWorker.IsBusy AndAlso Application.OpenForms.Count = 1) OrElse Date.Now > deadline
+               End Sub, responders)
+    End Sub
+
+    <Fact>
+    Public Sub ExtractWritesEveryImageAndAnimatedImageIntoATimestampedFolder()
+        Dim tgml = Path.Combine(Path.GetTempPath(), "imageextract.tgml")
+        File.WriteAllText(tgml, "<Tgml><Image><Content>" & Base64Of(Imaging.ImageFormat.Png) & "</Content></Image>" &
+                                "<Group><AnimatedImage><Content>" & Base64Of(Imaging.ImageFormat.Gif) & "</Content></AnimatedImage></Group></Tgml>")
+        Dim folder = Path.Combine(Path.GetTempPath(), "imageextract-out")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(folder)
+        Dim w = TGML_Image_extract.My.MyProject.Forms.baseForm
+        w.Show()
+        Try
+            Answer(Sub() w.btnBrowse.PerformClick(), Sub(d) ChooseFile(d, tgml))
+            Assert.Equal(tgml, w.txtFile.Text)
+            Extract(w, folder, Sub(d) Click(d, "OK"))
+            Assert.Equal("2 image(s) found", w.lblStatus.Text)
+            Dim made = Assert.Single(Directory.GetDirectories(folder))
+            Assert.StartsWith("TGML Image Extract " & Date.Now.Year, Path.GetFileName(made))
+            Assert.Equal({"Image 0.png", "Image 1.gif"}, Directory.GetFiles(made).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n).ToArray())
+            Using img = Image.FromFile(Path.Combine(made, "Image 0.png"))
+                Assert.Equal(New Size(3, 2), img.Size)
+            End Using
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BrokenImageDataAndBrokenFilesAreReported()
+        Dim tgml = Path.Combine(Path.GetTempPath(), "imageextract-bad.tgml")
+        Dim folder = Path.Combine(Path.GetTempPath(), "imageextract-bad-out")
+        Directory.CreateDirectory(folder)
+        Dim w = TGML_Image_extract.My.MyProject.Forms.baseForm
+        w.Show()
+        Try
+            ' Dropped files: only the .tgml one is taken.
+            Dim dropped As New DataObject(DataFormats.FileDrop, New String() {tgml, Path.Combine(folder, "notes.txt")})
+            GetType(TGML_Image_extract.baseForm).GetMethod("txtFile_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(w, {w.txtFile, New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+            Assert.Equal(tgml, w.txtFile.Text)
+            File.WriteAllText(tgml, "<Tgml><Image/>")
+            Dim message As String = Nothing
+            Extract(w, folder, Sub(box)
+                                   message = box.Text
+                                   Click(box, "OK")
+                               End Sub)
+            Assert.Equal("Error loading TGML file", message)
+
+            File.WriteAllText(tgml, "<Tgml><Text/></Tgml>")
+            Extract(w, folder)
+            Assert.Equal("No images found", w.lblStatus.Text)
+
+            File.WriteAllText(tgml, "<Tgml><Image><Content>bm90IGFuIGltYWdl</Content></Image></Tgml>")
+            Dim title As String = Nothing
+            Extract(w, folder, Sub(d) Click(d, "OK"), Sub(box)
+                                                         title = box.Text
+                                                         Click(box, "OK")
+                                                     End Sub)
+            Assert.Equal("Error extracting image #1", title)
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AboutOpens()
+        Dim w = TGML_Image_extract.My.MyProject.Forms.baseForm
+        w.Show()
+        Try
+            w.AboutToolStripMenuItem.PerformClick()
+            Assert.True(TGML_Image_extract.My.MyProject.Forms.frmAbout.Visible)
+        Finally
+            TGML_Image_extract.My.MyProject.Forms.frmAbout.Close()
+            w.Close()
+        End Try
+    End Sub
+End Class
