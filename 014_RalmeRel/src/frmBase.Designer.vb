@@ -1036,7 +1036,10 @@ Partial Class frmBase
         '
         'servCtrl
         '
-        Me.servCtrl.ServiceName = "StruxureWare Reporting Agent"
+        Try
+            Me.servCtrl.ServiceName = "StruxureWare Reporting Agent"
+        Catch ex As NotImplementedException 'Mono has no Windows service control; the service buttons end in their own handling
+        End Try
         '
         'btnClose
         '

@@ -180,7 +180,7 @@ Public Class frmBase
 #Region "Menu"
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        boxAbout.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles HelpToolStripMenuItem.Click
@@ -316,7 +316,7 @@ Public Class frmBase
         Try
             ' Opens the log with whatever program Windows associates with .txt files.
             If File.Exists(m_strLogWorkDir & "\StruxureWareReportingAgentLog.txt") Then
-                Process.Start(m_strLogWorkDir & "\StruxureWareReportingAgentLog.txt")
+                clsFunc.StartProcess(Path.Combine(m_strLogWorkDir, "StruxureWareReportingAgentLog.txt"))
             End If
         Catch ex As Exception
         End Try

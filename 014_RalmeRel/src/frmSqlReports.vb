@@ -88,13 +88,13 @@ Public Class frmSqlReports
     End Sub
     Private Sub bgWork_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgWork.RunWorkerCompleted
         ' lstRows is filled by the worker and read here only after the worker has completed.
-        For Each Data In lstRows
-            dgvEvt.Rows.Add(Data.ID,
-                            Data.UserReportName,
-                            Data.SSRSReportLink,
-                            Data.isDashBoard,
-                            Data.isSystemOwned,
-                            Data.isWinEsLinked)
+        For Each rowData In lstRows
+            dgvEvt.Rows.Add(rowData.ID,
+                            rowData.UserReportName,
+                            rowData.SSRSReportLink,
+                            rowData.isDashBoard,
+                            rowData.isSystemOwned,
+                            rowData.isWinEsLinked)
         Next
         Me.btnRefresh.Enabled = True
     End Sub
