@@ -1679,7 +1679,7 @@ namespace EVBETIX_xbk_Analyzer
         /// Expands the unpadded 22-character Base64 GUID stored in the database into the standard
         /// hyphenated "D" form.
         /// </summary>
-        private static string GuidDb2Guid(string shortGuid)
+        internal static string GuidDb2Guid(string shortGuid)
         {
             // Adding "==" makes a valid 24-character Base64 string that decodes to exactly 16
             // bytes. Input of any other length throws a FormatException, or gives a byte count the
@@ -1703,7 +1703,7 @@ namespace EVBETIX_xbk_Analyzer
         /// 1970 shifted left by 8 bits, and above that there may be one extra leading bit that is
         /// not part of the time.
         /// </summary>
-        private static DateTime DateTimeDb2DateTime(string EvbetixTime)
+        internal static DateTime DateTimeDb2DateTime(string EvbetixTime)
         {
             // Convert microseconds value to binary
             string m0 = Convert.ToString(long.Parse(EvbetixTime), 2);

@@ -123,7 +123,7 @@ namespace EVBETIX_xbk_Analyzer
 
                     bgReport.Servers = xbks.Count;
                     bgReport.Current = cnt_xbk + 1;
-                    bgReport.Status = serverName + " - " + f.lenToFileSize(xbkSize);
+                    bgReport.Status = serverName + " - " + Functions.lenToFileSize(xbkSize);
                     bgWork.ReportProgress(1, bgReport);
 
                     try

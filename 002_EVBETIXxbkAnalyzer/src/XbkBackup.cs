@@ -88,7 +88,7 @@ namespace EVBETIX_xbk_Analyzer
 			xbkFileName = FilePath;
 			// The work folder is derived from the archive name, so two archives with the same base
 			// name share and delete one folder.
-			xbkWorkFolder = v.tempPath + Path.GetFileNameWithoutExtension(FilePath) + "_evbetix_xbk_analyzer\\";
+			xbkWorkFolder = v.tempPath + Path.GetFileNameWithoutExtension(FilePath) + "_evbetix_xbk_analyzer" + Path.DirectorySeparatorChar;
 			// server
 			serverName = null;
 			serverType = null;

@@ -323,14 +323,14 @@ namespace EVBETIX_xbk_Analyzer
 		{
 			Initialize();
 			this.xbkWorkFolder = xbkWorkFolder;
-			udtWorkFolder = xbkWorkFolder + @"#udttemp#\";
+			udtWorkFolder = xbkWorkFolder + "#udttemp#" + Path.DirectorySeparatorChar;
 		}
 
 		public UdtFile(string xbkWorkFolder, string udtFileName)
 		{
 			Initialize();
 			this.xbkWorkFolder = xbkWorkFolder;
-			udtWorkFolder = xbkWorkFolder + @"#udttemp#\";
+			udtWorkFolder = xbkWorkFolder + "#udttemp#" + Path.DirectorySeparatorChar;
 			this.udtFileName = udtFileName;
 			ansiCodePage = CultureInfo.CurrentCulture.TextInfo.ANSICodePage;
 		}
@@ -341,7 +341,7 @@ namespace EVBETIX_xbk_Analyzer
 			this.privatePath = privatePath;
 			this.publicPath = publicPath;
 			this.xbkWorkFolder = xbkWorkFolder;
-			udtWorkFolder = xbkWorkFolder + @"#udttemp#\";
+			udtWorkFolder = xbkWorkFolder + "#udttemp#" + Path.DirectorySeparatorChar;
 			this.evbetixPath = evbetixPath;
 			this.evbetixType = evbetixType;
 			this.dbType = dbType;
@@ -534,7 +534,7 @@ namespace EVBETIX_xbk_Analyzer
 						// The target name is the EVBETIX path flattened by fileNameFromEvbetixPath.
 						// Overwrite is true, so two objects mapping to the same name leave only
 						// the last one.
-						File.Copy((UdtWorkFolder + tempFileName), dest + "\\" + fileNameFromEvbetixPath(EvbetixPath) + "." + extension, true);
+						File.Copy((UdtWorkFolder + tempFileName), dest + Path.DirectorySeparatorChar + fileNameFromEvbetixPath(EvbetixPath) + "." + extension, true);
 					}
 					break;
 				case 1:
@@ -570,7 +570,7 @@ namespace EVBETIX_xbk_Analyzer
 									}
 								}
 
-								File.WriteAllText(dest + "\\" + fileNameFromEvbetixPath(EvbetixPath) + "." + extension, programFile.Replace("\n", "\r\n"), System.Text.Encoding.UTF8);
+								File.WriteAllText(dest + Path.DirectorySeparatorChar + fileNameFromEvbetixPath(EvbetixPath) + "." + extension, programFile.Replace("\n", "\r\n"), System.Text.Encoding.UTF8);
 								break;
 							}
 						}

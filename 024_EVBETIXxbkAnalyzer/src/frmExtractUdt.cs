@@ -508,6 +508,8 @@ namespace EVBETIX_xbk_Analyzer
 			if (dt == null)
 			{
 				dgv.Columns.Clear();
+				// Mono generates no column for a Byte[] field, so the icon column is made here.
+				dgv.Columns.Add(new DataGridViewImageColumn { Name = " ", DataPropertyName = " " });
 				dt = new DataTable();
 				dt.Columns.Add(" ", Type.GetType("System.Byte[]"));
 				dt.Columns.Add("Base", Type.GetType("System.String"));

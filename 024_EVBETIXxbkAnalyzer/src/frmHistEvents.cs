@@ -10,7 +10,7 @@ using System.IO;
 
 namespace EVBETIX_xbk_Analyzer
 {
-    public partial class frmHistEvents : Form
+    public partial class frmHistEvents : Form, IHistFilter
     {
         /// <summary>
         /// Default row limit, replaced by the registry value in the constructor.

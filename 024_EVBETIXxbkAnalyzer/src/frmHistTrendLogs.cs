@@ -11,7 +11,7 @@ using System.Windows.Forms;
 
 namespace EVBETIX_xbk_Analyzer
 {
-    public class frmHistTrendLogs : Form
+    public class frmHistTrendLogs : Form, IHistFilter
     {
         private IContainer components = null;
         private DataGridView dgv;
@@ -845,7 +845,7 @@ namespace EVBETIX_xbk_Analyzer
 									// placed in the chosen folder; "/a/b" becomes "~a~b". No
 									// extension is added, and an existing file of that name is
 									// deleted first.
-									String filename = dlgExportFolder.SelectedPath + @"\" + dgv.SelectedRows[x].Cells["colPath"].Value.ToString().Replace('/', '~');
+									String filename = dlgExportFolder.SelectedPath + Path.DirectorySeparatorChar + dgv.SelectedRows[x].Cells["colPath"].Value.ToString().Replace('/', '~');
 									String text = "";
 									if (File.Exists(filename))
 									{

@@ -272,11 +272,11 @@ namespace EVBETIX_xbk_Analyzer
                     }
                     else 
                     {
-                        string[] domains = Directory.GetDirectories(Path.Combine(xbk.XbkWorkFolder, "System\\Domains"));
+                        string[] domains = Directory.GetDirectories(Path.Combine(xbk.XbkWorkFolder, "System/Domains"));
                         foreach (string domain in domains)
                         {
                             string dir = Path.GetFileName(domain);
-                            bool isOwnedByMe = File.Exists(Path.Combine(xbk.XbkWorkFolder, "System\\Domains", dir, "owned_by_me"));
+                            bool isOwnedByMe = File.Exists(Path.Combine(xbk.XbkWorkFolder, "System/Domains", dir, "owned_by_me"));
                             // When the me file is missing or empty, a placeholder for the backup's
                             // own server is added once for every domain. The removal below clears
                             // these placeholders once an addressed entry with the same name turns
@@ -408,7 +408,7 @@ namespace EVBETIX_xbk_Analyzer
             }
         }
 
-        private string ModelFromFullPath(string FullPath)
+        internal static string ModelFromFullPath(string FullPath)
         {
             // Worked example: "/Site/Servers/Server/Model1" splits into 5 parts, the first one
             // empty, so index 4 gives "Model1". A value without '/', such as the GUID stored as
@@ -490,9 +490,9 @@ namespace EVBETIX_xbk_Analyzer
             string me = "";
             try
             {
-                if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System\\Names\\me")))
+                if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System/Names/me")))
                 {
-                    using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Names\\me")))
+                    using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Names/me")))
                     {
                         // Read the stream to a string, and write the string to the console.
                         while (sr.Peek() >= 0)
@@ -516,9 +516,9 @@ namespace EVBETIX_xbk_Analyzer
         private string GetDefaultGateway()
         {
             string d = "";
-            if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System\\Domains\\default_gateway")))
+            if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System/Domains/default_gateway")))
             {
-                using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Domains\\default_gateway")))
+                using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Domains/default_gateway")))
                 {
                     // Read the stream to a string, and write the string to the console.
                     while (sr.Peek() >= 0)
@@ -546,7 +546,7 @@ namespace EVBETIX_xbk_Analyzer
             string s = "";
             // The file is opened without an existence check because its name comes from
             // Directory.GetFiles. Returns "" when there is no host= line.
-            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Domains", domainGuid, serverGuid)))
+            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Domains", domainGuid, serverGuid)))
             {
                 while (sr.Peek() >= 0)
                 {
@@ -568,7 +568,7 @@ namespace EVBETIX_xbk_Analyzer
         {
             // 4444 is returned when the file has no port= line.
             string s = "4444";
-            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Domains", domainGuid, serverGuid)))
+            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Domains", domainGuid, serverGuid)))
             {
                 while (sr.Peek() >= 0)
                 {
@@ -589,7 +589,7 @@ namespace EVBETIX_xbk_Analyzer
             // "2", the same code as tcp, is returned when there is no protocol= line. A protocol
             // value outside http, https and tcp gives "-1".
             string s = "2";
-            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Domains", domainGuid, serverGuid)))
+            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Domains", domainGuid, serverGuid)))
             {
                 while (sr.Peek() >= 0)
                 {
@@ -623,7 +623,7 @@ namespace EVBETIX_xbk_Analyzer
         private string GetServerName(string serverGuid)
         {
             string s = "";
-            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Names", serverGuid)))
+            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Names", serverGuid)))
             {
                 // Read the stream to a string, and write the string to the console.
                 while (sr.Peek() >= 0)
@@ -654,9 +654,9 @@ namespace EVBETIX_xbk_Analyzer
                 else if (xbk.ServerType == "ES")
                     s = "EC";
             }
-            else if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System\\MountPoints", serverGuid)))
+            else if (File.Exists(Path.Combine(xbk.XbkWorkFolder, "System/MountPoints", serverGuid)))
             {
-                using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\MountPoints", serverGuid)))
+                using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/MountPoints", serverGuid)))
                 {
                     while (sr.Peek() >= 0)
                     {
@@ -710,7 +710,7 @@ namespace EVBETIX_xbk_Analyzer
         private string GetServerVersion(string serverGuid)
         {
             string s = "";
-            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System\\Versions", serverGuid)))
+            using (StreamReader sr = new StreamReader(Path.Combine(xbk.XbkWorkFolder, "System/Versions", serverGuid)))
             {
                 // Read the stream to a string, and write the string to the console.
                 while (sr.Peek() >= 0)

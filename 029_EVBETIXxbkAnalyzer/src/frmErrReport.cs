@@ -60,7 +60,7 @@ namespace EVBETIX_xbk_Analyzer
 
                 //General information about the analyzed file
                 infText = infText + $"Backup Name: {serv.XbkName}\r\n";
-                infText = infText + $"Backup Size: {f.lenToFileSize(serv.XbkSize)}\r\n";
+                infText = infText + $"Backup Size: {Functions.lenToFileSize(serv.XbkSize)}\r\n";
                 infText = infText + $"Backup Time: {serv.BackupTime}\r\n";
                 infText = infText + $"Backup OK: {serv.ServerOk}\r\n";
 
@@ -82,17 +82,17 @@ namespace EVBETIX_xbk_Analyzer
                     {
                         infText = infText + $"\r\n*** Databases ***\r\n";
                         infText = infText + $"Configuration OK: {serv.OkConfiguration}\r\n";
-                        infText = infText + $"Configuration Size: {f.lenToFileSize(serv.SizeConfiguration)}\r\n";
+                        infText = infText + $"Configuration Size: {Functions.lenToFileSize(serv.SizeConfiguration)}\r\n";
                     }
                     if (serv.SizeEvent > 0)
                     {
                         infText = infText + $"Event OK: {serv.OkEvent}\r\n";
-                        infText = infText + $"Event Size: {f.lenToFileSize(serv.SizeEvent)}\r\n";
+                        infText = infText + $"Event Size: {Functions.lenToFileSize(serv.SizeEvent)}\r\n";
                     }
                     if (serv.SizeTrend > 0)
                     {
                         infText = infText + $"Trend OK: {serv.OkTrend}\r\n";
-                        infText = infText + $"Trend Size: {f.lenToFileSize(serv.SizeTrend)}\r\n";
+                        infText = infText + $"Trend Size: {Functions.lenToFileSize(serv.SizeTrend)}\r\n";
                     }
                     
                     //UDT information from backup
@@ -100,7 +100,7 @@ namespace EVBETIX_xbk_Analyzer
                     {
                         infText = infText + $"\r\n*** Content ***\r\n";
                         infText = infText + $"UDT OK: {serv.OkUdt}\r\n";
-                        infText = infText + $"UDT Size: {f.lenToFileSize(serv.SizeUdt)}\r\n";
+                        infText = infText + $"UDT Size: {Functions.lenToFileSize(serv.SizeUdt)}\r\n";
                         infText = infText + $"UDT Count: {serv.CountUdt}\r\n";
                     }
 
