@@ -80,10 +80,10 @@ Partial Public Class frmRNETExtractor
         ' *********************************************************************
         ' ** Extract the file name form the path
         ' *********************************************************************
-        i = InStrRev(FullPath, "\")
+        i = InStrRev(FullPath, IO.Path.DirectorySeparatorChar)
         If i > 0 Then
             ' "C:\x\b.rpt" becomes "b.rpt". Without a backslash the text is kept as it is.
-            FullPath = Right(FullPath, Len(FullPath) - i)
+            FullPath = Strings.Right(FullPath, Len(FullPath) - i)
         End If
         ' *********************************************************************
         ' ** Extract the file name without the extension
@@ -92,7 +92,7 @@ Partial Public Class frmRNETExtractor
             i = InStrRev(FullPath, ".")
             ' "b.rpt" becomes "b". The folder part is already gone, so a dot in a folder name is
             ' never used.
-            If i > 0 Then FullPath = Left(FullPath, i - 1)
+            If i > 0 Then FullPath = Strings.Left(FullPath, i - 1)
         End If
         ' *********************************************************************
         ' ** Return value
@@ -154,7 +154,7 @@ Partial Public Class frmRNETExtractor
             ' A block's row is written only when the next "Block data for" line arrives, because
             ' its fields are gathered from the lines in between. Option Compare Text makes these
             ' tests case-insensitive.
-            If Left(strRptLine, 15) = "Block data for " Then
+            If Strings.Left(strRptLine, 15) = "Block data for " Then
                 ' ********************************************************
                 ' ** If a particular torridor was completed, we can now note
                 ' ** its information
@@ -162,7 +162,7 @@ Partial Public Class frmRNETExtractor
                 ' *********************************************************************
                 ' ** Output the latest point
                 ' *********************************************************************
-                If Left(strBlockName, 4) = "RNET" OrElse Left(strBlockName, 4) = "RLCM" OrElse Left(strBlockName, 4) = "POLL" Then
+                If Strings.Left(strBlockName, 4) = "RNET" OrElse Strings.Left(strBlockName, 4) = "RLCM" OrElse Strings.Left(strBlockName, 4) = "POLL" Then
                     strError = "*** ERROR *** "
                     Dim strAVDV As String = ""
                     ' When both numbers are set, the DV number wins over the AV number.
@@ -180,10 +180,10 @@ Partial Public Class frmRNETExtractor
                     End If
                     ' The colon is kept: "RNET:PUMP1" becomes "RnetAv:PUMP1", still followed by
                     ' the padding spaces.
-                    If Left(strBlockName, 5) = "RNET:" Then
-                        If Left(strAVDV, 2) = "AV" Then
+                    If Strings.Left(strBlockName, 5) = "RNET:" Then
+                        If Strings.Left(strAVDV, 2) = "AV" Then
                             strBlockName = "RnetAv" & Mid(strBlockName, 5)
-                        ElseIf Left(strAVDV, 2) = "DV" Then
+                        ElseIf Strings.Left(strAVDV, 2) = "DV" Then
                             strBlockName = "RnetDv" & Mid(strBlockName, 5)
                         End If
                     End If
@@ -226,24 +226,24 @@ Partial Public Class frmRNETExtractor
                 ' block name is expected two lines below "Block data for", right after a "TORRIDOR File
                 ' " line.
                 strRptLine = Trim(RptFile.ReadLine)
-                If Left(strRptLine, 9) = "TORRIDOR File " Then
+                If Strings.Left(strRptLine, 14) = "TORRIDOR File " Then
                     strRptLine = Trim(RptFile.ReadLine)
                     i = InStr(strRptLine, " ")
                     If i > 0 Then
-                        strBlockName = UCase(Left(strRptLine, i - 1))
+                        strBlockName = UCase(Strings.Left(strRptLine, i - 1))
                         ' Shorter names are padded to 20 characters with spaces, and longer names
                         ' are kept whole.
                         If strBlockName.Length < 20 Then
-                            strBlockName = Left(strBlockName & Space(20), 20)
+                            strBlockName = Strings.Left(strBlockName & Space(20), 20)
                         End If
                     End If
                 End If
 
-            ElseIf Left(strRptLine, 6) = "DATYP " Then
+            ElseIf Strings.Left(strRptLine, 6) = "DATYP " Then
                 ' A DATYP line whose label or value is not one of the two known forms leaves the
                 ' type blank.
                 strRptLine = LTrim(Mid(strRptLine, 7))
-                If Left(strRptLine, 10) = "DATA TYPE " Then
+                If Strings.Left(strRptLine, 10) = "DATA TYPE " Then
                     strDataType = LTrim(Mid(strRptLine, 11))
                     If strDataType = "DIGITAL VALUE" Then
                         strDataType = "DV"
@@ -255,40 +255,40 @@ Partial Public Class frmRNETExtractor
                 Else
                     strDataType = ""
                 End If
-            ElseIf Left(strRptLine, 6) = "GCNUM " Then
+            ElseIf Strings.Left(strRptLine, 6) = "GCNUM " Then
                 strRptLine = LTrim(Mid(strRptLine, 7))
                 ' The "??? " prefix shows a line whose label differs from the expected one, so it
                 ' stands out in the grid.
-                If Left(strRptLine, 17) = "TORRIDOR/HOST ADDRESS " Then
-                    strGCNum = LTrim(Mid(strRptLine, 18))
+                If Strings.Left(strRptLine, 22) = "TORRIDOR/HOST ADDRESS " Then
+                    strGCNum = LTrim(Mid(strRptLine, 23))
                 Else
                     strGCNum = "??? " & strRptLine
                 End If
-            ElseIf Left(strRptLine, 6) = "DVNUM " Then
+            ElseIf Strings.Left(strRptLine, 6) = "DVNUM " Then
                 strRptLine = LTrim(Mid(strRptLine, 7))
-                If Left(strRptLine, 20) = "DIGITAL SLOT NUMBER " Then
+                If Strings.Left(strRptLine, 20) = "DIGITAL SLOT NUMBER " Then
                     iDigitalValue = CInt(LTrim(Mid(strRptLine, 21)))
                 End If
-            ElseIf Left(strRptLine, 6) = "AVNUM " Then
+            ElseIf Strings.Left(strRptLine, 6) = "AVNUM " Then
                 strRptLine = LTrim(Mid(strRptLine, 7))
-                If Left(strRptLine, 19) = "ANALOG SLOT NUMBER " Then
-                    iAnalogValue = CInt(LTrim(Mid(strRptLine, 21)))
+                If Strings.Left(strRptLine, 19) = "ANALOG SLOT NUMBER " Then
+                    iAnalogValue = CInt(LTrim(Mid(strRptLine, 20)))
                 End If
-            ElseIf Left(strRptLine, 7) = "LCMNUM " Then
+            ElseIf Strings.Left(strRptLine, 7) = "LCMNUM " Then
                 strRptLine = LTrim(Mid(strRptLine, 8))
-                If Left(strRptLine, 11) = "LCM NUMBER " Then
+                If Strings.Left(strRptLine, 11) = "LCM NUMBER " Then
                     strLCM = LTrim(Mid(strRptLine, 12))
                 End If
-            ElseIf Left(strRptLine, 6) = "NOADD " Then
+            ElseIf Strings.Left(strRptLine, 6) = "NOADD " Then
                 strRptLine = LTrim(Mid(strRptLine, 7))
-                If Left(strRptLine, 13) = "NODE ADDRESS " Then
+                If Strings.Left(strRptLine, 13) = "NODE ADDRESS " Then
                     strNodeAddress = LTrim(Mid(strRptLine, 14))
                 Else
                     strNodeAddress = "??? " & strRptLine
                 End If
-            ElseIf Left(strRptLine, 5) = "NAME " Then
+            ElseIf Strings.Left(strRptLine, 5) = "NAME " Then
                 strRptLine = LTrim(Mid(strRptLine, 6))
-                If Left(strRptLine, 12) = "OUTPUT NAME " Then
+                If Strings.Left(strRptLine, 12) = "OUTPUT NAME " Then
                     strOutputName = LTrim(Mid(strRptLine, 13))
                 Else
                     strOutputName = "??? " & strRptLine
@@ -380,7 +380,7 @@ Partial Public Class frmRNETExtractor
         Do Until RptFile.EndOfStream
             strTORRIDOR = RptFile.ReadLine
             strTORRIDOR = Trim(Replace(strTORRIDOR, vbTab, " "))
-            If Left(strTORRIDOR, 15) = "Block data for " Then
+            If Strings.Left(strTORRIDOR, 15) = "Block data for " Then
                 ' Each new block clears the flag, so AIN and DIN lines are recorded only inside
                 ' blocks whose name starts with "SNET:".
                 bActualValue = False
@@ -388,14 +388,14 @@ Partial Public Class frmRNETExtractor
                 ' *************************************************************
                 ' ** If the block is an SNET block, we'll read its rows
                 ' *************************************************************
-                If Left(strTORRIDOR, 9) = "TORRIDOR File " Then
+                If Strings.Left(strTORRIDOR, 14) = "TORRIDOR File " Then
                     strTORRIDOR = Trim(RptFile.ReadLine)
-                    If Left(strTORRIDOR, 5) = "SNET:" Then bActualValue = True
+                    If Strings.Left(strTORRIDOR, 5) = "SNET:" Then bActualValue = True
                 End If
 
             ElseIf bActualValue Then
 
-                If Left(strTORRIDOR, 3) = "AIN" Then
+                If Strings.Left(strTORRIDOR, 3) = "AIN" Then
                     Dim i As Integer = InStr(strTORRIDOR, " ")
                     ' The address is the text between the three-letter prefix and the first space:
                     ' "AIN12 ... XYZ" gives "12".
@@ -404,13 +404,13 @@ Partial Public Class frmRNETExtractor
 
                     ' "NOT ACTIVE" and the fixed ON, OFF and 0.0 endings map to set labels. Any
                     ' other line uses its last word as the source.
-                    If Right(strTORRIDOR, 10) = "NOT ACTIVE" Then
+                    If Strings.Right(strTORRIDOR, 10) = "NOT ACTIVE" Then
                         strFirstTable = "APT:NULL:AV"
-                    ElseIf Right(strTORRIDOR, 3) = " ON" Then
+                    ElseIf Strings.Right(strTORRIDOR, 3) = " ON" Then
                         strFirstTable = "FIXEDVALUE (on)"
-                    ElseIf Right(strTORRIDOR, 4) = " OFF" Then
+                    ElseIf Strings.Right(strTORRIDOR, 4) = " OFF" Then
                         strFirstTable = "FIXEDVALUE (off)"
-                    ElseIf Right(strTORRIDOR, 4) = " 0.0" Then
+                    ElseIf Strings.Right(strTORRIDOR, 4) = " 0.0" Then
                         strFirstTable = "FIXEDVALUE (0.0)"
                     Else
                         strFirstTable = Mid(strTORRIDOR, InStrRev(strTORRIDOR, " ") + 1)
@@ -418,18 +418,18 @@ Partial Public Class frmRNETExtractor
                     ' Collection keys must be unique, and Add throws if an address repeats in the
                     ' same file.
                     PointsCol.Add("AV" & strAnInnodeAddress & ":" & strFirstTable, "AV" & strAnInnodeAddress)
-                ElseIf Left(strTORRIDOR, 3) = "DIN" Then
+                ElseIf Strings.Left(strTORRIDOR, 3) = "DIN" Then
                     Dim i As Integer = InStr(strTORRIDOR, " ")
                     Dim strDiInnodeAddress As String = Mid(strTORRIDOR, 4, i - 4)
                     Dim strFirstTable As String
 
-                    If Right(strTORRIDOR, 10) = "NOT ACTIVE" Then
+                    If Strings.Right(strTORRIDOR, 10) = "NOT ACTIVE" Then
                         strFirstTable = "DPT:NULL:DV"
-                    ElseIf Right(strTORRIDOR, 3) = " ON" Then
+                    ElseIf Strings.Right(strTORRIDOR, 3) = " ON" Then
                         strFirstTable = "FIXEDVALUE (on)"
-                    ElseIf Right(strTORRIDOR, 4) = " OFF" Then
+                    ElseIf Strings.Right(strTORRIDOR, 4) = " OFF" Then
                         strFirstTable = "FIXEDVALUE (off)"
-                    ElseIf Right(strTORRIDOR, 4) = " 0.0" Then
+                    ElseIf Strings.Right(strTORRIDOR, 4) = " 0.0" Then
                         strFirstTable = "FIXEDVALUE (0.0)"
                     Else
                         strFirstTable = Mid(strTORRIDOR, InStrRev(strTORRIDOR, " ") + 1)
@@ -446,10 +446,10 @@ Partial Public Class frmRNETExtractor
     End Function
 #End Region
     Friend Function ExtractPathFromFullFileName(ByVal FullFileName As String) As String
-        Dim LastSlash As Integer = InStrRev(FullFileName, "\")
+        Dim LastSlash As Integer = InStrRev(FullFileName, IO.Path.DirectorySeparatorChar)
         ' "C:\x\a.rpt" gives "C:\x". Without a backslash the result is an empty string.
         If LastSlash = 0 Then Return ""
-        Return Left(FullFileName, LastSlash - 1)
+        Return Strings.Left(FullFileName, LastSlash - 1)
     End Function
     Private Sub lvw_ColumnClick(ByVal s As Object, ByVal e As ColumnClickEventArgs) Handles lvw.ColumnClick
         ' The sort fields are passed ByRef, so SortColumnClick stores the new column and order in

@@ -130,11 +130,9 @@ Public Class frmMainWhoop_De_Boo
         TT.SetToolTip(txtFolderName, " Contains " & NetworkDirectoryCount & " Network file" &
                                      IIf(NetworkDirectoryCount = 1, "", "s"))
         m_ProjectDirectoryPath = txtFolderName.Text
-        ' Mid$ is 1-based and LastIndexOf is 0-based, so +2 starts just after the last backslash.
-        ' For "C:\A\Backups\Proj", LastIndexOf gives 12 and Mid$ from 14 gives "Proj". With no
-        ' backslash it gives -1 + 2 = 1, the whole string. The same idiom takes the last path
-        ' segment throughout this form.
-        m_ProjectName = Mid$(m_ProjectDirectoryPath, m_ProjectDirectoryPath.LastIndexOf("\") + 2)
+        ' The last path segment is the project name: "C:\A\Backups\Proj" gives "Proj". The same call
+        ' takes the last path segment throughout this form.
+        m_ProjectName = IO.Path.GetFileName(m_ProjectDirectoryPath)
 
         ' Save is offered only when the folder differs from the one stored in the registry. Under
         ' Option Compare Text the comparison ignores case.
@@ -154,7 +152,7 @@ Public Class frmMainWhoop_De_Boo
         ' Reads txtFolderName.Text, not m_ProjectDirectoryPath, because that field is updated only
         ' after validation succeeds.
         For Each DirPath In My.Computer.FileSystem.GetDirectories(txtFolderName.Text)
-            DirName = Mid$(DirPath, DirPath.LastIndexOf("\") + 2)
+            DirName = IO.Path.GetFileName(DirPath)
             If DirName.StartsWith("Network ", StringComparison.CurrentCultureIgnoreCase) Then
                 NetworkDirectoryCount = NetworkDirectoryCount + 1
             End If
@@ -200,7 +198,7 @@ Public Class frmMainWhoop_De_Boo
         ' Every subdirectory becomes a network node here, whereas validation counted only those
         ' starting with "Network ".
         For Each NetworkDirPath In My.Computer.FileSystem.GetDirectories(m_ProjectDirectoryPath)
-            NetworkDirName = Mid$(NetworkDirPath, NetworkDirPath.LastIndexOf("\") + 2)
+            NetworkDirName = IO.Path.GetFileName(NetworkDirPath)
 
 
             ' Add "Network ..." Nodes to Backup Project Node
@@ -222,13 +220,13 @@ Public Class frmMainWhoop_De_Boo
 
             ' Add Device Level nodes to each Network Node
             For Each DeviceTypeDirPath In My.Computer.FileSystem.GetDirectories(NetworkDirPath)
-                DeviceTypeDirName = Mid$(DeviceTypeDirPath, DeviceTypeDirPath.LastIndexOf("\") + 2)
+                DeviceTypeDirName = IO.Path.GetFileName(DeviceTypeDirPath)
 
                 DeviceTypeDirNode = NetworkNode.Nodes.Add(DeviceTypeDirName)
 
                 ' Add File Level Nodes to each Device Array Node
                 For Each FileDir In My.Computer.FileSystem.GetDirectories(DeviceTypeDirPath)
-                    FileDirName = Mid$(FileDir, FileDir.LastIndexOf("\") + 2)
+                    FileDirName = IO.Path.GetFileName(FileDir)
 
                     FileDirNode = DeviceTypeDirNode.Nodes.Add(FileDirName)
 
@@ -239,7 +237,7 @@ Public Class frmMainWhoop_De_Boo
                     LastFileDate = Nothing
 
                     For Each FileNameExt In My.Computer.FileSystem.GetFiles(FileDir)     ' Should only be one.
-                        FileNameOnly = Mid$(FileNameExt, FileNameExt.LastIndexOf("\") + 2)
+                        FileNameOnly = IO.Path.GetFileName(FileNameExt)
                         ' Check file matches Regex yyyymmdd-hhMM - ddd - nnn...nnn.dbu
                         If Not FileNameOnly Like "########-####*.dbu" Then
                             AddToolTipText(FileDirNode, "Invalid filename = """ & FileNameOnly & """", Color.Red)
@@ -281,7 +279,7 @@ Public Class frmMainWhoop_De_Boo
                     End If
 
                     ' Add a Node for the Latest .dbu File
-                    FileName = Mid$(LatestFile, LatestFile.LastIndexOf("\") + 2)
+                    FileName = IO.Path.GetFileName(LatestFile)
                     DeviceFileNode = FileDirNode.Nodes.Add(FileName)
 
                     ' Read the Latest ".dbu" File as a Flat XML file

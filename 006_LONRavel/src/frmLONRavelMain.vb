@@ -1051,7 +1051,7 @@ Public Class frmLONRavelMain
 
         ' Only subitems named "NVO" or "NVI" by FunctionalBlock_Click navigate; the variable's own
         ' row cells do nothing.
-        If HitInfo IsNot Nothing AndAlso HitInfo.Location = ListViewHitTestLocations.Label AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVO" Then
+        If HitInfo IsNot Nothing AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVO" Then
 
             Dim BindName As String = HitInfo.SubItem.Text
 
@@ -1070,7 +1070,7 @@ Public Class frmLONRavelMain
                 Me.tvw.SelectedNode = RootTreeNode
             End If
 
-        ElseIf HitInfo IsNot Nothing AndAlso HitInfo.Location = ListViewHitTestLocations.Label AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVI" Then
+        ElseIf HitInfo IsNot Nothing AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVI" Then
 
             Dim BindName As String = HitInfo.SubItem.Text
 

@@ -37,7 +37,7 @@ Public Class frmRNETExtractor
 
     End Sub
 
-    Private Sub cmdBrowse_Click(ByVal s As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
+    Private Sub cmdBrowse_Click(ByVal s As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click, BrowseToolStripMenuItem.Click
         ' Cleared even if the dialog is cancelled. Rows from every selected file are appended.
         lvw.Items.Clear()
         With ofdRPTFile
@@ -67,12 +67,12 @@ Public Class frmRNETExtractor
     Friend Function ExtractFileNameFromPath(ByVal FullPath As String, Optional ByVal Extension As Boolean = False) As String
 
         Dim iPos As Integer
-        iPos = InStrRev(FullPath, "\")
-        If iPos > 0 Then FullPath = Right(FullPath, Len(FullPath) - iPos)
+        iPos = InStrRev(FullPath, IO.Path.DirectorySeparatorChar)
+        If iPos > 0 Then FullPath = Strings.Right(FullPath, Len(FullPath) - iPos)
         If Not Extension Then
             iPos = InStrRev(FullPath, ".")
 
-            If iPos > 0 Then FullPath = Left(FullPath, iPos - 1)
+            If iPos > 0 Then FullPath = Strings.Left(FullPath, iPos - 1)
         End If
         Return FullPath
 
@@ -108,10 +108,10 @@ Public Class frmRNETExtractor
             End If
             sLine = Trim(Replace(sLine, vbTab, " "))
             ' Option Compare Text makes these string comparisons, Like and InStr case-insensitive.
-            If Left(sLine, 15) = "Block data for " Then
+            If Strings.Left(sLine, 15) = "Block data for " Then
                 'process the previous block
 
-                If Left(sBlock, 4) = "RNET" OrElse Left(sBlock, 4) = "RLCM" OrElse Left(sBlock, 4) = "POLL" Then
+                If Strings.Left(sBlock, 4) = "RNET" OrElse Strings.Left(sBlock, 4) = "RLCM" OrElse Strings.Left(sBlock, 4) = "POLL" Then
                     'process this block
                     sError = "*** ERROR *** "
                     Dim sAVNum As String = ""
@@ -134,10 +134,10 @@ Public Class frmRNETExtractor
                     End If
                     ' Mid from position 5 keeps the colon, e.g. "RNET:ABC" with an AV slot gives
                     ' "RnetAv:ABC".
-                    If Left(sBlock, 5) = "RNET:" Then
-                        If Left(sAVNum, 2) = "AV" Then
+                    If Strings.Left(sBlock, 5) = "RNET:" Then
+                        If Strings.Left(sAVNum, 2) = "AV" Then
                             sBlock = "RnetAv" & Mid(sBlock, 5)
-                        ElseIf Left(sAVNum, 2) = "DV" Then
+                        ElseIf Strings.Left(sAVNum, 2) = "DV" Then
                             sBlock = "RnetDv" & Mid(sBlock, 5)
                         End If
 
@@ -166,21 +166,21 @@ Public Class frmRNETExtractor
                 ' Only a "TORRIDOR File " line followed by a name line sets the block name. Otherwise
                 ' the block stays blank and yields no row.
                 sLine = Trim(objReader.ReadLine)
-                If Left(sLine, 9) = "TORRIDOR File " Then
+                If Strings.Left(sLine, 14) = "TORRIDOR File " Then
                     sLine = Trim(objReader.ReadLine)
                     Dim iSpace = InStr(sLine, " ")
                     If iSpace > 0 Then
                         ' The first word, upper-cased and padded to 20 characters. Longer names
                         ' are kept whole.
-                        sBlock = UCase(Left(sLine, iSpace - 1))
+                        sBlock = UCase(Strings.Left(sLine, iSpace - 1))
                         If sBlock.Length < 20 Then
-                            sBlock = Left(sBlock & Space(20), 20)
+                            sBlock = Strings.Left(sBlock & Space(20), 20)
                         End If
                     End If
                 End If
-            ElseIf Left(sLine, 6) = "DATYP " Then
+            ElseIf Strings.Left(sLine, 6) = "DATYP " Then
                 sLine = LTrim(Mid(sLine, 7))
-                If Left(sLine, 10) = "DATA TYPE " Then
+                If Strings.Left(sLine, 10) = "DATA TYPE " Then
                     sReject = LTrim(Mid(sLine, 11))
                     If sReject = "DIGITAL VALUE" Then
                         sReject = "DV"
@@ -192,39 +192,39 @@ Public Class frmRNETExtractor
                 Else
                     sReject = ""
                 End If
-            ElseIf Left(sLine, 6) = "GCNUM " Then
+            ElseIf Strings.Left(sLine, 6) = "GCNUM " Then
                 sLine = LTrim(Mid(sLine, 7))
-                If Left(sLine, 17) = "TORRIDOR/HOST ADDRESS " Then
-                    sTORRIDORNo = LTrim(Mid(sLine, 18))
+                If Strings.Left(sLine, 22) = "TORRIDOR/HOST ADDRESS " Then
+                    sTORRIDORNo = LTrim(Mid(sLine, 23))
                 Else
                     sTORRIDORNo = "??? " & sLine
                 End If
-            ElseIf Left(sLine, 6) = "DVNUM " Then
+            ElseIf Strings.Left(sLine, 6) = "DVNUM " Then
                 sLine = LTrim(Mid(sLine, 7))
-                If Left(sLine, 20) = "DIGITAL SLOT NUMBER " Then
+                If Strings.Left(sLine, 20) = "DIGITAL SLOT NUMBER " Then
                     ' CInt throws on non-numeric text, and nothing here catches it.
                     iDVNo = CInt(LTrim(Mid(sLine, 21)))
                 End If
-            ElseIf Left(sLine, 6) = "AVNUM " Then
+            ElseIf Strings.Left(sLine, 6) = "AVNUM " Then
                 sLine = LTrim(Mid(sLine, 7))
-                If Left(sLine, 19) = "ANALOG SLOT NUMBER " Then
+                If Strings.Left(sLine, 19) = "ANALOG SLOT NUMBER " Then
                     iAVNo = CInt(LTrim(Mid(sLine, 20)))
                 End If
-            ElseIf Left(sLine, 7) = "LCMNUM " OrElse Left(sLine, 4) = "LCM " Then
+            ElseIf Strings.Left(sLine, 7) = "LCMNUM " OrElse Strings.Left(sLine, 4) = "LCM " Then
                 sLine = LTrim(Mid(sLine, 8))
-                If Left(sLine, 11) = "LCM NUMBER " Then
+                If Strings.Left(sLine, 11) = "LCM NUMBER " Then
                     sLCMNo = LTrim(Mid(sLine, 12))
                 End If
-            ElseIf Left(sLine, 6) = "NOADD " Then
+            ElseIf Strings.Left(sLine, 6) = "NOADD " Then
                 sLine = LTrim(Mid(sLine, 7))
-                If Left(sLine, 13) = "NODE ADDRESS " Then
+                If Strings.Left(sLine, 13) = "NODE ADDRESS " Then
                     sNodeAddress = LTrim(Mid(sLine, 14))
                 Else
                     sNodeAddress = "??? " & sLine
                 End If
-            ElseIf Left(sLine, 5) = "NAME " Then
+            ElseIf Strings.Left(sLine, 5) = "NAME " Then
                 sLine = LTrim(Mid(sLine, 6))
-                If Left(sLine, 12) = "OUTPUT NAME " Then
+                If Strings.Left(sLine, 12) = "OUTPUT NAME " Then
                     sOutputName = LTrim(Mid(sLine, 13))
                 Else
                     sOutputName = "??? " & sLine
@@ -269,18 +269,18 @@ Public Class frmRNETExtractor
             sLine = objReader.ReadLine
             sLine = Trim(Replace(sLine, vbTab, " "))
 
-            If Left(sLine, 15) = "Block data for " Then
+            If Strings.Left(sLine, 15) = "Block data for " Then
                 bSNET = False
                 sLine = Trim(objReader.ReadLine)
-                If Left(sLine, 9) = "TORRIDOR File " Then
+                If Strings.Left(sLine, 14) = "TORRIDOR File " Then
                     sLine = Trim(objReader.ReadLine)
-                    If Left(sLine, 5) = "SNET:" Then
+                    If Strings.Left(sLine, 5) = "SNET:" Then
                         bSNET = True
                     End If
                 End If
             Else
                 If bSNET = True Then
-                    If Left(sLine, 3) = "AIN" Then
+                    If Strings.Left(sLine, 3) = "AIN" Then
                         ' "AIN12 ..." gives "12". A line with no space makes the length negative,
                         ' and Mid throws.
                         Dim sNumber As String = Mid(sLine, 4, InStr(sLine, " ") - 4)
@@ -289,13 +289,13 @@ Public Class frmRNETExtractor
                         Dim sValue As String
                         ' "NOT ACTIVE" is tested first. Otherwise the point is the last word on
                         ' the line.
-                        If Right(sLine, 10) = "NOT ACTIVE" Then
+                        If Strings.Right(sLine, 10) = "NOT ACTIVE" Then
                             sValue = "APT:NULL:AV"
-                        ElseIf Right(sLine, 3) = " ON" Then
+                        ElseIf Strings.Right(sLine, 3) = " ON" Then
                             sValue = "FIXEDVALUE (on)"
-                        ElseIf Right(sLine, 4) = " OFF" Then
+                        ElseIf Strings.Right(sLine, 4) = " OFF" Then
                             sValue = "FIXEDVALUE (off)"
-                        ElseIf Right(sLine, 4) = " 0.0" Then
+                        ElseIf Strings.Right(sLine, 4) = " 0.0" Then
                             sValue = "FIXEDVALUE (0.0)"
                         Else
                             sValue = Mid(sLine, InStrRev(sLine, " ") + 1)
@@ -303,19 +303,19 @@ Public Class frmRNETExtractor
                         ' The stored value carries its own key, e.g. "AV12:<point>". A repeated
                         ' slot number throws on Add.
                         objTORRIDOR.Add("AV" & sNumber & ":" & sValue, "AV" & sNumber)
-                    ElseIf Left(sLine, 3) = "DIN" Then
+                    ElseIf Strings.Left(sLine, 3) = "DIN" Then
                         Dim sNumber As String = Mid(sLine, 4, InStr(sLine, " ") - 4)
 
 
                         'find value and add to collection
                         Dim sValue As String
-                        If Right(sLine, 10) = "NOT ACTIVE" Then
+                        If Strings.Right(sLine, 10) = "NOT ACTIVE" Then
                             sValue = "DPT:NULL:DV"
-                        ElseIf Right(sLine, 3) = " ON" Then
+                        ElseIf Strings.Right(sLine, 3) = " ON" Then
                             sValue = "FIXEDVALUE (on)"
-                        ElseIf Right(sLine, 4) = " OFF" Then
+                        ElseIf Strings.Right(sLine, 4) = " OFF" Then
                             sValue = "FIXEDVALUE (off)"
-                        ElseIf Right(sLine, 4) = " 0.0" Then
+                        ElseIf Strings.Right(sLine, 4) = " 0.0" Then
                             sValue = "FIXEDVALUE (0.0)"
                         Else
                             sValue = Mid(sLine, InStrRev(sLine, " ") + 1)
@@ -334,10 +334,10 @@ Public Class frmRNETExtractor
     End Function
 
     Friend Function ExtractPathFromFullFileName(ByVal FullFileName As String) As String
-        Dim iPos As Integer = InStrRev(FullFileName, "\")
+        Dim iPos As Integer = InStrRev(FullFileName, IO.Path.DirectorySeparatorChar)
         ' No backslash gives "".
         If iPos = 0 Then Return ""
-        Return Left(FullFileName, iPos - 1)
+        Return Strings.Left(FullFileName, iPos - 1)
     End Function
 
 
