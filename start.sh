@@ -62,6 +62,8 @@ case "$part" in
          for i in $(seq 100); do (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break; sleep 0.2; done
          [ $# -gt 0 ] || set -- "Data Source=127.0.0.1,$port;Initial Catalog=ReportsDB;User ID=appuser;Password=appuser" ;;
     011) mkdir -p /etc/mono/registry/LocalMachine/software/microsoft/ole 2>/dev/null ;;   # the DCOM key every Windows host has
+    032) export PATH="$root/stubs/WindowsShell:$PATH" TGML_SERVER_DIR="${TGML_SERVER_DIR:-$HOME/tgml-server}"; mkdir -p "$TGML_SERVER_DIR" ;;
+    031) stubs/FlexNetTools/install.sh "$(dirname "$exe")" ;;
     *) ;;
 esac
 

@@ -10,6 +10,9 @@ command -v mono >/dev/null || need+=(mono-complete)
 command -v Xvfb >/dev/null || need+=(xvfb)
 command -v xauth >/dev/null || need+=(xauth)
 # packages the tests and stand-ins need (one line a package): add here
+command -v cc >/dev/null || need+=(gcc)
+command -v cupsd >/dev/null || need+=(cups-daemon)
+command -v lpadmin >/dev/null || need+=(cups-client)
 if [ ${#need[@]} -gt 0 ]; then
     apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null || { echo "0 passed, 1 failed"; exit 1; }
 fi

@@ -106,7 +106,7 @@ Public Class frmBackup
         End With
 
         ' Default backup folder
-        txtDestination.Text = "C:\Backup"
+        txtDestination.Text = IO.Path.Combine(IO.Path.GetPathRoot(Application.StartupPath), "Backup")
         BusyBackingUp = False
 
         Me_Resize(s, e)
@@ -291,7 +291,7 @@ ReadFileError:
 
         ElseIf My.Computer.FileSystem.DirectoryExists(FullPath) Then
             ' Make sure that folders end with a \
-            If Strings.Right(FullPath, 1) <> "\" Then FullPath = FullPath & "\"
+            If Strings.Right(FullPath, 1) <> IO.Path.DirectorySeparatorChar Then FullPath = FullPath & IO.Path.DirectorySeparatorChar
             ' -1 marks a folder, since file lengths are never negative.
             i = -1
             strDate = CStr(My.Computer.FileSystem.GetDirectoryInfo(FullPath).LastWriteTime)
@@ -576,7 +576,7 @@ ReadFileError:
             strZipName = "Backup" & Now.ToString(" yyyy-MM-dd") & ".zip"
 
             ' The destination folder must exist.
-            strDestFolder = txtDestination.Text & "\" & strZipName
+            strDestFolder = IO.Path.Combine(txtDestination.Text, strZipName)
         End If
 
         ' strDestFolder now holds the full archive path in both branches.
@@ -752,8 +752,8 @@ ReadFileError:
         Dim strShortFileName As String
         Dim n As Integer
 
-        strFolder = ExtractPathFromFullFileName(FullPath) & "\"
-        strFile = ExtractFileNameFromPath(FullPath, False)
+        strFolder = IO.Path.GetDirectoryName(FullPath) & "\"
+        strFile = IO.Path.GetFileName(FullPath)
 
         strShortFileName = Incomplete & " " & strFile
         n = 1
@@ -881,8 +881,8 @@ ReadFileError:
     Private Sub SaveBackupListFileName()
         ' Note the path and name of a backup file that has been successfully read or written
         With My.Computer.Registry
-            .SetValue(c_RegistryEntry, "FileListName", ExtractFileNameFromPath(m_BackupListFileName, False))
-            .SetValue(c_RegistryEntry, "FileListPath", ExtractPathFromFullFileName(m_BackupListFileName))
+            .SetValue(c_RegistryEntry, "FileListName", IO.Path.GetFileNameWithoutExtension(m_BackupListFileName))
+            .SetValue(c_RegistryEntry, "FileListPath", IO.Path.GetDirectoryName(m_BackupListFileName))
         End With
 
     End Sub
@@ -1177,7 +1177,7 @@ ReadFileError:
         ' Dir returns "" when nothing matches, and bare names without the folder.
         strFile = Dir(FullPath, FileAttribute.Normal)
         If Len(strFile) = 0 Then Return
-        strFilePath = ExtractPathFromFullFileName(FullPath) & "\"
+        strFilePath = IO.Path.GetDirectoryName(FullPath) & IO.Path.DirectorySeparatorChar
         Do While Not strFile = ""
             ' If this file is already in the list, it won't be added again 
             AddOneItem(strFilePath & strFile)
@@ -1233,7 +1233,7 @@ ReadFileError:
                     blnRemovedIt = True
                 End SyncLock
 
-            ElseIf Strings.Right(strItem1, 1) = "\" AndAlso Strings.Left(strItem2, Len(strItem1)) = strItem1 Then
+            ElseIf Strings.Right(strItem1, 1) = IO.Path.DirectorySeparatorChar AndAlso Strings.Left(strItem2, Len(strItem1)) = strItem1 Then
                 ' A folder contains the items after it that start with its path
                 ' so the contained item can go
                 SyncLock lvwBackup

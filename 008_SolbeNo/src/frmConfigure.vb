@@ -25,6 +25,36 @@ Public Class frmConfigure
     End Sub
 
     ''' <summary>
+    ''' Hosts the two screens over the tab pages and joins the Backup menu items to their handlers.
+    ''' Without a valid licence the demonstration timer ends the program after an hour. The
+    ''' command-line switch /auto starts the automatic backup.
+    ''' </summary>
+    Private Sub Me_Load(ByVal s As Object, ByVal e As System.EventArgs)
+
+        tmrLicense.Enabled = Not ReadLicense()
+        g_AutoBackup = My.Application.CommandLineArgs.Contains("/auto")
+
+        m_Backup = New frmBackup
+        m_Restore = New frmRestore
+        For Each F As Form In New Form() {m_Backup, m_Restore}
+            F.TopLevel = False
+            Controls.Add(F)
+        Next
+
+        AddHandler mnuBackupFileOpen.Click, AddressOf m_Backup.mnuFileOpen_Click
+        AddHandler mnuBackupFileSave.Click, AddressOf m_Backup.mnuFileSave_Click
+        AddHandler mnuBackupFileSaveAs.Click, AddressOf m_Backup.mnuFileSaveAs_Click
+        AddHandler mnuBackupHelpSearch.Click, AddressOf m_Backup.mnuHelpSearch_Click
+        AddHandler mnuBackupHelpRemoveDuplicates.Click, AddressOf m_Backup.mnuHelpRemoveDuplicates_Click
+        AddHandler mnuBackupHelpTotalSize.Click, AddressOf m_Backup.mnuHelpTotalSize_Click
+        AddHandler mnuBackupHelpConfigure.Click, AddressOf m_Backup.mnuHelpConfigure_Click
+
+        tabFunction.SelectedIndex = 0
+        tabFunction_SelectedIndexChanged(tabFunction, e)
+
+    End Sub
+
+    ''' <summary>
     ''' The designer sets the interval to 3600000 ms, which is one hour, and the tick then quits the
     ''' whole application.
     ''' </summary>

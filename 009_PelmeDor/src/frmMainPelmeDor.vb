@@ -178,7 +178,7 @@ Public Class frmMainPelmeDor
             ' Return what will be displayed in the VPN Address column in the Controller Status window
             ' TORRIDOR_## will be translated into G## and the LCM will be eliminated
 
-            Return "N" & Mid(ItemName, 3, 3) & "G" & Mid(ItemName, 11, 2)
+            Return "N" & Mid(ItemName, 3, 3) & "G" & Mid(ItemName, "E:###.TORRIDOR_".Length + 1, 2)
         End If
         Return ""
     End Function

@@ -65,47 +65,6 @@ Class DBDump
     Return True
 
   End Function
-  Private Function GetNextSection() As Boolean
-    Dim S As DBDumpSection
-    Dim HeaderLine As String = ""
-    Dim i As Integer
-    Dim Sect As String
-    If Not GetNextLine(HeaderLine) Then Return False
-    If Not Left(HeaderLine, 1) = ":" Then
-      MsgBox("Expected a new section.  Found " & HeaderLine, , "Error Reading DBDump")
-      Return False
-    End If
-    ' The section name is the header text after ":" up to the first comma. For example,
-    ' ":Node,a,b" gives "Node".
-    Sect = Mid(HeaderLine, 2)
-    i = InStr(Sect, ",")
-    If i > 0 Then
-      Sect = Left(Sect, i - 1)
-      If m_Sections.Contains(Sect) Then
-        MsgBox("The file has more than one " & Sect & " section.", , "Error Reading DBDump")
-        Return False
-      End If
-    End If
-    S = New DBDumpSection(Sect)
-    m_Sections.Add(S, Sect)
-    S.HeaderLine = HeaderLine
-    S.LineCount = Me.DataLineCount
-    Dim l As Integer
-    Dim NextLine As String
-    For l = 1 To S.LineCount
-      NextLine = ""
-      If Not GetNextLine(NextLine) Then
-        MsgBox("Unexpected error, reading " & Sect & " section.", , "Error Reading DBDump")
-        Return False
-      End If
-      If Not CleanUpLine(NextLine) Then
-        MsgBox("Invalid format, reading " & Sect & " section." & vbCrLf & NextLine, , "Error Reading DBDump")
-        Return False
-      End If
-      S.DataLine(l) = NextLine
-    Next
-    Return True
-  End Function
   ''' <summary>
   ''' Counts lines from the current position up to the next line that starts with ":", or up to the
   ''' last CR. A final line with no CR is not counted.
@@ -273,8 +232,8 @@ Class DBDump
     For Each S In m_Sections
       R.WriteLine(S.HeaderLine)
       For i = 1 To S.LineCount
-        ' When ExcludeErrors is set, lines whose S(i) is not Nothing are left out.
-        If ExcludeErrors AndAlso Not S(i) Is Nothing Then Continue For
+        ' When ExcludeErrors is set, lines with an error note in S(i) are left out.
+        If ExcludeErrors AndAlso Len(S(i)) > 0 Then Continue For
         ' Tab separators are turned back into commas. Tabs from the original input stay as spaces.
         R.WriteLine(Replace(S.DataLine(i), vbTab, ","))
       Next

@@ -69,7 +69,7 @@ Public Class frmMain_AlarmCompare
 
         AddLine("Reading " & txtCSVFileName.Text)
 
-        AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\ALARMS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
+        AlarmFilename = IO.Path.Combine(IO.Path.GetDirectoryName(txtCSVFileName.Text), "ALARMS FROM " & IO.Path.GetFileName(txtCSVFileName.Text))
         ' False overwrites any earlier output. The file sits beside the input, named "ALARMS FROM
         ' " plus the input's file name.
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
@@ -79,7 +79,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("AlarmGroup")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             ' Copies the AlarmGroup if any of fields 6 to 9 is nonzero. A blank or non-numeric
@@ -98,7 +98,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("MemoryDisc")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             If Items(11) <> "None" Then
@@ -113,7 +113,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("IODisc")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             If Items(11) <> "None" Then
@@ -128,7 +128,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("MemoryInt")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             ' Copies the tag if any of these seven fields is not "Off".
@@ -144,7 +144,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("IOInt")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             If (Items(17) <> "Off" OrElse Items(20) <> "Off" OrElse Items(23) <> "Off" OrElse Items(26) <> "Off" OrElse Items(29) <> "Off" OrElse Items(32) <> "Off" OrElse Items(36) <> "Off") Then
@@ -159,7 +159,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("MemoryReal")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             If (Items(17) <> "Off" OrElse Items(20) <> "Off" OrElse Items(23) <> "Off" OrElse Items(26) <> "Off" OrElse Items(29) <> "Off" OrElse Items(32) <> "Off" OrElse Items(36) <> "Off") Then
@@ -174,7 +174,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV("IOReal")
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
             If (Items(17) <> "Off" OrElse Items(20) <> "Off" OrElse Items(23) <> "Off" OrElse Items(26) <> "Off" OrElse Items(29) <> "Off" OrElse Items(32) <> "Off" OrElse Items(36) <> "Off") Then
@@ -196,7 +196,7 @@ Public Class frmMain_AlarmCompare
         AddLine("Reading " & txtCSVFileName.Text)
 
         ' Same folder as the input, prefixed "LOGGED TAGS FROM ".
-        AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\LOGGED TAGS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
+        AlarmFilename = IO.Path.Combine(IO.Path.GetDirectoryName(txtCSVFileName.Text), "LOGGED TAGS FROM " & IO.Path.GetFileName(txtCSVFileName.Text))
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
         AlarmFile.WriteLine(":MODE=REPLACE")
 
@@ -220,7 +220,7 @@ Public Class frmMain_AlarmCompare
         Section = m_DBDumpCSV(GroupName)
         Records = 0
         For I = 1 To Section.LineCount
-            Line = Section.Item(I)
+            Line = Section.DataLine(I)
             Dim Items(1) As String
             ExtractCount = GetItems(Line, Items)
 
