@@ -10,7 +10,7 @@ Public Class OsInfo
     Public Sub New()
         Version = My.Computer.Info.OSFullName.Trim()
         Language = System.Globalization.CultureInfo.CurrentUICulture.DisplayName
-        WindowsDir = System.Environment.GetEnvironmentVariable("windir")
+        WindowsDir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Windows)
         SystemDir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
         LoggedInUser = Environment.UserDomainName & "\" & Environment.UserName
         ' Enable is False only when the OS name contains "Windows XP" or "2003".

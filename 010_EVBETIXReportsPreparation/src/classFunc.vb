@@ -212,18 +212,18 @@ Public Class classFunc
             If m_OsInfo.NewOs Then
                 ' /All also enables required parent features; /Source points Dism at the local
                 ' component store.
-                RunProcess(m_OsInfo.SystemDir & "\Dism.exe", "/Online /Enable-Feature /FeatureName:" & Feature & " /Source:C:\Windows\WinSXS /All", Verbose)
+                RunProcess(Path.Combine(m_OsInfo.SystemDir, "Dism.exe"), "/Online /Enable-Feature /FeatureName:" & Feature & " /Source:C:\Windows\WinSXS /All", Verbose)
             Else
-                RunProcess(m_OsInfo.SystemDir & "\Dism.exe", "/Online /Enable-Feature /FeatureName:" & Feature, Verbose)
+                RunProcess(Path.Combine(m_OsInfo.SystemDir, "Dism.exe"), "/Online /Enable-Feature /FeatureName:" & Feature, Verbose)
             End If
         Next
     End Sub
 
     Public Sub AspNet(Optional Verbose As Boolean = False)
         ' The 32-bit framework is always registered, and the 64-bit one as well on a 64-bit OS.
-        RunProcess(m_OsInfo.WindowsDir & "\Microsoft.NET\Framework\v4.0.30319\aspnet_regiis.exe", "-i -enable", Verbose)
+        RunProcess(Path.Combine(m_OsInfo.WindowsDir, "Microsoft.NET\Framework\v4.0.30319\aspnet_regiis.exe"), "-i -enable", Verbose)
         If m_OsInfo.x64 Then
-            RunProcess(m_OsInfo.WindowsDir & "\Microsoft.NET\Framework64\v4.0.30319\aspnet_regiis.exe", "-i -enable", Verbose)
+            RunProcess(Path.Combine(m_OsInfo.WindowsDir, "Microsoft.NET\Framework64\v4.0.30319\aspnet_regiis.exe"), "-i -enable", Verbose)
         End If
     End Sub
 
@@ -231,14 +231,14 @@ Public Class classFunc
         Dim SetACL As Object = My.Resources.SetACL
         ' Writes the embedded SetACL tool into the Windows folder the first time; an existing file
         ' there is reused as it is. Writing there needs admin rights.
-        If Not File.Exists(m_OsInfo.WindowsDir & "\SetACL.exe") Then
-            File.WriteAllBytes(m_OsInfo.WindowsDir & "\SetACL.exe", CType(SetACL, Byte()))
+        If Not File.Exists(Path.Combine(m_OsInfo.WindowsDir, "SetACL.exe")) Then
+            File.WriteAllBytes(Path.Combine(m_OsInfo.WindowsDir, "SetACL.exe"), CType(SetACL, Byte()))
         End If
         ' Adds a full-control entry for the given SID on the Temporary ASP.NET Files folder of
         ' each framework bitness present.
-        RunProcess(m_OsInfo.WindowsDir & "\SetACL.exe", "-on """ & m_OsInfo.WindowsDir & "\Microsoft.NET\Framework\v4.0.30319\Temporary ASP.NET Files"" -ot file -actn ace -ace ""n:S-1-5-20;p:full;s:y""", Verbose)
+        RunProcess(Path.Combine(m_OsInfo.WindowsDir, "SetACL.exe"), "-on """ & m_OsInfo.WindowsDir & "\Microsoft.NET\Framework\v4.0.30319\Temporary ASP.NET Files"" -ot file -actn ace -ace ""n:S-1-5-20;p:full;s:y""", Verbose)
         If m_OsInfo.x64 Then
-            RunProcess(m_OsInfo.WindowsDir & "\SetACL.exe", "-on """ & m_OsInfo.WindowsDir & "\Microsoft.NET\Framework64\v4.0.30319\Temporary ASP.NET Files"" -ot file -actn ace -ace ""n:S-1-5-20;p:full;s:y""", Verbose)
+            RunProcess(Path.Combine(m_OsInfo.WindowsDir, "SetACL.exe"), "-on """ & m_OsInfo.WindowsDir & "\Microsoft.NET\Framework64\v4.0.30319\Temporary ASP.NET Files"" -ot file -actn ace -ace ""n:S-1-5-20;p:full;s:y""", Verbose)
         End If
     End Sub
 

@@ -190,6 +190,9 @@ namespace EVBETIX_Reports_Preparation
             txtFile.TabIndex = 0;
             txtFile.TabStop = false;
             txtFile.TextChanged += txtFile_TextChanged;
+            txtFile.DragEnter += txtFile_DragEnter;
+            txtFile.DragDrop += txtFile_DragDrop;
+            txtFile.MouseDown += txtFile_MouseDown;
             // 
             // btnInstall
             // 
@@ -390,10 +393,10 @@ namespace EVBETIX_Reports_Preparation
         private void frmDefaultSqlInstall_Load(object sender, EventArgs e)
         {
             string BasePath;
-            // CodeBase is a file URI, so the directory part is converted back to a local path
-            // before listing files.
-            BasePath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase);
-            BasePath = new Uri(BasePath).LocalPath;
+            // CodeBase is a file URI, so it is converted back to a local path before its folder is
+            // listed.
+            BasePath = new Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath;
+            BasePath = System.IO.Path.GetDirectoryName(BasePath);
             try
             {
                 // Any failure while listing the folder is ignored and leaves the file box empty

@@ -165,10 +165,10 @@ Public Class frmBase
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click
-        about.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
     Private Sub HelpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HelpToolStripMenuItem.Click
-        frmHelp.ShowDialog()
+        formHelp.ShowDialog()
     End Sub
 
 
@@ -177,7 +177,7 @@ Public Class frmBase
     ''' </summary>
     Private Sub frmBase_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         If (e.KeyCode = Keys.F1) Then
-            frmHelp.ShowDialog()
+            formHelp.ShowDialog()
         End If
     End Sub
 
@@ -335,7 +335,7 @@ Public Class frmBase
     End Sub
 
     Private Sub btnSqlHelper_Click(sender As Object, e As EventArgs) Handles btnSqlHelper.Click
-        frmDefaultSqlInstall.ShowDialog()
+        Call New frmDefaultSqlInstall().ShowDialog()
     End Sub
 
 End Class
