@@ -41,12 +41,13 @@ proj=$(project "$part")
 dotnet build "$proj" -nologo -v q -clp:ErrorsOnly >/dev/null || { echo "build of $proj failed"; exit 1; }
 exe=$(dotnet msbuild "$proj" -nologo -getProperty:TargetPath)
 
-if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :98 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+if [ -z "${DISPLAY:-}" ]; then   # a private X server on a free display number
+    displayfile=$(mktemp)
+    Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$displayfile" >/dev/null 2>&1 &
     XVFB_PID=$!
     trap 'kill $XVFB_PID 2>/dev/null' EXIT
-    export DISPLAY=:98
-    sleep 1
+    for i in $(seq 100); do [ -s "$displayfile" ] && break; sleep 0.1; done
+    export DISPLAY=":$(cat "$displayfile")"
 fi
 
 # What a part needs from stubs/ before it starts.

@@ -22,12 +22,14 @@ if ! dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly; then
 fi
 
 export MONO_IOMAP=all
-if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :97 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+mkdir -p "$HOME/Desktop"   # Mono's file dialogs fall back to it when their last folder is gone
+if [ -z "${DISPLAY:-}" ]; then   # a private X server on a free display number
+    displayfile=$(mktemp)
+    Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$displayfile" >/dev/null 2>&1 &
     XVFB_PID=$!
     trap 'kill $XVFB_PID 2>/dev/null' EXIT
-    export DISPLAY=:97
-    sleep 1
+    for i in $(seq 100); do [ -s "$displayfile" ] && break; sleep 0.1; done
+    export DISPLAY=":$(cat "$displayfile")"
 fi
 
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')

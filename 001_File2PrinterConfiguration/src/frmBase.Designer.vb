@@ -360,7 +360,9 @@ Partial Class frmBase
         '
         'servCtrl
         '
-        Me.servCtrl.ServiceName = "File2Printer"
+        ' Mono has no service control: the name is not taken there, and every later call on servCtrl
+        ' ends in the code's own error handling.
+        Try : Me.servCtrl.ServiceName = "File2Printer" : Catch ex As NotImplementedException : End Try
         '
         'Label1
         '

@@ -40,20 +40,20 @@ Public Class frmBase
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles AboutToolStripMenuItem.Click
         ' Show boxAbout
-        boxAbout.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles HelpToolStripMenuItem.Click
         ' Help
-        frmHelp.Show()
+        formHelp.Show()
     End Sub
 
     Private Sub frmBase_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
         Handles MyBase.KeyDown
 
         If e.KeyCode = Keys.F1 Then
-            frmHelp.Show()
+            formHelp.Show()
         End If
     End Sub
 

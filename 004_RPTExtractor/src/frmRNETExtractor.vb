@@ -82,7 +82,7 @@ Partial Public Class frmRNETExtractor
         ' *********************************************************************
         i = InStrRev(FullPath, IO.Path.DirectorySeparatorChar)
         If i > 0 Then
-            ' "C:\x\b.rpt" becomes "b.rpt". Without a backslash the text is kept as it is.
+            ' "C:\x\b.rpt" becomes "b.rpt". Without a path separator the text is kept as it is.
             FullPath = Strings.Right(FullPath, Len(FullPath) - i)
         End If
         ' *********************************************************************
@@ -447,7 +447,7 @@ Partial Public Class frmRNETExtractor
 #End Region
     Friend Function ExtractPathFromFullFileName(ByVal FullFileName As String) As String
         Dim LastSlash As Integer = InStrRev(FullFileName, IO.Path.DirectorySeparatorChar)
-        ' "C:\x\a.rpt" gives "C:\x". Without a backslash the result is an empty string.
+        ' "C:\x\a.rpt" gives "C:\x". Without a path separator the result is an empty string.
         If LastSlash = 0 Then Return ""
         Return Strings.Left(FullFileName, LastSlash - 1)
     End Function

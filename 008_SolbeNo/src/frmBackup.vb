@@ -106,7 +106,7 @@ Public Class frmBackup
         End With
 
         ' Default backup folder
-        txtDestination.Text = IO.Path.Combine(IO.Path.GetPathRoot(Application.StartupPath), "Backup")
+        txtDestination.Text = If(IO.Path.DirectorySeparatorChar = "\"c, "C:\Backup", "/Backup")
         BusyBackingUp = False
 
         Me_Resize(s, e)
@@ -290,7 +290,7 @@ ReadFileError:
             strDate = CStr(My.Computer.FileSystem.GetFileInfo(FullPath).LastWriteTime)
 
         ElseIf My.Computer.FileSystem.DirectoryExists(FullPath) Then
-            ' Make sure that folders end with a \
+            ' Make sure that folders end with a path separator
             If Strings.Right(FullPath, 1) <> IO.Path.DirectorySeparatorChar Then FullPath = FullPath & IO.Path.DirectorySeparatorChar
             ' -1 marks a folder, since file lengths are never negative.
             i = -1

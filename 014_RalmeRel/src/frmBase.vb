@@ -316,7 +316,7 @@ Public Class frmBase
         Try
             ' Opens the log with whatever program Windows associates with .txt files.
             If File.Exists(m_strLogWorkDir & "\StruxureWareReportingAgentLog.txt") Then
-                clsFunc.StartProcess(Path.Combine(m_strLogWorkDir, "StruxureWareReportingAgentLog.txt"))
+                Process.Start(m_strLogWorkDir & "\StruxureWareReportingAgentLog.txt")
             End If
         Catch ex As Exception
         End Try

@@ -426,7 +426,7 @@ L0:
     Friend Function ExtractFileNameFromPath(ByVal FullPath As String, Optional ByVal Extension As Boolean = False) As String
         Dim I As Integer
         ExtractFileNameFromPath = ExtractStringFromString(FullPath)
-        I = InStrRev(ExtractFileNameFromPath, "\")
+        I = InStrRev(ExtractFileNameFromPath, IO.Path.DirectorySeparatorChar)
         If I > 0 Then ExtractFileNameFromPath = Right(ExtractFileNameFromPath, Len(ExtractFileNameFromPath) - I)
         If Not Extension Then
             I = InStrRev(ExtractFileNameFromPath, ".")
@@ -533,8 +533,8 @@ L0:
 
     Friend Function ExtractPathFromFullFileName(ByVal FullFileName As String) As String
 
-        ' The result has no trailing backslash. "C:\a\b\f.txt" gives "C:\a\b".
-        Dim I As Integer = InStrRev(FullFileName, "\")
+        ' The result has no trailing path separator. "C:\a\b\f.txt" gives "C:\a\b" on Windows.
+        Dim I As Integer = InStrRev(FullFileName, IO.Path.DirectorySeparatorChar)
         If I = 0 Then Return ""
         Return Left(FullFileName, I - 1)
 

@@ -69,7 +69,7 @@ Public Class frmMain_AlarmCompare
 
         AddLine("Reading " & txtCSVFileName.Text)
 
-        AlarmFilename = IO.Path.Combine(IO.Path.GetDirectoryName(txtCSVFileName.Text), "ALARMS FROM " & IO.Path.GetFileName(txtCSVFileName.Text))
+        AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\ALARMS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
         ' False overwrites any earlier output. The file sits beside the input, named "ALARMS FROM
         ' " plus the input's file name.
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
@@ -196,7 +196,7 @@ Public Class frmMain_AlarmCompare
         AddLine("Reading " & txtCSVFileName.Text)
 
         ' Same folder as the input, prefixed "LOGGED TAGS FROM ".
-        AlarmFilename = IO.Path.Combine(IO.Path.GetDirectoryName(txtCSVFileName.Text), "LOGGED TAGS FROM " & IO.Path.GetFileName(txtCSVFileName.Text))
+        AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\LOGGED TAGS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
         AlarmFile.WriteLine(":MODE=REPLACE")
 

@@ -335,7 +335,7 @@ Public Class frmRNETExtractor
 
     Friend Function ExtractPathFromFullFileName(ByVal FullFileName As String) As String
         Dim iPos As Integer = InStrRev(FullFileName, IO.Path.DirectorySeparatorChar)
-        ' No backslash gives "".
+        ' No path separator gives "".
         If iPos = 0 Then Return ""
         Return Strings.Left(FullFileName, iPos - 1)
     End Function

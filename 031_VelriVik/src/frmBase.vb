@@ -213,12 +213,12 @@ Public Class frmBase
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click
-        boxAbout.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
 
     Private Sub baseForm_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' F1 reaches the form from any control because KeyPreview is True.
-        If e.KeyCode = Keys.F1 Then frmHelp.ShowDialog()
+        If e.KeyCode = Keys.F1 Then formHelp.ShowDialog()
     End Sub
 
     Private Sub GraphicalFlowChartToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GraphicalFlowChartToolStripMenuItem.Click
@@ -253,7 +253,7 @@ Public Class frmBase
     End Sub
 
     Private Sub GeneralUsageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GeneralUsageToolStripMenuItem.Click
-        frmHelp.ShowDialog()
+        formHelp.ShowDialog()
     End Sub
 
     Private Sub SpecialOperationsToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles SpecialOperationsToolStripMenuItem1.Click

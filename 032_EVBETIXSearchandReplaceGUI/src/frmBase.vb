@@ -12,7 +12,7 @@ Public Class frmBase
     Private strSubServers As String
     Private strMulFPath As String
 
-    Private path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.Replace("file:///", ""))
+    Private path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
     Private xmldoc As New System.Xml.XmlDocument()
     Public lstSnR As New List(Of SnRs)
     Private fSelect As New frmSelect
@@ -119,7 +119,7 @@ Public Class frmBase
 
 #Region "Form control"
     Private Sub AboutToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        boxAbout.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
     Private Sub rbn_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles rbnCust.CheckedChanged, rbnMultiple.CheckedChanged, rbnReplaces.CheckedChanged
         If rbnCust.Checked = True Then
@@ -294,7 +294,7 @@ Public Class frmBase
         Try
 
             With proc.StartInfo
-                .FileName = "TgmlSearchAndReplace.exe"
+                .FileName = System.IO.Path.Combine(path, "TgmlSearchAndReplace.exe")
                 .Arguments = strArguments
                 ' Redirecting output requires UseShellExecute to be False.
                 .UseShellExecute = False
@@ -394,7 +394,7 @@ Public Class frmBase
 #End Region
 
     Private Sub HelpToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles HelpToolStripMenuItem.Click
-        frmHelp.ShowDialog()
+        formHelp.ShowDialog()
     End Sub
 
     Private Sub btnSelect_Click(sender As System.Object, e As System.EventArgs) Handles btnSelect.Click

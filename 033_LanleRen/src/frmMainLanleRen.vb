@@ -43,7 +43,7 @@ Partial Public Class frmMainLanleRen
   Private m_SortColumn As Integer = 0
 
   ''' <summary>
-  ''' One controller point from the tag database. TORRIDOR is the 17-character panel name from
+  ''' One controller point from the tag database. TORRIDOR is the 22-character panel name from
   ''' GetTORRIDORName, and ItemName is the text after it.
   ''' </summary>
   Private Structure NW8Tag
@@ -107,12 +107,12 @@ Partial Public Class frmMainLanleRen
     m_ApplDir = CStr(My.Computer.Registry.GetValue(RegistryEntry, "ApplicationDirectory", ""))
     ' The stored directory is used only when both database files exist in it. Otherwise the
     ' directory from the ini file is tried, and after that the folder dialog.
-    If My.Computer.FileSystem.FileExists(m_ApplDir & "\Tagnames.ndx") AndAlso My.Computer.FileSystem.FileExists(m_ApplDir & "\Tagname.x") Then
+    If My.Computer.FileSystem.FileExists(m_ApplDir & "\tagnames.ndx") AndAlso My.Computer.FileSystem.FileExists(m_ApplDir & "\tagname.x") Then
       txtApplDir.Text = m_ApplDir
       ReadTagnames()
     Else
       m_ApplDir = FindAppDir()
-      If My.Computer.FileSystem.FileExists(m_ApplDir & "\Tagnames.ndx") AndAlso My.Computer.FileSystem.FileExists(m_ApplDir & "\Tagname.x") Then
+      If My.Computer.FileSystem.FileExists(m_ApplDir & "\tagnames.ndx") AndAlso My.Computer.FileSystem.FileExists(m_ApplDir & "\tagname.x") Then
         txtApplDir.Text = m_ApplDir
         ReadTagnames()
       Else
@@ -299,7 +299,7 @@ Partial Public Class frmMainLanleRen
                   ' with the same item string is dropped, so the first one found is kept.
                   If Not m_AllNW8Tags.Contains(Type) Then
                     nw8.TagName = ItemName
-                    ' Start position 21 skips "E:", the 17-character panel name and one separator.
+                    ' Start position 26 skips "E:", the 22-character panel name and one separator.
                     ' For "E:012.TORRIDOR_03.LCM_04.AHU1" the item name is "AHU1".
                     nw8.ItemName = Mid(Type, 2 + nw8.TORRIDOR.Length + 1 + 1)
                     ' System, IO and Memory kinds all get the IO label, which the list and both
@@ -417,11 +417,11 @@ Partial Public Class frmMainLanleRen
   Private Function GetTORRIDORName(ItemName As String) As String
 
     ' # matches one digit, and under Option Compare Text the match ignores case. Mid from position
-    ' 3 for 17 characters is exactly the ###.TORRIDOR_##.LCM_## part, so "E:012.TORRIDOR_03.LCM_04.AHU1"
+    ' 3 for 22 characters is exactly the ###.TORRIDOR_##.LCM_## part, so "E:012.TORRIDOR_03.LCM_04.AHU1"
     ' gives "012.TORRIDOR_03.LCM_04". Any other string returns empty, and ReadTagnames then skips the
     ' tag.
     If ItemName Like "E:###.TORRIDOR_##.LCM_##*" Then
-      Return Mid(ItemName, 3, 17)
+      Return Mid(ItemName, 3, 22)
     End If
     Return ""
 
@@ -823,7 +823,7 @@ Partial Public Class frmMainLanleRen
         Dim Line As String = SuperTrim(Reader.ReadLine)
         ' The block name is the first word of the line after a "TORRIDOR File " heading. If that line
         ' has no space, nothing is added.
-        If Microsoft.VisualBasic.Left(Line, 9) = "TORRIDOR File " Then
+        If Microsoft.VisualBasic.Left(Line, 14) = "TORRIDOR File " Then
           Line = SuperTrim(Reader.ReadLine)
           Dim InStrResult As Object = InStr(Line, " ")
           If InStrResult > 0 Then
@@ -831,7 +831,7 @@ Partial Public Class frmMainLanleRen
             ' Collection(Of String).Contains compares case-sensitively, so both the report names
             ' and the list names are upper-cased before they are compared.
             BlockName = UCase(BlockName)
-            RPTPoints.Add(Converted(BlockName))
+            RPTPoints.Add(UCase(Converted(BlockName)))
           End If
         End If
       End While
@@ -1056,12 +1056,12 @@ Partial Public Class frmMainLanleRen
     Me.Cursor = Cursors.WaitCursor
 
     ' Sections missing from the dump are skipped rather than treated as errors.
-    Dim IODiscSection As DBDumpSection = DBDump.Item("IODisc")
+    Dim IODiscSection As DBDumpSection = DBDump.Section("IODisc")
     If IODiscSection IsNot Nothing Then
       With IODiscSection
         '    Loop through the master line by line
         For i As Integer = 1 To .LineCount
-          Dim ThisRecord As String = .Item(i)
+          Dim ThisRecord As String = .DataLine(i)
           Dim ThisTagName As String = .GetDataItem(ThisRecord, "Tagname")
           Debug.Assert(Not (ThisTagName = "LAN_AHU_CV_FLOWSP_20"))
 
@@ -1082,18 +1082,18 @@ Partial Public Class frmMainLanleRen
             .SetDataItem(ThisRecord, "ItemName", NewItemName)
             .SetDataItem(ThisRecord, "AccessName", "TOPSERVER")
             '      ' Write changed string to master line array
-            .Item(i) = ThisRecord
+            .DataLine(i) = ThisRecord
           End If
         Next
       End With
     End If
 
-    Dim IORealSection As DBDumpSection = DBDump.Item("IOReal")
+    Dim IORealSection As DBDumpSection = DBDump.Section("IOReal")
     If IORealSection IsNot Nothing Then
       With IORealSection
         '    Loop through the master line by line
         For i As Integer = 1 To .LineCount
-          Dim ThisRecord As String = .Item(i)
+          Dim ThisRecord As String = .DataLine(i)
           Dim ThisTagName As String = .GetDataItem(ThisRecord, "Tagname")
           If BacnetTags.Contains(ThisTagName) Then
             ' modify line to assign all the values computed earlier
@@ -1108,22 +1108,22 @@ Partial Public Class frmMainLanleRen
             .SetDataItem(ThisRecord, "ItemName", NewItemName)
             .SetDataItem(ThisRecord, "AccessName", "TOPSERVER")
             '      ' Write changed string to master line array
-            .Item(i) = ThisRecord
+            .DataLine(i) = ThisRecord
           End If
         Next
       End With
     End If
 
     '    Save the entire new .csv to the file selected earlier
-    DBDump.WriteCSV(m_AlteredCSV)
+    DBDump.WriteCSV(m_AlteredCSV, False)
 
     Me.Cursor = Cursors.Default
 
-    Dim IOMsgSection As DBDumpSection = DBDump.Item("IOMsg")
+    Dim IOMsgSection As DBDumpSection = DBDump.Section("IOMsg")
     If IOMsgSection IsNot Nothing Then
       With IOMsgSection
         For Idx As Integer = 1 To .LineCount
-          Dim ThisRecord As String = .Item(Idx)
+          Dim ThisRecord As String = .DataLine(Idx)
           Dim ThisTagName As String = .GetDataItem(ThisRecord, "Tagname")
           If BacnetTags.Contains(ThisTagName) Then
             Dim BactoNW8 As BACnetTag = BacnetTags(ThisTagName)

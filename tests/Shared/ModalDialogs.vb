@@ -4,15 +4,18 @@ Friend Module ModalDialogs
 
     ' Runs action; each modal window it opens is handed, in turn, to the next of the responders.
     Friend Sub Answer(action As Action, ParamArray responders() As Action(Of Form))
-        Dim answered As New List(Of Form)
+        Dim answered = 0
+        Dim showing As New List(Of Form)   ' answered windows still on screen; Mono shows a file dialog's window again
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
+                showing.RemoveAll(Function(f) Not f.Visible)
                 For Each f As Form In Application.OpenForms
-                    If f.Modal AndAlso f.Visible AndAlso Not answered.Contains(f) AndAlso answered.Count < responders.Length Then
-                        answered.Add(f)
+                    If f.Modal AndAlso f.Visible AndAlso Not showing.Contains(f) AndAlso answered < responders.Length Then
+                        showing.Add(f)
+                        answered += 1
                         ' Posted, so that a window the response opens in turn is answered by a later tick.
-                        Dim respond = responders(answered.Count - 1), window = f
+                        Dim respond = responders(answered - 1), window = f
                         f.BeginInvoke(Sub() respond(window))
                         Exit For
                     End If

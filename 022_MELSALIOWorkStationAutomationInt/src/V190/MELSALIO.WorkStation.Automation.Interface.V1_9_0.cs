@@ -27,7 +27,7 @@ namespace MELSALIO.WorkStation.Automation.Interface.V190
         /// changed to the secondary one.
         /// </summary>
         [OperationContract]
-        Result<LoginStatus> Login(CommunicationProtocol protocol, string ipAddress, string userName, string password,
+        Result<LoginStatus> Login(Entities.CommunicationProtocol protocol, string ipAddress, string userName, string password,
             string domain, string secondaryPassword);
 
         /// <summary>
