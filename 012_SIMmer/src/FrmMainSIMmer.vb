@@ -4,7 +4,7 @@ Option Compare Text
 Public Class FrmMainSIMmer
     Public Const XIF_ADD_STRING As String = "Add a XIF..."
     Public RegistryEntry As String = "Software\Northwind\Control Suite\SIMmer"
-    Public exeLocation As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).Replace("file:\", "")
+    Public exeLocation As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
     Public m_RPTFileName As String
     Public m_SIMs As Collection
     Public allSIMs() As SIM
@@ -103,7 +103,7 @@ Public Class FrmMainSIMmer
 
     Private Sub CboChanged(ByVal s As Object, ByVal e As EventArgs) Handles dgv_SIM.CurrentCellDirtyStateChanged 'handles the fact that you are clicking on a combobox within the DataGridView
 
-        If dgv_SIM.IsCurrentCellDirty() Then  'if a cell in the grid has been changed since last commit
+        If dgv_SIM.IsCurrentCellDirty() OrElse TypeOf e Is DataGridViewCellEventArgs Then  'if a cell in the grid has been changed since last commit
             Dim newXIF As New HandleXIFs.XIF()  'for the user defined XIF
             ' Commits the combobox edit right away so the chosen value can be read in this event.
             dgv_SIM.CommitEdit(DataGridViewDataErrorContexts.Commit)
@@ -135,6 +135,12 @@ Public Class FrmMainSIMmer
         End If
 
 
+    End Sub
+
+    Private Sub XIFEditEnded(ByVal s As Object, ByVal e As DataGridViewCellEventArgs) Handles dgv_SIM.CellEndEdit
+        ' Mono's grid raises no CurrentCellDirtyStateChanged, so there the XIF choice is taken up when
+        ' the combobox edit ends (XIFName is the only column that can be edited).
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then CboChanged(s, e)
     End Sub
 
     Private Sub ResetXIFs()

@@ -29,6 +29,7 @@ Public Class SNVT
         SNVTIndex = -1
         If lines.Length > 1 Then
             Dim tmp As Integer = CInt(lines(1))
+            SNVTIndex = tmp
             Dim MLE As MasterList.MasterListEntry = MasterList.Num2SNVTType(CStr(tmp))
             SNVTType = MLE.Name
             lines = lines(0).Split(".")
@@ -43,8 +44,8 @@ Public Class SNVT
         dat(10) = Join(Me.references, ", ")
         dgv.Rows.Add(dat)
 
-        ' 0 is DataGridViewElementStates.None, so the last row is found whatever its state.
-        Dim row As Integer = dgv.Rows.GetLastRow(CInt("0"))
+        ' The grid adds no empty new row, so the last row is the one just added.
+        Dim row As Integer = dgv.Rows.Count - 1
         backcolor = colr
         dgv.Rows.Item(row).DefaultCellStyle.BackColor = colr
 
@@ -173,10 +174,8 @@ Public Module HandleXIFs
             .FileName = "Select XIF(s)"
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 For Each f In .FileNames
-                    ' Mid is 1-based, so +2 starts just after the last backslash, leaving only the
-                    ' file name.
-                    Dim fn As String = Mid(f, f.LastIndexOf("\") + 2)
-                    fn = FrmMainSIMmer.exeLocation & "\\XIFs\user\" & fn
+                    Dim fn As String = IO.Path.GetFileName(f)
+                    fn = IO.Path.Combine(FrmMainSIMmer.exeLocation, "XIFs", "user", fn)
                     ' Option Compare Text makes this case-insensitive. A file already in the user
                     ' folder is not copied onto itself.
                     If fn = f Then
@@ -197,7 +196,8 @@ Public Module HandleXIFs
         Dim x As New Dictionary(Of String, XIF)
         Dim XIFs_dir As String = FrmMainSIMmer.exeLocation & XIFDir
         ' Subfolders are searched, so XIFs copied into "user" are loaded too.
-        Dim As_XIFs As String() = System.IO.Directory.GetFiles(XIFs_dir, "*.XIF", IO.SearchOption.AllDirectories)
+        ' The extension is matched in any case, as on Windows, also where file names are case-sensitive.
+        Dim As_XIFs As String() = System.IO.Directory.GetFiles(XIFs_dir, "*", IO.SearchOption.AllDirectories).Where(Function(f) f.EndsWith(".xif", StringComparison.OrdinalIgnoreCase)).ToArray()
         For Each fil In As_XIFs
             Dim tmp As New XIF(fil, FrmMainSIMmer.exeLocation & XIFDir)
             x.Add(tmp.name, tmp)

@@ -209,7 +209,11 @@ Public Class SIM
     Sub UpdateXIFs(ByVal dgv)
         'Updates the XIF list in the datagridview
 
-        Dim SIM_XIFs_cell As New DataGridViewComboBoxCell
+        ' The row's own combobox cell is refilled: Mono's grid inserts a cell assigned into a row
+        ' instead of replacing the old one.
+        Dim SIM_XIFs_cell As DataGridViewComboBoxCell = dgv.Rows(rowNum).Cells("XIFName")
+        SIM_XIFs_cell.Value = Nothing
+        SIM_XIFs_cell.Items.Clear()
 
         'Create dgv combobox and add values.
         For Each item As String In XIFLocs
@@ -217,7 +221,6 @@ Public Class SIM
         Next
         If Not IsNothing(selectedXIF) Then SIM_XIFs_cell.Value = selectedXIF.name
         SIM_XIFs_cell.Items.Add("Add a XIF...")
-        dgv.Rows(rowNum).Cells("XIFName") = SIM_XIFs_cell
 
     End Sub
 
@@ -239,7 +242,7 @@ Public Class SIM
 
         'Add SIM data
         dgv.Rows.Add(name, Nothing, type, netAddr, parent, unitAddr)
-        rowNum = dgv.Rows.GetLastRow("0")
+        rowNum = dgv.Rows.Count - 1
 
         'Update XIFs
         UpdateXIFs(dgv)

@@ -945,6 +945,8 @@ namespace DordeRen
         this.SaveDataGridSizes();
         this.ResetFilter();
         this.dgvResult.DataSource = null;
+        // Drops the image columns that RenderResult adds under Mono, so they are made again in place.
+        this.dgvResult.Columns.Clear();
         this.selIdx = -1;
 
         lblStatus.Text = "Parsing file...";
@@ -1092,6 +1094,16 @@ namespace DordeRen
       // The filter is applied before the grid is bound, so the unfiltered table is never shown.
       SetFilter();
       dgvResult.DataSource = bs;
+
+      // Mono's grid makes no columns for the Byte[] fields, so they are added as image columns in
+      // their table places.
+      foreach (string c in new string[] { "Tx/Rx", "Error" })
+      {
+        if (!dgvResult.Columns.Contains(c))
+        {
+          dgvResult.Columns.Insert(dt.Columns[c].Ordinal, new DataGridViewImageColumn() { Name = c, HeaderText = c, DataPropertyName = c });
+        }
+      }
 
       ResizeDataGrid();
       dgvResult.ClearSelection();
