@@ -74,28 +74,6 @@ Public Class LanleRenTests
         Return w
     End Function
 
-    ' Like ModalDialogs.Answer, for a job that opens the same file dialog twice: Mono shows the same window again.
-    Private Shared Sub AnswerInTurn(action As Action, ParamArray responders() As Action(Of Form))
-        Dim current As Form = Nothing, answered = 0
-        Dim hidden As EventHandler = Sub(f, e) If Not current.Visible Then RemoveHandler current.VisibleChanged, hidden : current = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                If current IsNot Nothing OrElse answered = responders.Length Then Return
-                current = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
-                If current Is Nothing Then Return
-                AddHandler current.VisibleChanged, hidden
-                answered += 1
-                responders(answered - 1)(current)
-            End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-        End Try
-    End Sub
-
     Private Shared Function Rows(w As Form) As String()
         Return Member(Of ListView)(w, "lvw").Items.Cast(Of ListViewItem)().Select(
             Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray()
@@ -218,7 +196,7 @@ Public Class LanleRenTests
             ":IOReal,Group,AccessName,ItemName,MaxEU", "AHU1_SAT,$System,NW8,""E:" & Panel3 & ".AHU1;SAT"",100", ""}))
         Dim w = StartWithStoredFolder()
         Try
-            AnswerInTurn(Sub() Member(Of Button)(w, "cmdConvertNW8Points").PerformClick(),
+            Answer(Sub() Member(Of Button)(w, "cmdConvertNW8Points").PerformClick(),
                    Sub(d) ChooseFile(d, tagCsv), Sub(d) ChooseFile(d, dump), Sub(d) ChooseFile(d, altered))
             Assert.Equal({":mode=ask",
                           ":IODisc,Group,Comment,AccessName,ItemName", "AHU1_ST,$System,Fan status,TOPSERVER,Net7.Net7.BinaryValue.3.PresentValue", "OTHER_ST,$System,,NW8,X1",

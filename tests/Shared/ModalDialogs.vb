@@ -9,10 +9,14 @@ Friend Module ModalDialogs
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                showing.RemoveAll(Function(f) Not f.Visible)
                 For Each f As Form In Application.OpenForms
                     If f.Modal AndAlso f.Visible AndAlso Not showing.Contains(f) AndAlso answered < responders.Length Then
                         showing.Add(f)
+                        Dim hidden As EventHandler = Nothing
+                        hidden = Sub(w, e)
+                                     If Not f.Visible Then showing.Remove(f) : RemoveHandler f.VisibleChanged, hidden
+                                 End Sub
+                        AddHandler f.VisibleChanged, hidden
                         answered += 1
                         ' Posted, so that a window the response opens in turn is answered by a later tick.
                         Dim respond = responders(answered - 1), window = f
