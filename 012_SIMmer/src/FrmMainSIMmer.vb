@@ -103,7 +103,7 @@ Public Class FrmMainSIMmer
 
     Private Sub CboChanged(ByVal s As Object, ByVal e As EventArgs) Handles dgv_SIM.CurrentCellDirtyStateChanged 'handles the fact that you are clicking on a combobox within the DataGridView
 
-        If dgv_SIM.IsCurrentCellDirty() OrElse TypeOf e Is DataGridViewCellEventArgs Then  'if a cell in the grid has been changed since last commit
+        If dgv_SIM.IsCurrentCellDirty() OrElse TypeOf e Is DataGridViewCellEventArgs Then  'if a cell in the grid has been changed since last commit, or (Mono) its edit has just ended
             Dim newXIF As New HandleXIFs.XIF()  'for the user defined XIF
             ' Commits the combobox edit right away so the chosen value can be read in this event.
             dgv_SIM.CommitEdit(DataGridViewDataErrorContexts.Commit)

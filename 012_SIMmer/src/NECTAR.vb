@@ -99,7 +99,7 @@ Public Class SNVT
             clr = Color.Red
         ElseIf errorLevel = 1 Then 'snvt index not match. 
             clr = Color.LightBlue
-            msg = "The XIF lists " & (Me.SNVTIndex) & " as the SNVT index, but the SIM specifies " & Me.XIFIndex
+            msg = "The XIF lists " & (Me.XIFIndex) & " as the SNVT index, but the SIM specifies " & Me.SNVTIndex
         ElseIf errorLevel = 2 Then 'data type not match. 
             clr = Color.Cyan
             msg = "The XIF lists " & Left(Me.SNVTName, 3) & " as the data type, but the SIM specifies " & Left(Me.pointType, 2)

@@ -10,11 +10,7 @@ Public Class baseForm
     End Sub
 
     Private Sub btnAnalyze_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnalyze.Click
-        If IO.File.Exists(txtFile.Text) Then
-            frmAnalyze.ShowDialog()
-        Else
-            MessageBox.Show("Choose an XIF file first.", "Header Analysis", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        End If
+        frmAnalyze.ShowDialog()
     End Sub
 
 End Class

@@ -149,6 +149,7 @@ Public Class SIMmerTests
         Assert.Equal("value", Cells("SNVTDetail")(3))
         ChooseXif("/bad")
         Assert.Equal({Color.LightBlue, Color.Cyan}, {3, 4}.Select(Function(r) main.dgv_SIM.Rows(r).Cells("SNVTName").Style.BackColor))
+        Assert.Equal("The XIF lists 83 as the SNVT index, but the SIM specifies 95", main.dgv_SIM.Rows(3).Cells("SNVTName").ToolTipText)
         Assert.Equal(main.dgv_SIM.Rows(1).DefaultCellStyle.BackColor, main.dgv_SIM.Rows(1).Cells("SNVTName").Style.BackColor)
 
         main.CheckBox1.Checked = True
