@@ -211,11 +211,11 @@ L0:
 
             ' Clamps against the primary screen only. With a 1920x1080 screen, Left stays in
             ' 0..1728, Top in 0..972, Width in 192..1920 and Height in 108..1080. With no saved
-            ' values the window opens at 0,0 with its designed size.
+            ' values the window opens at 0,0 with size 600x300.
             frmMain.Left = iBound(0, CInt(.GetValue("MainLeft", 0)), CInt(0.9 * cxScreen))
             frmMain.Top = iBound(0, CInt(.GetValue("MainTop", 0)), CInt(0.9 * cyScreen))
-            frmMain.Width = iBound(CInt(0.1 * cxScreen), CInt(.GetValue("MainWidth", frmMain.Width)), cxScreen)
-            frmMain.Height = iBound(CInt(0.1 * cyScreen), CInt(.GetValue("MainHeight", frmMain.Height)), cyScreen)
+            frmMain.Width = iBound(CInt(0.1 * cxScreen), CInt(.GetValue("MainWidth", 600)), cxScreen)
+            frmMain.Height = iBound(CInt(0.1 * cyScreen), CInt(.GetValue("MainHeight", 300)), cyScreen)
 
         End With
 L0:

@@ -89,9 +89,8 @@ Public Class AlarmGrabberTests
 
     <Fact>
     Public Sub WindowPlaceAndFileAreKeptForTheNextStart()
-        Dim designed = New AlarmGrabber.frmMain_AlarmCompare().Size
         Start()
-        Assert.Equal(designed, Form.Size)
+        Assert.Equal(New Size(600, 300), Form.Size)
         Ctl(Of TextBox)(Form, "txtCSVFileName").Text = Dump
         Form.Bounds = New Rectangle(40, 50, 700, 480)
         Form.Close()
