@@ -22,7 +22,6 @@ if ! dotnet build Suite.sln -nologo -v q -clp:ErrorsOnly; then
 fi
 
 export MONO_IOMAP=all
-mkdir -p "$HOME/Desktop"   # Mono's file dialogs fall back to it when their last folder is gone
 if [ -z "${DISPLAY:-}" ]; then   # a private X server on a free display number
     displayfile=$(mktemp)
     Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$displayfile" >/dev/null 2>&1 &
@@ -34,11 +33,16 @@ fi
 
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+# Each test assembly runs with a home and a temp folder of its own. Mono's file dialogs open on the last
+# folder (kept in the home) and list it: a crowded /tmp overflows the list's X pixmap, and its images are
+# thumbnailed on a thread that races the dialog a test closes.
+results=$(mktemp -d); chmod 755 "$results"
 passed=0; failed=0
-results=$(mktemp -d)
 for dll in tests/*/bin/Debug/*.Tests.dll; do
     name=$(basename "$dll" .dll)
     xml="$results/$name.xml"
+    export HOME="$results/$name.home" TMPDIR="$results/$name.tmp"
+    mkdir -p "$HOME/Desktop" "$TMPDIR"
     # the runner runs from the test's own folder, so Application.StartupPath is the folder of the program under test
     cp -n "$(dirname "$runner")"/xunit.* "$(dirname "$dll")"/
     timeout 900 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
