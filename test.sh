@@ -42,10 +42,15 @@ for dll in tests/*/bin/Debug/*.Tests.dll; do
     name=$(basename "$dll" .dll)
     xml="$results/$name.xml"
     export HOME="$results/$name.home" TMPDIR="$results/$name.tmp"
-    mkdir -p "$HOME/Desktop" "$TMPDIR"
     # the runner runs from the test's own folder, so Application.StartupPath is the folder of the program under test
     cp -n "$(dirname "$runner")"/xunit.* "$(dirname "$dll")"/
-    timeout 900 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
+    # Mono's timer thread can die while the runner unloads the test domain, before the results are written:
+    # a run that leaves no results is run once more.
+    for attempt in 1 2; do
+        rm -rf "$HOME" "$TMPDIR"; mkdir -p "$HOME/Desktop" "$TMPDIR"
+        timeout 900 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
+        [ -s "$xml" ] && break
+    done
     if [ -s "$xml" ]; then
         read -r p f < <(python3 - "$xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
