@@ -163,7 +163,7 @@ Public Class ReportsPreparationTests
                        note()
                        f.txtFile.Text = "/x/setup.exe.bak"
                        note()
-                       f.dlgOpenFile.InitialDirectory = dir    ' Mono's dialog opens on a Desktop folder that does not exist here
+                       f.dlgOpenFile.InitialDirectory = dir    ' the dialog lists the test's own folder, not the one last used
                        ' The helper itself is the first modal window the inner answer meets: it is left as it is.
                        Answer(Sub() f.btnBrowse.PerformClick(), Sub(self) Return, Sub(o) ChooseFile(o, sp2))
                        note()
