@@ -1,5 +1,6 @@
 // Stand-in for the version answer of a building server, which the WorkStation automation client (022) asks before it
-// opens. It listens on http://localhost:<port>/ and answers a POST in one of two styles:
+// opens. It listens on port <port> under any name of this machine, answers only callers on this machine, and answers
+// a POST in one of two styles:
 //   2.0: /prelogin-info/   -> {InternalVersion:'<version>'}
 //   1.7: /vp/GetChallenge  -> Challenge=<random> V=<version>
 // Without a version it answers the style's path with a text that holds none. Any other path gets 404.
@@ -21,7 +22,7 @@ namespace BuildingServerVersion
         {
             this.style = style;
             this.version = version;
-            listener.Prefixes.Add("http://localhost:" + port + "/");
+            listener.Prefixes.Add("http://*:" + port + "/"); // any host name (localhost, 127.0.0.1, ...); Mono binds all addresses
             listener.Start();
             new Thread(Serve) { IsBackground = true }.Start();
         }
@@ -39,17 +40,24 @@ namespace BuildingServerVersion
                 {
                     return;
                 }
-                var path = context.Request.Url.AbsolutePath;
-                string answer = null;
-                if (style == "2.0" && path == "/prelogin-info/")
-                    answer = version == null ? "{Product:'Building server'}" : "{Product:'Building server',InternalVersion:'" + version + "'}";
-                else if (style == "1.7" && path == "/vp/GetChallenge")
-                    answer = "Challenge=" + Guid.NewGuid().ToString("N") + (version == null ? string.Empty : " V=" + version);
-                var body = Encoding.UTF8.GetBytes(answer ?? "Not found");
-                context.Response.StatusCode = answer == null ? 404 : 200;
-                context.Response.ContentLength64 = body.Length;
-                context.Response.OutputStream.Write(body, 0, body.Length);
-                context.Response.Close();
+                try
+                {
+                    var path = context.Request.IsLocal ? context.Request.Url.AbsolutePath : null; // a caller on another machine gets 404
+                    string answer = null;
+                    if (style == "2.0" && path == "/prelogin-info/")
+                        answer = version == null ? "{Product:'Building server'}" : "{Product:'Building server',InternalVersion:'" + version + "'}";
+                    else if (style == "1.7" && path == "/vp/GetChallenge")
+                        answer = "Challenge=" + Guid.NewGuid().ToString("N") + (version == null ? string.Empty : " V=" + version);
+                    var body = Encoding.UTF8.GetBytes(answer ?? "Not found");
+                    context.Response.StatusCode = answer == null ? 404 : 200;
+                    context.Response.ContentLength64 = body.Length;
+                    context.Response.OutputStream.Write(body, 0, body.Length);
+                    context.Response.Close();
+                }
+                catch (Exception)
+                {
+                    // a request that failed (e.g. a POST without Content-Length, which Mono answers 411 itself): serve on
+                }
             }
         }
 
@@ -67,7 +75,7 @@ namespace BuildingServerVersion
             }
             using (new VersionServer(port, args[1], args.Length > 2 ? args[2] : null))
             {
-                Console.WriteLine("Answering version requests on http://localhost:" + port + "/");
+                Console.WriteLine("Answering version requests on port " + port + " of this machine");
                 if (Console.ReadLine() == null) Thread.Sleep(Timeout.Infinite);
             }
             return 0;

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
+using System.Text;
 using BuildingServerVersion;
 using MELSALIO.WorkStation.Automation.Interface;
 using MELSALIO.WorkStation.Automation.Interface.V0.Entities;
@@ -116,9 +117,19 @@ namespace AutomationClientTests
         public void OpenAsksTheBuildingServerForItsVersion()
         {
             var port = FreePort();
-            var address = "localhost:" + port;
+            var address = "127.0.0.1:" + port;
             using (new VersionServer(port, "2.0", "3.0.1.0"))
+            {
                 Assert.Contains("version '3.0.1' is not correctly installed", NewClient().Open(HostingType.InProcCurrentAppDomain, address).Message);
+                // a POST without Content-Length (Mono itself answers 411) leaves the server answering
+                using (var stream = new TcpClient("127.0.0.1", port).GetStream())
+                {
+                    var post = Encoding.ASCII.GetBytes("POST /prelogin-info/ HTTP/1.1\r\nHost: localhost\r\nConnection: close\r\n\r\n");
+                    stream.Write(post, 0, post.Length);
+                    new StreamReader(stream).ReadToEnd();
+                }
+                Assert.Contains("version '3.0.1' is not correctly installed", NewClient().Open(HostingType.InProcCurrentAppDomain, "localhost:" + port).Message);
+            }
             using (new VersionServer(port, "1.7", "1.9.1.95"))
                 Assert.Contains("version '1.9.1' is not correctly installed", NewClient().Open(HostingType.InProcCurrentAppDomain, address).Message);
             using (new VersionServer(port, "1.7", "1.6.0.1"))
