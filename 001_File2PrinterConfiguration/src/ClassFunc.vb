@@ -82,6 +82,7 @@ Public Class ClassFunc
                 ' Only subkeys whose names start with this prefix, including the trailing space,
                 ' are treated as installs; each one also needs an "Enterprise Server" subkey with
                 ' an InstallDir value.
+                ' Mono: its file registry returns subkey names in lower case ("struxureware 2.0")
                 If (_iKey.StartsWith("StruxureWare ", StringComparison.OrdinalIgnoreCase) = True) Then
                     Dim _tmpKey As Microsoft.Win32.RegistryKey = tmpKey.OpenSubKey(_iKey & "\" & "Enterprise Server", False)
                     If (_tmpKey IsNot Nothing) AndAlso (_tmpKey.GetValue("InstallDir") IsNot Nothing) Then

@@ -246,18 +246,18 @@ Public Class frmBase
     End Function
 
     ''' <summary>
-    ''' Environment.NewLine is CR LF on Windows. For example, enBeforeAndAfter with "abc" sends CR
-    ''' LF, abc, CR LF, which is 7 characters. An unknown value still prints, with a marker, so a
-    ''' bad setting shows up on paper.
+    ''' For example, enBeforeAndAfter with "abc" sends CR LF, abc, CR LF, which is 7 characters. An
+    ''' unknown value still prints, with a marker, so a bad setting shows up on paper.
     ''' </summary>
     Private Function HandleCrLf(ByVal txt As String)
+        ' Mono: Environment.NewLine is LF only, so CR LF is written out below
         Select Case m_intCrLf
             Case VarCrLf.enBefore
-                Return Environment.NewLine & txt
+                Return vbCrLf & txt
             Case VarCrLf.enAfter
-                Return txt & Environment.NewLine
+                Return txt & vbCrLf
             Case VarCrLf.enBeforeAndAfter
-                Return Environment.NewLine & txt & Environment.NewLine
+                Return vbCrLf & txt & vbCrLf
             Case VarCrLf.enNone
                 Return txt
             Case Else

@@ -73,12 +73,12 @@ Class DBDump
     DataLineCount = 0
     Dim i As Integer = m_TextPointer
     Do
+      If Mid(m_FullText, i, 1) = ":" Then Exit Function
       i = InStr(i, m_FullText, vbCr)
       If i = 0 Then Exit Function
       i += 1
       If Mid(m_FullText, i, 1) = vbLf Then i += 1
       DataLineCount += 1
-      If Mid(m_FullText, i, 1) = ":" Then Exit Function
     Loop
   End Function
   ''' <summary>
@@ -218,7 +218,7 @@ Class DBDump
     Dim R As StreamWriter
     Do
       Try
-        R = New StreamWriter(FileName)
+        R = New StreamWriter(FileName) With {.NewLine = vbCrLf} ' Mono: WriteLine ends lines in LF
         Exit Do
       Catch Ex As Exception
         If MsgBox("Error attempting to write to " & vbCrLf & FileName _

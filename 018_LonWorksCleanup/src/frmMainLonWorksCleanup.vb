@@ -685,7 +685,7 @@ Public Class frmMainLonWorksCleanup
         Do
             Try
                 ' A StreamWriter opened on a path replaces any existing file at that path.
-                wtr = New System.IO.StreamWriter(FileName)
+                wtr = New System.IO.StreamWriter(FileName) With {.NewLine = vbCrLf} ' Mono: WriteLine ends lines in LF
                 Exit Do
             Catch ex As Exception
                 ' As above, the flags add up to Retry and Cancel buttons. Retry tries to open the

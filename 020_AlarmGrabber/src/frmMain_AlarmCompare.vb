@@ -73,6 +73,7 @@ Public Class frmMain_AlarmCompare
         ' False overwrites any earlier output. The file sits beside the input, named "ALARMS FROM
         ' " plus the input's file name.
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
+        AlarmFile.NewLine = vbCrLf ' Mono: WriteLine ends lines in LF
         AlarmFile.WriteLine(":MODE=REPLACE")
 
         ' ALARM GROUP
@@ -198,6 +199,7 @@ Public Class frmMain_AlarmCompare
         ' Same folder as the input, prefixed "LOGGED TAGS FROM ".
         AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\LOGGED TAGS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
+        AlarmFile.NewLine = vbCrLf ' Mono: WriteLine ends lines in LF
         AlarmFile.WriteLine(":MODE=REPLACE")
 
         ' Sections appear in the output in this call order.

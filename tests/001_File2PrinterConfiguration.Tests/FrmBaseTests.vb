@@ -139,7 +139,7 @@ Public Class FrmBaseTests
                          ModalDialogs.Click(d, "OK")
                      End Sub)
 
-        Dim expected As String = Environment.NewLine & "Hello F2P" & Environment.NewLine
+        Dim expected As String = vbCrLf & "Hello F2P" & vbCrLf
         Assert.Equal(expected, s.Printed(before + expected.Length).Substring(before))
     End Sub
 
@@ -199,9 +199,17 @@ Public Class FrmBaseTests
         Dim about As Form = Modal.Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
         Assert.IsType(Of App.frmAbout)(about)
 
-        f.HelpToolStripMenuItem.PerformClick()
+        ' Under da-DK the help keeps this program's own text (011's help turns Danish there).
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("da-DK")
+        Try
+            f.HelpToolStripMenuItem.PerformClick()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Dim help As App.formHelp = App.My.MyProject.Forms.formHelp
         Assert.True(help.Visible)
+        Assert.Equal("File2Printer - Configuration - Help", help.Text)
         Assert.Contains("File2Printer", help.helpBox.Text)
         help.Close()
     End Sub

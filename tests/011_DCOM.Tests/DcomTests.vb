@@ -115,6 +115,7 @@ Public Class DcomTests
                 Invoke(main, {main, New KeyEventArgs(Keys.F1)})
             Assert.True(DCOM.My.MyProject.Forms.formHelp.Visible)
             Assert.StartsWith("DCOM Config is made to help configure DCOM", DCOM.My.MyProject.Forms.formHelp.helpBox.Text)
+            Assert.Equal("DCOM Config - Help", DCOM.My.MyProject.Forms.formHelp.Text)
             DCOM.My.MyProject.Forms.formHelp.OKButton.PerformClick()
             Assert.False(DCOM.My.MyProject.Forms.formHelp.Visible)
             main.menuAbout.PerformClick()

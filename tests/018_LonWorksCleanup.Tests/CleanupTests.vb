@@ -119,7 +119,15 @@ Public Class CleanupTests
             """Invalid LonWorks item name"",T6,$System,AccD,Dev1",
             """ERROR_MESSAGE"",:IODisc,Group,AccessName,ItemName",
             """Invalid LonWorks item name"",T8,$System,AccL,Dev1",
-            """ERROR_MESSAGE"",:IOMsg,Group,AccessName,ItemName"}, File.ReadAllLines(Path.Combine(Scratch, "checked_ERRORS.csv")))
+            """ERROR_MESSAGE"",:IOMsg,Group,AccessName,ItemName"}, File.ReadAllText(Path.Combine(Scratch, "checked_ERRORS.csv")).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
+
+        ' The saved DBDump reads back at the next start: only the tags that passed are left.
+        Form.Close()
+        Form.Dispose()
+        Form = LonWorksCleanup.My.MyProject.Forms.frmMainLonWorksCleanup
+        Answer(Sub() Form.Show(), Choose(saved))
+        ReadReport()
+        Assert.Equal({"T1|Dev1.Dev1.nvoTemp|AccL|IOReal| ", "T5|Dev1.nvoStatus 1|AccD|IOInt| "}, Rows("lvwPoints"))
     End Sub
 
     <Fact>

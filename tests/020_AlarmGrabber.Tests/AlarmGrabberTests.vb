@@ -63,6 +63,9 @@ Public Class AlarmGrabberTests
         Assert.Equal({":MODE=REPLACE", ":AlarmGroup,Comment,a,b,c,d,e,f,g", Lines(2), ":MemoryDisc,Group", Lines(5), ":MemoryInt,Group", Alarmed, ":MemoryReal,Group", Lines(15)},
                      File.ReadAllLines(Path.Combine(Scratch, "ALARMS FROM dump.csv")))
         Assert.Contains("1 of 2 AlarmGroup entries copied.", Ctl(Of TextBox)(Form, "txtReport").Text)
+        ' The written file reads back as a DBDump.
+        Ctl(Of TextBox)(Form, "txtCSVFileName").Text = Path.Combine(Scratch, "ALARMS FROM dump.csv")
+        Assert.True(Ctl(Of Button)(Form, "cmdAlarmed").Enabled)
     End Sub
 
     <Fact>
@@ -72,6 +75,8 @@ Public Class AlarmGrabberTests
         Ctl(Of Button)(Form, "cmdLogged").PerformClick()
         Assert.Equal({":MODE=REPLACE", ":MemoryMsg,Group", Lines(19), ":MemoryInt,Group", Quiet, ":MemoryDisc,Group", Lines(6)},
                      File.ReadAllLines(Path.Combine(Scratch, "LOGGED TAGS FROM dump.csv")))
+        Ctl(Of TextBox)(Form, "txtCSVFileName").Text = Path.Combine(Scratch, "LOGGED TAGS FROM dump.csv")
+        Assert.True(Ctl(Of Button)(Form, "cmdLogged").Enabled)
     End Sub
 
     <Fact>

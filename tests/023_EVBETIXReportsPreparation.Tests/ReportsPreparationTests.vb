@@ -189,13 +189,15 @@ Public Class ReportsPreparationTests
                 Assert.Throws(Of Win32Exception)(Sub() item.PerformClick())
             Next
 
-            Dim help As String = Nothing, about As String = Nothing
+            Dim help As String = Nothing, title As String = Nothing, about As String = Nothing
             Answer(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, {New KeyEventArgs(Keys.F1)}),
                    Sub(h)
                        help = AllControls(h).OfType(Of RichTextBox)().Single().Text
+                       title = h.Text
                        Click(h, "OK")
                    End Sub)
             Assert.StartsWith("EVBETIX Reports Preparation prepares", help)
+            Assert.Equal("EVBETIX Reports Preparation - Help", title)
             Answer(Sub() Member(Of ToolStripMenuItem)(w, "AboutToolStripMenuItem").PerformClick(),
                    Sub(a)
                        about = a.Text

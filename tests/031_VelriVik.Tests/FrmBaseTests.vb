@@ -197,6 +197,7 @@ Public Class FrmBaseTests
         Assert.StartsWith("%PDF", File.ReadAllText(copy))
 
         Dim help As Form = Modal.Answer(Sub() Key(f, Keys.F1), Sub(d) ModalDialogs.Click(d, "OK"))
+        Assert.Equal("EVBETIX Offline Activation Tool - Help", help.Text)
         Assert.Contains("Activation ID", CType(help, App.formHelp).helpBox.Text)
         Dim special As Form = Modal.Answer(Sub() f.SpecialOperationsToolStripMenuItem1.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
         Assert.Contains("Return License", CType(special, App.frmHelpSpecial).helpBox.Text)

@@ -182,6 +182,7 @@ Public Class FrmBaseTests
         Assert.EndsWith("TgmlSearchAndReplace", opened)
 
         Dim help As Form = Modal.Answer(Sub() f.HelpToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Assert.Equal("EVBETIX Search and Replace GUI - Help", help.Text)
         Assert.Contains("TgmlSearchAndReplace.exe", CType(help, App.formHelp).helpBox.Text)
         Assert.IsType(Of App.frmAbout)(Modal.Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")))
     End Sub
