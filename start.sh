@@ -57,7 +57,7 @@ case "$part" in
     026) [ $# -gt 0 ] && set -- "$(realpath -m -- "$1")" "${@:2}" ;;
     014) for p in SqlServer SqlCmd; do dotnet build "stubs/$p/$p.vbproj" -nologo -v q -clp:ErrorsOnly >/dev/null || exit 1; done
          port=${SQL_PORT:-14330}; db=$(mktemp -d)/ReportsDB.sqlite     # the SQL Server stand-in, fresh seeded database
-         (cd stubs/SqlServer/bin/Debug && exec mono SqlServer.exe "$port" "$db" seed.sql) & SQL_PID=$!
+         exec 4> >(cd stubs/SqlServer/bin/Debug && exec mono SqlServer.exe "$port" "$db" seed.sql); SQL_PID=$!   # stdin held on fd 4 here (and in the program): it ends with them
          trap 'kill $SQL_PID ${XVFB_PID:-} 2>/dev/null' EXIT
          export PATH="$root/stubs/SqlCmd/bin/Debug:$PATH"                 # SQLCMD.EXE stand-in
          for i in $(seq 100); do (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break; sleep 0.2; done
@@ -69,4 +69,4 @@ case "$part" in
 esac
 
 cd "$(dirname "$exe")"
-mono "$exe" "$@"
+mono "$exe" "$@" 4>&-   # 014: the SQL Server stand-in reads fd 4 and ends when start.sh does

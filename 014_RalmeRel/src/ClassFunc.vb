@@ -143,7 +143,6 @@ Partial Public Class ClassFunc
     Public Function EsConnection(ByVal strUri As String) As ResultInformation
         Dim rsInfo As New ResultInformation
         Try
-            ServicePointManager.ServerCertificateValidationCallback = Function() True
             Dim req As HttpWebRequest = WebRequest.Create(strUri)
             req.Timeout = 5000
             Using resp As HttpWebResponse = req.GetResponse()
@@ -160,17 +159,10 @@ Partial Public Class ClassFunc
         Return rsInfo
     End Function
 
-    ''' <summary>
-    ''' Opens a URL or document with the program the system associates with it: the shell on
-    ''' Windows, xdg-open elsewhere (Mono's shell execute finds no handler).
-    ''' </summary>
+    ''' <summary>Opens a URL or document with the program the system associates with it.</summary>
     Public Function StartProcess(ByVal strUrl As String) As Boolean
         Try
-            If Environment.OSVersion.Platform = PlatformID.Unix Then
-                Process.Start(New ProcessStartInfo("xdg-open", Chr(34) & strUrl & Chr(34)) With {.UseShellExecute = False})
-            Else
-                Process.Start(strUrl)
-            End If
+            Process.Start(strUrl)
             Return True
         Catch ex As Exception
             Return False

@@ -279,16 +279,11 @@ Public Class frmMaintDelETLog
             End If
         Next
         If dgv.RowCount > 0 Then
-            Dim bolOrig As Boolean = dgv.AllowUserToAddRows
             Dim intRow As Integer = dgv.CurrentRow.Index
-            dgv.AllowUserToAddRows = True
-            dgv.SuspendLayout()
-            ' Temporarily allowing the new row gives the grid another cell to move to. Moving away
-            ' and back ends the edit on the current cell, so the ticks set above are shown.
-            dgv.CurrentCell = dgv.Rows(dgv.NewRowIndex).Cells(0)
+            ' Moving away and back ends the edit on the current cell, so the ticks set above are
+            ' shown.
+            dgv.CurrentCell = Nothing ' Mono: moving onto the new row adds a row to the bound table
             dgv.CurrentCell = dgv.Rows(intRow).Cells(0)
-            dgv.AllowUserToAddRows = bolOrig
-            dgv.ResumeLayout()
         End If
     End Sub
 

@@ -167,6 +167,7 @@ Public Class frmMaintDelETLogRecords
         dgv.ClearSelection()
         btnDelete.Enabled = True
         chkAll.Visible = True
+        chkAll.BringToFront() ' Mono: the box is otherwise stacked under the grid and can't be seen or clicked
         If dgv.RowCount > 0 Then
             chkAll.Enabled = True
         Else
@@ -275,16 +276,11 @@ Public Class frmMaintDelETLogRecords
             End If
         Next
         If dgv.RowCount > 0 Then
-            ' Moving the current cell to the new row and back commits the pending checkbox edit on
-            ' the current row. AllowUserToAddRows is then restored.
-            Dim b As Boolean = dgv.AllowUserToAddRows
+            ' Moving the current cell away and back commits the pending checkbox edit on the
+            ' current row.
             Dim c As Integer = dgv.CurrentRow.Index
-            dgv.AllowUserToAddRows = True
-            dgv.SuspendLayout()
-            dgv.CurrentCell = dgv.Rows(dgv.NewRowIndex).Cells(0)
+            dgv.CurrentCell = Nothing ' Mono: moving onto the new row adds a row to the bound table
             dgv.CurrentCell = dgv.Rows(c).Cells(0)
-            dgv.AllowUserToAddRows = b
-            dgv.ResumeLayout()
         End If
     End Sub
 

@@ -89,12 +89,13 @@ Public Class frmSqlReports
     Private Sub bgWork_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgWork.RunWorkerCompleted
         ' lstRows is filled by the worker and read here only after the worker has completed.
         For Each rowData In lstRows
+            ' Mono: its check box cells show only Boolean values ticked, not the text "True"
             dgvEvt.Rows.Add(rowData.ID,
                             rowData.UserReportName,
                             rowData.SSRSReportLink,
-                            rowData.isDashBoard,
-                            rowData.isSystemOwned,
-                            rowData.isWinEsLinked)
+                            CBool(rowData.isDashBoard),
+                            CBool(rowData.isSystemOwned),
+                            CBool(rowData.isWinEsLinked))
         Next
         Me.btnRefresh.Enabled = True
     End Sub

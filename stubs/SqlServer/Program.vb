@@ -6,7 +6,8 @@
 '
 '   mono SqlServer.exe <port> <database file> [seed script]
 '
-' The seed script runs once when the database file does not exist yet.
+' The seed script runs once when the database file does not exist yet. The stand-in ends when its
+' standard input closes, so whoever starts it holds that open and it ends with them.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -33,6 +34,12 @@ Module Program
         Dim listener As New TcpListener(IPAddress.Loopback, CInt(args(0)))
         listener.Start()
         Console.WriteLine("SQL Server stand-in listening on 127.0.0.1," & args(0) & " (" & dbFile & ")")
+        Dim watch As New Thread(Sub()
+                                    Console.In.ReadToEnd()
+                                    Environment.Exit(0)
+                                End Sub)
+        watch.IsBackground = True
+        watch.Start()
         While True
             Dim client As TcpClient = listener.AcceptTcpClient()
             Dim t As New Thread(Sub() Call New TdsSession(client, dbFile).Run())

@@ -71,6 +71,8 @@ Public Class DatabaseTests
                    Assert.Equal("NULL", CStr(Ui.Forms.frmSqlEvtLog.dgvEvtLog.Rows(1).Cells(4).Value))
                    Assert.EndsWith("Db Version 2.0.0.0", Ui.Forms.frmSqlEvtLog.Text)
                    Assert.Equal("/S/Log 1", CStr(Ui.Forms.frmSqlLogValues.dgvEvt.Rows(0).Cells(5).Value))
+                   ' Reports: the bit columns come as Booleans, which the check boxes show ticked.
+                   Assert.Equal(New Object() {True, True, True, False, False, True}, Ui.Forms.frmSqlReports.dgvEvt.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell).Skip(3).Select(Function(c) c.Value)).ToArray())
                    Assert.Empty(Ui.Messages)
                End Sub)
     End Sub
@@ -329,7 +331,16 @@ Public Class DatabaseTests
                    DeleteTicked(b.btnMaintDelMeter, Function() Ui.Forms.frmMaintDelMeters.dgvEvt, Function() Ui.Forms.frmMaintDelMeters.btnDelete, 2, "m1")
                    Assert.Equal(0L, Count("SELECT COUNT(*) FROM tbMeter") + Count("SELECT COUNT(*) FROM tbEntityRelation") + Count("SELECT COUNT(*) FROM tbServerObjects WHERE TYPE LIKE 'energy.meter.%'"))
                    Ui.Forms.frmMaintDelMeters.Close()
-                   DeleteTicked(b.btnMaintDelEtLog, Function() Ui.Forms.frmMaintDelETLog.dgv, Function() Ui.Forms.frmMaintDelETLog.btnDelete, 2, "g1")
+                   ' Select all, then the second log unticked.
+                   Dim et As frmMaintDelETLog = Ui.Forms.frmMaintDelETLog
+                   Ui.Click(b.btnMaintDelEtLog)
+                   Assert.True(Ui.Pump(Function() Rows(et.dgv) = 2 AndAlso et.btnDelete.Enabled))
+                   et.chkAll.Checked = True
+                   Assert.Equal(2, Rows(et.dgv))
+                   et.dgv.Rows(1).Cells(0).Value = False
+                   Ui.Click(et.btnDelete)
+                   Assert.True(Ui.Pump(Function() et.btnDelete.Enabled AndAlso et.lblProgress.Text = ""))
+                   Assert.True(Ui.Pump(Function() Rows(et.dgv) = 1))
                    Assert.Equal(0L, Count("SELECT COUNT(*) FROM tbLoggedEntities WHERE ID = 1") + Count("SELECT COUNT(*) FROM tbLogTimeValues WHERE ParentID = 1") +
                                      Count("SELECT COUNT(*) FROM tbTrendLogRelation WHERE GUID = 'g1'") + Count("SELECT COUNT(*) FROM tbLogPointEntities") + Count("SELECT COUNT(*) FROM tbEntityData WHERE EntityID = 1"))
                    Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbLoggedEntities"))
@@ -348,7 +359,9 @@ Public Class DatabaseTests
                    recs.rbnBefore.Checked = True
                    recs.dtpDate.Value = New Date(2024, 6, 1)
                    recs.dtpTime.Value = New Date(2024, 6, 1)
-                   recs.dgv.Rows(0).Cells(0).Value = True
+                   recs.chkAll.Checked = True
+                   Assert.Equal(2, Rows(recs.dgv))
+                   recs.dgv.Rows(1).Cells(0).Value = False
                    Ui.Click(recs.btnDelete)
                    Assert.True(Ui.Pump(Function() recs.btnDelete.Enabled AndAlso recs.lblProgress.Text = ""))
                    Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbLogTimeValues WHERE ParentID = 1"))

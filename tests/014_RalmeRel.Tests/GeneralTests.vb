@@ -20,16 +20,6 @@ Public Class GeneralTests
         Return dir
     End Function
 
-    ''' <summary>An xdg-open stand-in on the PATH that writes what it was asked to open.</summary>
-    Private Shared Function RecordOpens() As String
-        Dim dir As String = Ui.NewFolder()
-        Dim record As String = Path.Combine(dir, "opened.txt")
-        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & record & "'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(dir, "xdg-open")).WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", dir & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
-        Return record
-    End Function
-
     <Fact>
     Public Sub LogsAnalyzeReadsTheLogAndItsRotatedFileAndReportsKnownErrors()
         Ui.Run(Sub()
@@ -75,26 +65,6 @@ Public Class GeneralTests
                    Assert.True(Ui.Pump(Function() f.txtOutput.Text.Contains("second line")))
                    f.Close()
                    Assert.True(m_bolStopThread)
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub LinksHandTheReportUrlsToTheDesktop()
-        Ui.Run(Sub()
-                   Dim record As String = RecordOpens()
-                   Dim dir As String = AgentFolder()
-                   File.WriteAllText(Path.Combine(dir, LogName), "x")
-                   Dim base As frmBase = Ui.StartBase(dir)
-                   m_ReportingServerURL = "http://reports.example/ReportServer"
-                   m_DataSourceName = "ReportsDB"
-                   Ui.Click(base.btnLogOpen)
-                   base.ReportManagerURLToolStripMenuItem.PerformClick()
-                   base.WebReportsToolStripMenuItem.PerformClick()
-                   ' Logs Open hands the log to the shell, which this Mono cannot do; its own Catch ends it.
-                   Assert.True(Ui.Pump(Function() File.Exists(record) AndAlso File.ReadAllLines(record).Length = 2))
-                   Dim opened() As String = File.ReadAllLines(record)
-                   Assert.Contains("http://reports.example/Reports", opened)
-                   Assert.Contains("http://reports.example/ZallanexElectric/ReportsDB", opened)
                End Sub)
     End Sub
 

@@ -21,7 +21,8 @@ Public Class StandIn
         probe.Stop()
         Dim dir As String = Path.Combine(stubs, "SqlServer", "bin", "Debug")
         Dim db As String = Path.Combine(Ui.NewFolder(), "ReportsDB.sqlite")
-        server = Process.Start(New ProcessStartInfo("mono", "SqlServer.exe " & port & " """ & db & """ seed.sql") With {.WorkingDirectory = dir, .UseShellExecute = False})
+        ' The stand-in ends when its standard input closes: with this process at the latest.
+        server = Process.Start(New ProcessStartInfo("mono", "SqlServer.exe " & port & " """ & db & """ seed.sql") With {.WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardInput = True})
         Environment.SetEnvironmentVariable("PATH", Path.Combine(stubs, "SqlCmd", "bin", "Debug") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         ConnectionString = "Data Source=127.0.0.1," & port & ";Initial Catalog=ReportsDB;User ID=appuser;Password=appuser;Connect Timeout=5"
         For i As Integer = 1 To 100
@@ -46,7 +47,7 @@ Public Class StandIn
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        server.Kill()
+        server.StandardInput.Close()
         server.WaitForExit()
     End Sub
 
