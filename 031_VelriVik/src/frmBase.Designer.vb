@@ -71,6 +71,7 @@ Partial Class frmBase
         '
         'MenuStrip1
         '
+        Me.MenuStrip1.Font = Me.Font ' Mono: the strip's larger menu font pushes items past the fixed width, out of reach
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutToolStripMenuItem, Me.HelpToolStripMenuItem, Me.SpecialOperationsToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
