@@ -349,6 +349,8 @@ Public Class frmLONRavelMain
 
         Dim RoutersNodeName As String = RoutersNode.Name
 
+        ' Mono: a list hidden and shown again leaves its rows over its header; EndUpdate lays it out anew.
+        lvw.BeginUpdate()
         Select Case SMNodeName
 
 
@@ -378,6 +380,7 @@ Public Class frmLONRavelMain
             Case "<OUTBOUND>"
                 ' handled in Me.FunctionalBlock
         End Select
+        lvw.EndUpdate()     ' Mono: see BeginUpdate above
 
     End Sub
 
@@ -518,8 +521,11 @@ Public Class frmLONRavelMain
                 NeuronID = ThisNode.SelectSingleNode("NeuronId").InnerXml
             End If
             ListItem.SubItems.Add(NeuronID)
-            ' Template is required on every device.
-            ListItem.SubItems.Add(ThisNode.SelectSingleNode("Template").InnerXml)
+            Dim Template As String = "<none>"
+            If Not ThisNode.SelectSingleNode("Template") Is Nothing Then
+                Template = ThisNode.SelectSingleNode("Template").InnerXml
+            End If
+            ListItem.SubItems.Add(Template)
 
         Next ThisNode
 
@@ -1051,6 +1057,7 @@ Public Class frmLONRavelMain
 
         ' Only subitems named "NVO" or "NVI" by FunctionalBlock_Click navigate; the variable's own
         ' row cells do nothing.
+        ' Mono: HitTest reports Label only over column 0's text, never over an NVO cell, so Location is not tested.
         If HitInfo IsNot Nothing AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVO" Then
 
             Dim BindName As String = HitInfo.SubItem.Text
@@ -1070,6 +1077,7 @@ Public Class frmLONRavelMain
                 Me.tvw.SelectedNode = RootTreeNode
             End If
 
+        ' Mono: HitTest reports Label only over column 0's text, never over an NVI cell, so Location is not tested.
         ElseIf HitInfo IsNot Nothing AndAlso HitInfo.SubItem IsNot Nothing AndAlso HitInfo.SubItem.Name = "NVI" Then
 
             Dim BindName As String = HitInfo.SubItem.Text

@@ -23,7 +23,7 @@ Public Class LONRavelTests
                "</NetworkVariables></FunctionalBlock></FunctionalBlocks></AppDevice>"
     End Function
 
-    ' DevA.FB1.nvoTemp is bound to DevB.FB2.nviTemp (the global "$" form) and to a variable the file lacks.
+    ' DevA.FB1.nvoTemp is bound to DevB.FB2.nviTemp (the global "$" form) and to a variable the file lacks. DevB has no Template.
     Private Shared Function ExportFile() As String
         Dim xml As String = Path.Combine(Path.GetTempPath(), "lon006_" & Guid.NewGuid().ToString("N") & ".xml")
         File.WriteAllText(xml,
@@ -32,7 +32,7 @@ Public Class LONRavelTests
             "<Router><Name>R1</Name><NearRouterSide><Channel>ChA</Channel></NearRouterSide><FarRouterSide><Channel>ChB</Channel></FarRouterSide></Router>" &
             "</Routers><AppDevices>" &
             Device("DevA", 12, "FB1", Variable("nvoTemp", 3, "$Sub1.DevB.FB2.nviTemp", "Sub1.DevX.FB9.nviGone"), Variable("nviSet", 4)) &
-            Device("DevB", 3, "FB2", Variable("nviTemp", 1)) &
+            Device("DevB", 3, "FB2", Variable("nviTemp", 1)).Replace("<Template>T-DevB</Template>", "") &
             "</AppDevices></Subsystem></Subsystems></Network>")
         Return xml
     End Function
@@ -43,6 +43,20 @@ Public Class LONRavelTests
 
     Private Shared Function Rows(lvw As ListView) As String()
         Return lvw.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()
+    End Function
+
+    ' Whether the screen shows the list's header strip (its face, not the rows' white) after a switch of table.
+    Private Shared Function HeaderShows(f As frmLONRavelMain) As Boolean
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+        Using b As New Bitmap(1, 1)
+            Using g = Graphics.FromImage(b)
+                g.CopyFromScreen(f.lvw.PointToScreen(New Point(f.lvw.ClientSize.Width - 20, f.lvw.Items(0).Bounds.Y \ 2)), Point.Empty, b.Size)
+            End Using
+            Return b.GetPixel(0, 0).ToArgb() <> f.lvw.BackColor.ToArgb()
+        End Using
     End Function
 
     Private Shared Sub ClickNode(f As frmLONRavelMain, node As TreeNode)
@@ -104,6 +118,7 @@ Public Class LONRavelTests
                    Dim subsystem = root.Nodes(0)
                    ClickNode(f, subsystem.Nodes(0))
                    Assert.Equal({"R2|ChB|ChC", "R1|ChA|ChB"}, Rows(f.lvw))
+                   Assert.True(HeaderShows(f))
                    Assert.Equal("Network  Net1, Subsystem  Sub1", Member(Of Label)(f, "lblListView").Text)
                    ' sorted by the header: router names as text
                    Invoke(f, "lvw_ColumnClick", f.lvw, New ColumnClickEventArgs(0))
@@ -115,6 +130,7 @@ Public Class LONRavelTests
                    ClickNode(f, subsystem.Nodes(1).Nodes(0))
                    Assert.Equal("Network Variable", f.lvw.Columns(0).Text)
                    Assert.Equal({"nvoTemp|nvoTemp|3|2 NVOs||", "|||Sub1.DevB.FB2.nviTemp|", "|||Sub1.DevX.FB9.nviGone|", "nviSet|nviSet|4"}, Rows(f.lvw))
+                   Assert.True(HeaderShows(f))
                    ClickCell(f, f.lvw.Items(1).SubItems(3))
                    Assert.Same(devB.Nodes(0).Nodes(0), Member(Of TreeView)(f, "tvw").SelectedNode)
 
@@ -132,7 +148,8 @@ Public Class LONRavelTests
                    Dim devices = root.Nodes(0).Nodes(1)
                    ClickNode(f, devices)
                    Assert.Equal("Device", f.lvw.Columns(0).Text)
-                   Assert.Equal({"DevA|ChA|12|Sn1|N-DevA|T-DevA", "DevB|ChA|3|Sn1|N-DevB|T-DevB"}, Rows(f.lvw))
+                   Assert.Equal({"DevA|ChA|12|Sn1|N-DevA|T-DevA", "DevB|ChA|3|Sn1|N-DevB|<none>"}, Rows(f.lvw))
+                   Assert.True(HeaderShows(f))
                    Invoke(f, "lvw_ColumnClick", f.lvw, New ColumnClickEventArgs(2))          ' Node ID, as numbers
                    Assert.Equal({"DevB", "DevA"}, f.lvw.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
                    Invoke(f, "lvw_ColumnClick", f.lvw, New ColumnClickEventArgs(2))
@@ -144,7 +161,7 @@ Public Class LONRavelTests
                    ClickCell(f, f.lvw.Items(0).SubItems(0), MouseButtons.Right)
                    f.lvw.ContextMenu.MenuItems(0).PerformClick()
                    Assert.Equal("DevA" & vbTab & "ChA" & vbTab & "12" & vbTab & "Sn1" & vbTab & "N-DevA" & vbTab & "T-DevA" & vbTab & vbCrLf &
-                                "DevB" & vbTab & "ChA" & vbTab & "3" & vbTab & "Sn1" & vbTab & "N-DevB" & vbTab & "T-DevB" & vbTab & vbCrLf, Clipboard.GetText())
+                                "DevB" & vbTab & "ChA" & vbTab & "3" & vbTab & "Sn1" & vbTab & "N-DevB" & vbTab & "<none>" & vbTab & vbCrLf, Clipboard.GetText())
                End Sub)
     End Sub
 End Class
