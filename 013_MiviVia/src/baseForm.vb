@@ -10,7 +10,11 @@ Public Class baseForm
     End Sub
 
     Private Sub btnAnalyze_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnalyze.Click
-        frmAnalyze.ShowDialog()
+        If IO.File.Exists(txtFile.Text) Then
+            frmAnalyze.ShowDialog()
+        Else
+            MessageBox.Show("The XIF file does not exist.", "Header Analysis", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
     End Sub
 
 End Class

@@ -64,6 +64,8 @@ Public Class baseForm
 
     Private Sub bgWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgWorker.DoWork
         Try
+            ' The list is cleared so images from a previous file are not saved again.
+            arrImages.Clear()
             Dim TGMLfilePath As String = txtFile.Text
             Dim xml As New XmlDocument
             ' With no resolver, external DTDs and entities referenced by the file are not fetched.
@@ -71,8 +73,6 @@ Public Class baseForm
             xml.Load(TGMLfilePath)
             Dim node As XmlNodeList
             node = xml.SelectNodes("//Image")
-            ' The list is cleared so images from a previous file are not saved again.
-            arrImages.Clear()
             If (node.Count > 0) Then
                 For i As Integer = 0 To node.Count - 1
                     ' The encoded picture is the text of the element's first child. An element
@@ -145,7 +145,8 @@ Public Class baseForm
                         Dim strExtension As String = clsExtract.getImageType(imgFormat).ToString.Split("/"c)(1)
                         ' File names count from zero ("Image 0"), while the error title counts
                         ' from one.
-                        objImage.Save(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp, "Image " & imgInt & "." & strExtension), imgFormat)
+                        ' Mono: the decoded bytes are written as they are; saving a multi-frame GIF again gives blank frames.
+                        File.WriteAllBytes(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp, "Image " & imgInt & "." & strExtension), Convert.FromBase64String(base64Code))
                         imgInt += 1
                     Next
                 Catch ex As Exception

@@ -98,7 +98,7 @@ Public Class FrmBaseTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.My.MyProject.Forms.frmBase = Nothing
-        Modal.DisposeForms()
+        DisposeForms()
     End Sub
 
     <Fact>
@@ -122,7 +122,7 @@ Public Class FrmBaseTests
     <Fact>
     Public Sub Load_SettingMissing_ReportsIt()
         s.WriteSettings(False, "", "")
-        Dim box As Form = Modal.Answer(Sub() Open(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim box As Form = Answer(Sub() Open(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.NotNull(box)
         Assert.Equal("Error reading configuration", box.Text)
     End Sub
@@ -133,11 +133,11 @@ Public Class FrmBaseTests
         Dim f As App.frmBase = Open()
         Dim before As Integer = s.Printed(0).Length
 
-        Modal.Answer(Sub() f.btnTestString.PerformClick(),
-                     Sub(d)
-                         ModalDialogs.AllControls(d).OfType(Of TextBox).First().Text = "Hello F2P"
-                         ModalDialogs.Click(d, "OK")
-                     End Sub)
+        Answer(Sub() f.btnTestString.PerformClick(),
+               Sub(d)
+                   ModalDialogs.AllControls(d).OfType(Of TextBox).First().Text = "Hello F2P"
+                   ModalDialogs.Click(d, "OK")
+               End Sub)
 
         Dim expected As String = vbCrLf & "Hello F2P" & vbCrLf
         Assert.Equal(expected, s.Printed(before + expected.Length).Substring(before))
@@ -183,11 +183,11 @@ Public Class FrmBaseTests
                      {"//evbetixDb", "//filePath", "//printer", "//crlf"}.Select(Function(n) x.SelectSingleNode(n).InnerText))
 
         Dim before As Integer = s.Printed(0).Length
-        Modal.Answer(Sub() f.btnTestString.PerformClick(),
-                     Sub(d)
-                         ModalDialogs.AllControls(d).OfType(Of TextBox).First().Text = "Plain"
-                         ModalDialogs.Click(d, "OK")
-                     End Sub)
+        Answer(Sub() f.btnTestString.PerformClick(),
+               Sub(d)
+                   ModalDialogs.AllControls(d).OfType(Of TextBox).First().Text = "Plain"
+                   ModalDialogs.Click(d, "OK")
+               End Sub)
         Assert.Equal("Plain", s.Printed(before + 5).Substring(before))
     End Sub
 
@@ -196,7 +196,7 @@ Public Class FrmBaseTests
         s.WriteSettings(False, s.Dir, "<crlf>0</crlf>")
         Dim f As App.frmBase = Open()
 
-        Dim about As Form = Modal.Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim about As Form = Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.IsType(Of App.frmAbout)(about)
 
         ' Under da-DK the help keeps this program's own text (011's help turns Danish there).

@@ -46,7 +46,7 @@ Public Class RNETExtractorTests
         Dim saved As Object = Microsoft.Win32.Registry.GetValue(RegKey, "RPTFileName", Nothing)
         Dim f As New frmRNETExtractor
         Try
-            PickFile(Member(Of OpenFileDialog)(f, "ofdRPTFile"), rpt, Sub() f.Show())
+            Answer(Sub() f.Show(), Sub(d) ChooseFile(d, rpt))
             Dim lvw = Member(Of ListView)(f, "lvw")
             Assert.Equal("main", f.Text)
             Assert.Equal("main", lvw.Columns(0).Text)

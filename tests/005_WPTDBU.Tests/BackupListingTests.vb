@@ -142,7 +142,7 @@ Public Class BackupListingTests
                 RightClick(f, root, 0)                                     ' Expand all entries
                 Assert.True(name3.IsExpanded)
                 Assert.True(project.IsVisible)
-                PickFile(Member(Of SaveFileDialog)(f, "sfdCSV"), csv, Sub() RightClick(f, project, 0))
+                Answer(Sub() RightClick(f, project, 0), Sub(d) ChooseFile(d, csv))
                 Assert.Equal(csv, key.GetValue("CSVFileName"))
                 Dim lines = File.ReadAllLines(csv)
                 Assert.Equal("Project, Network, Device Type, Device ID, FileName, DeviceName, " &

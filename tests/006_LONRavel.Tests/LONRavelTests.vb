@@ -76,7 +76,7 @@ Public Class LONRavelTests
         Try
             f.Show()
             Dim xml As String = ExportFile()
-            PickFile(Member(Of OpenFileDialog)(f, "ofd"), xml, Sub() Member(Of Button)(f, "cmdBrowseLonMakerExportFile").PerformClick())
+            Answer(Sub() Member(Of Button)(f, "cmdBrowseLonMakerExportFile").PerformClick(), Sub(d) ChooseFile(d, xml))
             Assert.Equal(xml, Registry.GetValue("HKEY_CURRENT_USER\" & RegPath, "LonWorksXMLFile", ""))
             Dim tvw = Member(Of TreeView)(f, "tvw")
             body(f, tvw.Nodes(0))

@@ -36,7 +36,7 @@ Public Class BackupRestoreTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         WaitFor(Function() Total() <> "Processing...")
-        Answer(Sub() Cfg.Close(), Click("No"))
+        Answer(Sub() Cfg.Close(), Sub(d) Click(d, "No"))
         Cfg.Dispose()
         DeleteKey(Microsoft.Win32.Registry.LocalMachine, RegKey)
         Try : DeleteSetting("CSRestore") : Catch : End Try
@@ -61,7 +61,7 @@ Public Class BackupRestoreTests
     End Sub
 
     Private Function Backup(ParamArray answers() As Action(Of Form)) As List(Of String)
-        Return Answer(Sub() Ctl(Of Button)(Bak, "cmdBackup").PerformClick(), answers)
+        Return Answer(Sub() Ctl(Of Button)(Bak, "cmdBackup").PerformClick(), answers).Select(AddressOf MessageText).ToList()
     End Function
 
     Private Shared Function Entries(zip As String) As String()
@@ -77,8 +77,8 @@ Public Class BackupRestoreTests
     <Fact>
     Public Sub ListTakesFilesFoldersAndDropsSizesSortsAndRemoves()
         Dim a = Path.Combine(Src, "a.txt"), c = Path.Combine(Scratch, "c.log"), b = Path.Combine(Src, "sub", "b.txt")
-        Answer(Sub() Ctl(Of Button)(Bak, "cmdAddFiles").PerformClick(), Choose("""" & a & """ """ & c & """"))
-        Answer(Sub() Ctl(Of Button)(Bak, "cmdAddAFolder").PerformClick(), Choose(Src))
+        Answer(Sub() Ctl(Of Button)(Bak, "cmdAddFiles").PerformClick(), Sub(d) ChooseFile(d, """" & a & """ """ & c & """"))
+        Answer(Sub() Ctl(Of Button)(Bak, "cmdAddAFolder").PerformClick(), Sub(d) ChooseFile(d, Src))
         Assert.True(WaitFor(Function() Total() <> "Processing..."))
         Drop(b)
         Assert.Equal({a, c, Src & "/", b}.OrderBy(Function(x) x), Listed())
@@ -100,7 +100,7 @@ Public Class BackupRestoreTests
     <Fact>
     Public Sub BackupZipsTheListWithPathsAndRestoreUnzipsItOverExistingFiles()
         Drop(Src, Path.Combine(Scratch, "c.log"))
-        Answer(Sub() Ctl(Of Button)(Bak, "cmdBrowse").PerformClick(), Choose(Dest))
+        Answer(Sub() Ctl(Of Button)(Bak, "cmdBrowse").PerformClick(), Sub(d) ChooseFile(d, Dest))
         Assert.Equal(Dest, Ctl(Of TextBox)(Bak, "txtDestination").Text)
         Assert.Empty(Backup())
         Dim zip = Path.Combine(Dest, "Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")
@@ -116,7 +116,7 @@ Public Class BackupRestoreTests
         Directory.CreateDirectory(Path.GetDirectoryName(old))
         File.WriteAllText(old, "old")
         Assert.Equal(zip, Ctl(Of TextBox)(Rst, "txtBackupZipFile").Text)
-        Answer(Sub() Ctl(Of Button)(Rst, "cmdDestination").PerformClick(), Choose(target))
+        Answer(Sub() Ctl(Of Button)(Rst, "cmdDestination").PerformClick(), Sub(d) ChooseFile(d, target))
         Assert.Equal(target, Ctl(Of TextBox)(Rst, "txtDestination").Text)
         Assert.Empty(Answer(Sub() Ctl(Of Button)(Rst, "cmdRestore").PerformClick()))
         Assert.Equal("alpha", File.ReadAllText(old))
@@ -128,14 +128,14 @@ Public Class BackupRestoreTests
         Drop(Path.Combine(Src, "a.txt"))
         Dim folder = Path.Combine(Scratch, "new")
         Ctl(Of TextBox)(Bak, "txtDestination").Text = folder
-        Dim seen = Backup(Click("OK"))
+        Dim seen = Backup(Sub(d) Click(d, "OK"))
         Assert.StartsWith("Folder " & folder & " does not exist.", seen.Single())
         Dim zip = Path.Combine(folder, "Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")
         Assert.Equal({Rooted(Path.Combine(Src, "a.txt"))}, Entries(zip))
 
         Dim stamp As New Date(2020, 1, 2)
         File.SetLastWriteTime(zip, stamp)
-        seen = Backup(Click("Cancel"))
+        seen = Backup(Sub(d) Click(d, "Cancel"))
         Assert.StartsWith(zip & " already exists.", seen.Single())
         Assert.Equal(stamp, File.GetLastWriteTime(zip))
 
@@ -153,7 +153,7 @@ Public Class BackupRestoreTests
         Ctl(Of TextBox)(Bak, "txtDestination").Text = Dest
 
         Using lock As New FileStream(held, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-            Dim seen = Backup(Click("OK"), Click("OK"))
+            Dim seen = Backup(Sub(d) Click(d, "OK"), Sub(d) Click(d, "OK"))
             Assert.StartsWith("The file compression program has been unable", seen(0))
             Assert.Contains("One file was not copied.", seen(1))
         End Using
@@ -161,12 +161,12 @@ Public Class BackupRestoreTests
         Assert.Equal({Rooted(Path.Combine(Src, "a.txt"))}, Entries(Path.Combine(Dest, "Incomplete Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")))
 
         Process.Start("ln", "-s """ & Path.Combine(Scratch, "nowhere") & """ """ & Path.Combine(Src, "link.txt") & """").WaitForExit()
-        Dim failed = Backup(Click("OK"), Click("OK"))
+        Dim failed = Backup(Sub(d) Click(d, "OK"), Sub(d) Click(d, "OK"))
         Assert.Contains("reported the following error", failed(0))
         Assert.StartsWith("Serious problems", failed(1))
         Assert.True(File.Exists(Path.Combine(Dest, "Failed Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")))
 
-        Backup(Click("Cancel"))
+        Backup(Sub(d) Click(d, "Cancel"))
         Assert.Equal("Backup cancelled", Ctl(Of Label)(Bak, "lblMessage").Text)
         Assert.False(File.Exists(Path.Combine(Dest, "Failed (2) Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")))
     End Sub
@@ -174,13 +174,13 @@ Public Class BackupRestoreTests
     Public Sub FileMenuSavesAndOpensTheListAndRemembersItsFolder()
         Dim a = Path.Combine(Src, "a.txt"), list = Path.Combine(Scratch, "mine.bkup")
         Drop(a, Src)
-        Answer(Sub() Cfg.mnuBackupFileSaveAs.PerformClick(), Choose(list))
+        Answer(Sub() Cfg.mnuBackupFileSaveAs.PerformClick(), Sub(d) ChooseFile(d, list))
         Assert.Equal(Src & "/" & vbCrLf & a & vbCrLf, File.ReadAllText(list))
         Assert.Equal(Scratch, Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\" & RegKey, "FileListPath", ""))
 
         File.WriteAllText(list, Path.Combine(Scratch, "c.log") & vbCrLf & Path.Combine(Scratch, "missing.txt") & vbCrLf)
-        Dim seen = Answer(Sub() Cfg.mnuBackupFileOpen.PerformClick(), Choose(list), Click("OK"))
-        Assert.StartsWith("These items do not exist: " & vbCrLf & Path.Combine(Scratch, "missing.txt"), seen.Single())
+        Dim seen = Answer(Sub() Cfg.mnuBackupFileOpen.PerformClick(), Sub(d) ChooseFile(d, list), Sub(d) Click(d, "OK"))
+        Assert.StartsWith("These items do not exist: " & vbCrLf & Path.Combine(Scratch, "missing.txt"), MessageText(seen.Skip(1).Single()))
         Assert.Equal({Path.Combine(Scratch, "c.log")}, Listed())
 
         Drop(a)
@@ -214,11 +214,11 @@ Public Class BackupRestoreTests
 
     <Fact>
     Public Sub AboutShowsTheProgramAndWithoutALicenceTheDemonstrationTimerRuns()
-        Dim timer = CType(Member(Cfg, "tmrLicense"), Timer)
+        Dim timer = Member(Of Timer)(Cfg, "tmrLicense")
         Assert.True(timer.Enabled)
         Assert.Equal(3600000, timer.Interval)
         Dim title As String = Nothing
-        Answer(Sub() CType(Member(Cfg, "mnuHelpAbout"), ToolStripMenuItem).PerformClick(),
+        Answer(Sub() Member(Of ToolStripMenuItem)(Cfg, "mnuHelpAbout").PerformClick(),
                Sub(f)
                    title = f.GetType().Name & ": " & f.Text
                    f.Close()

@@ -45,7 +45,7 @@ Public Class PelmeDorTests
 
     <Fact>
     Public Sub DBDumpGivesControllersWithTagCountsAndTheirTags()
-        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Choose(Dump))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Sub(d) ChooseFile(d, Dump))
         Assert.Equal({"N012G03|10", "N001G11|2"}, Rows("lvwGCMs"))
         Assert.Equal("2 GCMs, 12 Tags", Ctl(Of Label)(Form, "lblGCMs").Text)
         ClickRow("lvwGCMs", 1)
@@ -56,8 +56,8 @@ Public Class PelmeDorTests
 
     <Fact>
     Public Sub PrintOutputGivesWindowsWithTheirKnownTags()
-        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Choose(Dump))
-        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForApplicationPrintFile").PerformClick(), Choose(Print))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Sub(d) ChooseFile(d, Dump))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForApplicationPrintFile").PerformClick(), Sub(d) ChooseFile(d, Print))
         Assert.Equal({"Main|3"}, Rows("lvwWindows"))
         Assert.Equal("1 Windows, 3 Tags", Ctl(Of Label)(Form, "lblWindows").Text)
         ClickRow("lvwWindows", 0)
@@ -66,7 +66,7 @@ Public Class PelmeDorTests
 
     <Fact>
     Public Sub CountColumnSortsAsNumbersAndNamesAsText()
-        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Choose(Dump))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Sub(d) ChooseFile(d, Dump))
         Dim gcms = Ctl(Of ListView)(Form, "lvwGCMs")
         Raise(gcms, "OnColumnClick", New ColumnClickEventArgs(1))
         Assert.Equal({"N012G03|10", "N001G11|2"}, Rows("lvwGCMs"))

@@ -64,54 +64,8 @@ Public Class SIMmerTests
         Return file
     End Function
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each child As Control In c.Controls
-            Yield child
-            For Each grandChild As Control In AllControls(child)
-                Yield grandChild
-            Next
-        Next
-    End Function
-
-    ''' <summary>Runs show; when a form other than the main one opens, act handles it and the form is closed.
-    ''' Mono's file dialog first reports a missing Desktop folder in a message box: that is closed.</summary>
-    Private Sub WhileModal(show As Action, act As Action(Of Form))
-        Dim failure As Exception = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible)
-                If dlg Is Nothing Then Return
-                Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
-                If box IsNot Nothing Then
-                    box.Close()
-                    Return
-                End If
-                timer.Stop()
-                Try
-                    act(dlg)
-                Catch ex As Exception
-                    failure = ex
-                End Try
-                If dlg.Visible Then dlg.Close()
-            End Sub
-        timer.Start()
-        show()
-        timer.Dispose()
-        If failure IsNot Nothing Then Throw failure
-    End Sub
-
-    ''' <summary>Answers the file dialog that show opens with the path, as a user types it and clicks the button.</summary>
-    Private Sub FileDialog(show As Action, file As String, button As String)
-        WhileModal(show,
-            Sub(dlg)
-                AllControls(dlg).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                AllControls(dlg).OfType(Of Button).First(Function(b) b.Text = button).PerformClick()
-            End Sub)
-    End Sub
-
     Private Sub Open(file As String)
-        FileDialog(Sub() main.OpenToolStripMenuItem.PerformClick(), file, "Open")
+        Answer(Sub() main.OpenToolStripMenuItem.PerformClick(), Sub(d) ChooseFile(d, file))
     End Sub
 
     Private Function Cells(column As String) As String()
@@ -163,7 +117,7 @@ Public Class SIMmerTests
         Open(WriteRpt())
         Dim extra As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xif")
         SIMmerFixture.WriteXif(extra, {"nviA 105", "nviB 95", "nvoC 105", "nvoD 95"})
-        FileDialog(Sub() ChooseXif("Add a XIF..."), extra, "Open")
+        Answer(Sub() ChooseXif("Add a XIF..."), Sub(d) ChooseFile(d, extra))
         Assert.True(IO.File.Exists(Path.Combine(fx.XifDir, "user", Path.GetFileName(extra))))
         Assert.Contains("/user/" & Path.GetFileNameWithoutExtension(extra), XifChoices())
     End Sub
@@ -173,7 +127,7 @@ Public Class SIMmerTests
         Open(WriteRpt())
         ChooseXif("/good")
         Dim saved As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".SIMmer")
-        FileDialog(Sub() main.SaveSIMsToolStripMenuItem.PerformClick(), saved, "Save")
+        Answer(Sub() main.SaveSIMsToolStripMenuItem.PerformClick(), Sub(d) ChooseFile(d, saved))
         main.dgv_SIM.Rows.Clear()
         Open(saved)
         Assert.Equal({"SIM:009C", "", "", "", ""}, Cells("SIMName"))
@@ -186,7 +140,7 @@ Public Class SIMmerTests
     Public Sub ExportWritesOneFolderPerSimWithItsOutputs()
         Open(WriteRpt())
         Dim xml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
-        FileDialog(Sub() main.ExportSNVTsToolStripMenuItem.PerformClick(), xml, "Save")
+        Answer(Sub() main.ExportSNVTsToolStripMenuItem.PerformClick(), Sub(d) ChooseFile(d, xml))
         Dim doc = XDocument.Load(xml)
         Assert.Equal("Special", doc.Root.Attribute("ExportMode").Value)
         Dim sim = doc.Descendants("OI").Single(Function(e) CStr(e.Attribute("NAME")) = "SIM:009C")
@@ -198,10 +152,8 @@ Public Class SIMmerTests
 
     <Fact>
     Public Sub AboutShowsTheProgram()
-        Dim title As String = Nothing
-        Dim about = CType(GetType(FrmMainSIMmer).GetProperty("mnuHelpAbout", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), ToolStripMenuItem)
-        WhileModal(Sub() about.PerformClick(), Sub(dlg) title = dlg.Text)
-        Assert.Equal("About SIMmer", title)
+        Dim about = Member(Of ToolStripMenuItem)(main, "mnuHelpAbout")
+        Assert.Equal("About SIMmer", Answer(Sub() about.PerformClick()).Single().Text)
     End Sub
 
 End Class

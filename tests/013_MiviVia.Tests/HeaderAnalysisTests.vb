@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports MiviVia
 
 ''' <summary>
@@ -17,29 +16,15 @@ Public Class HeaderAnalysisTests
 
     Private Const ValidLine6 As String = "2 15 1 10 15 3 3 2 2 2 2 5 5 5 5 3 0 0 0 0 1 0 0 0 0 0 0 0"
 
-    ''' <summary>Clicks Header Analysis for the file; onForm runs on every form the modal loop opens.</summary>
+    ''' <summary>Clicks Header Analysis for the file; onForm runs on every form the modal loop opens, which is then closed.</summary>
     Private Shared Sub Analyze(path As String, onForm As Action(Of Form))
         Dim main As baseForm = Global.MiviVia.My.MyProject.Forms.baseForm
         main.Show()
         main.txtFile.Text = path
-        Dim timer As New Timer With {.Interval = 100}
-        Dim failure As Exception = Nothing
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                    If f Is main OrElse Not f.Visible Then Continue For
-                    Try
-                        onForm(f)
-                    Catch ex As Exception
-                        failure = ex
-                    End Try
-                    f.Close()
-                Next
-            End Sub
-        timer.Start()
-        main.btnAnalyze.PerformClick()
-        timer.Dispose()
-        If failure IsNot Nothing Then Throw failure
+        Answer(Sub() main.btnAnalyze.PerformClick(), Sub(f)
+                                                         onForm(f)
+                                                         f.Close()
+                                                     End Sub)
     End Sub
 
     Private Shared Function Grid(g As DataGridView) As String()
@@ -52,29 +37,18 @@ Public Class HeaderAnalysisTests
         Dim main As baseForm = Global.MiviVia.My.MyProject.Forms.baseForm
         main.Show()
         Dim path As String = WriteXif("80:00:0C:01:02:03:04:05", ValidLine6, "0 7 1", "")
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                ' Mono's file dialog first reports a missing Desktop folder in a message box: that is closed.
-                Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
-                If box IsNot Nothing Then box.Close() : Return
-                Dim dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
-                If dlg Is Nothing Then Return
-                timer.Stop()
-                Dim all As New List(Of Control)
-                Dim queue As New Queue(Of Control)({dlg})
-                While queue.Count > 0
-                    For Each c As Control In queue.Dequeue().Controls
-                        all.Add(c) : queue.Enqueue(c)
-                    Next
-                End While
-                all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                all.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-            End Sub
-        timer.Start()
-        main.btnBrowse.PerformClick()
-        timer.Dispose()
+        Answer(Sub() main.btnBrowse.PerformClick(), Sub(d) ChooseFile(d, path))
         Assert.Equal(path, main.txtFile.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AnalyzeWithNoFileSaysSoAndTheMainFormStays()
+        For Each path As String In {"", IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xif")}
+            Dim messages As New List(Of String)
+            Analyze(path, Sub(f) messages.Add(MessageText(f)))
+            Assert.Equal({"The XIF file does not exist."}, messages)
+            Assert.True(Global.MiviVia.My.MyProject.Forms.baseForm.Visible)
+        Next
     End Sub
 
     <Fact>
@@ -118,7 +92,7 @@ Public Class HeaderAnalysisTests
         Analyze(WriteXif("80:00:0C:01:02:03:04:05", ValidLine6.Replace("2 15 1 10 15 3", "2 15 1 10 15 1"), "0 7 2", """" & New String("x"c, 70) & """"),
             Sub(f)
                 If f.GetType().Name = "MessageBoxForm" Then
-                    messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                    messages.Add(MessageText(f))
                 End If
             End Sub)
         Dim message As String = Assert.Single(messages)

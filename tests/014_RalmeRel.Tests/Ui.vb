@@ -26,9 +26,6 @@ Friend Module Ui
         If uiThread Is Nothing Then
             uiThread = New Thread(Sub()
                                       SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                      Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-                                      AddHandler timer.Tick, AddressOf Answer
-                                      timer.Start()
                                       For Each a As Action In work.GetConsumingEnumerable()
                                           a()
                                       Next
@@ -43,16 +40,20 @@ Friend Module Ui
                      Messages.Clear()
                      Handler = Nothing
                      Try
-                         body()
+                         ModalDialogs.Answer(Sub()
+                                                 Try
+                                                     body()
+                                                 Finally
+                                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Name <> "frmBase").ToList()
+                                                         f.Close()
+                                                     Next
+                                                     Pump(300)
+                                                 End Try
+                                             End Sub, AddressOf Respond)
                      Catch ex As Exception
                          failure = ex
-                     Finally
-                         For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Name <> "frmBase").ToList()
-                             f.Close()
-                         Next
-                         Pump(300)
-                         done.Set()
                      End Try
+                     done.Set()
                  End Sub)
         done.Wait()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
@@ -77,19 +78,14 @@ Friend Module Ui
         End While
     End Sub
 
-    ''' <summary>Answers an open message box with Yes (else OK) and keeps its text; other modal forms go to Handler.</summary>
-    Private Sub Answer(sender As Object, e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal Then Continue For
-            If f.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(f.Text & ": " & String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f)))))
-                Dim buttons = f.Controls.OfType(Of Button)().ToList()
-                Dim b As Button = If(buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = "Yes"), buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK"))
-                If b IsNot Nothing Then b.PerformClick() Else f.Close()
-            ElseIf Handler Is Nothing OrElse Not Handler(f) Then
-                f.Close()
-            End If
-        Next
+    ''' <summary>Answers each modal form a body opens: a message box with Yes (else OK), its text kept; other forms go to Handler, else are closed.</summary>
+    Private Sub Respond(f As Form)
+        If f.GetType().Name = "MessageBoxForm" Then
+            Messages.Add(f.Text & ": " & MessageText(f))
+            ModalDialogs.Click(f, "Yes", "OK")
+        ElseIf Handler Is Nothing OrElse Not Handler(f) Then
+            f.Close()
+        End If
     End Sub
 
     ''' <summary>The main form as the program starts it, pointed at the given agent folder and database.</summary>

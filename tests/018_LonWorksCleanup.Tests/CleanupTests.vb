@@ -62,7 +62,7 @@ Public Class CleanupTests
 
     Private Sub Start()
         Form = LonWorksCleanup.My.MyProject.Forms.frmMainLonWorksCleanup
-        Answer(Sub() Form.Show(), Choose(Dump))
+        Answer(Sub() Form.Show(), Sub(d) ChooseFile(d, Dump))
     End Sub
 
     Private Function Rows(name As String) As String()
@@ -74,7 +74,7 @@ Public Class CleanupTests
         Dim accesses = Ctl(Of ListView)(Form, "lvwAccesses")
         accesses.Items(0).Selected = True
         accesses.Items(1).Selected = True
-        Answer(Sub() Ctl(Of Button)(Form, "cmdReadVELNORELReport").PerformClick(), Choose(Report))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdReadVELNORELReport").PerformClick(), Sub(d) ChooseFile(d, Report))
     End Sub
 
     <Fact>
@@ -107,7 +107,7 @@ Public Class CleanupTests
         Start()
         ReadReport()
         Dim saved = Path.Combine(Scratch, "checked.csv")
-        Answer(Sub() Ctl(Of Button)(Form, "cmdSaveDBDump").PerformClick(), Choose(saved))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdSaveDBDump").PerformClick(), Sub(d) ChooseFile(d, saved))
         Dim kept = File.ReadAllLines(saved)
         Assert.Equal(DumpLines.Where(Function(l) Not {"T2,", "T3,", "T4,", "T6,", "T8,"}.Any(Function(t) l.StartsWith(t))), kept)
         Assert.Equal({
@@ -125,7 +125,7 @@ Public Class CleanupTests
         Form.Close()
         Form.Dispose()
         Form = LonWorksCleanup.My.MyProject.Forms.frmMainLonWorksCleanup
-        Answer(Sub() Form.Show(), Choose(saved))
+        Answer(Sub() Form.Show(), Sub(d) ChooseFile(d, saved))
         ReadReport()
         Assert.Equal({"T1|Dev1.Dev1.nvoTemp|AccL|IOReal| ", "T5|Dev1.nvoStatus 1|AccD|IOInt| "}, Rows("lvwPoints"))
     End Sub
@@ -161,9 +161,9 @@ Public Class CleanupTests
             "T1,$System,AccL,""Dev1.Dev1.nvoTemp",
             ":IOAccess,Application,Topic"}) & vbCr)
         Form = LonWorksCleanup.My.MyProject.Forms.frmMainLonWorksCleanup
-        Dim seen = Answer(Sub() Form.Show(), Choose(Dump), Click("OK"), Click("OK"))
-        Assert.StartsWith("Invalid format, reading IOReal section.", seen(0))
-        Assert.Equal("Invalid Access found." & vbCrLf & "Application = C:\InTouch\VELNORELDde" & vbCrLf & "Topic = Site.AHU3.Odd", seen(1))
+        Dim seen = Answer(Sub() Form.Show(), Sub(d) ChooseFile(d, Dump), Sub(d) Click(d, "OK"), Sub(d) Click(d, "OK"))
+        Assert.StartsWith("Invalid format, reading IOReal section.", MessageText(seen(1)))
+        Assert.Equal("Invalid Access found." & vbCrLf & "Application = C:\InTouch\VELNORELDde" & vbCrLf & "Topic = Site.AHU3.Odd", MessageText(seen(2)))
         Assert.Equal({"AccQ|C:\InTouch\VELNORELDde|Site.AHU3.Odd", "AccL|C:\InTouch\VELNORELDde|Site.AHU1.LMNV"}, Rows("lvwAccesses"))
     End Sub
 End Class

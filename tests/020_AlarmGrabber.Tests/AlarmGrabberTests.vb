@@ -57,7 +57,7 @@ Public Class AlarmGrabberTests
     <Fact>
     Public Sub BrowsedDumpGivesTheAlarmedTagsBesideIt()
         Start()
-        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowse").PerformClick(), Choose(Dump))
+        Answer(Sub() Ctl(Of Button)(Form, "cmdBrowse").PerformClick(), Sub(d) ChooseFile(d, Dump))
         Assert.Equal(Dump, Ctl(Of TextBox)(Form, "txtCSVFileName").Text)
         Ctl(Of Button)(Form, "cmdAlarmed").PerformClick()
         Assert.Equal({":MODE=REPLACE", ":AlarmGroup,Comment,a,b,c,d,e,f,g", Lines(2), ":MemoryDisc,Group", Lines(5), ":MemoryInt,Group", Alarmed, ":MemoryReal,Group", Lines(15)},

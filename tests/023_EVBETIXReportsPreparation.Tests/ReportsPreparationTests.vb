@@ -12,7 +12,7 @@ Public Class ReportsPreparationTests
     Private Shared Function Reply(texts As List(Of String)) As Action(Of Form)
         Return Sub(box)
                    texts.Add(MessageText(box))
-                   Click(box, If(AllControls(box).OfType(Of Button)().Any(Function(b) b.Text = "Yes"), "Yes", "OK"))
+                   Click(box, "Yes", "OK")
                End Sub
     End Function
 
@@ -164,8 +164,7 @@ Public Class ReportsPreparationTests
                        f.txtFile.Text = "/x/setup.exe.bak"
                        note()
                        f.dlgOpenFile.InitialDirectory = dir    ' the dialog lists the test's own folder, not the one last used
-                       ' The helper itself is the first modal window the inner answer meets: it is left as it is.
-                       Answer(Sub() f.btnBrowse.PerformClick(), Sub(self) Return, Sub(o) ChooseFile(o, sp2))
+                       Answer(Sub() f.btnBrowse.PerformClick(), Sub(o) ChooseFile(o, sp2))
                        note()
                        f.btnClose.PerformClick()
                    End Sub)
@@ -180,6 +179,9 @@ Public Class ReportsPreparationTests
     Public Sub MenusOpenLinksHelpAndAbout()
         Dim w = Open()
         Try
+            ' Every menu lies on the strip at the window's designed size.
+            Dim strip = Member(Of MenuStrip)(w, "MenuStrip1")
+            Assert.All(strip.Items.Cast(Of ToolStripItem)(), Sub(i) Assert.True(i.Placement = ToolStripItemPlacement.Main AndAlso i.Bounds.Right <= strip.ClientSize.Width, i.Text))
             ' Mono has no shell opener for a URL: Process.Start throws, which shows that each link starts one.
             Dim menus = {"LinksToolStripMenuItem", "TipsStripMenuItem1"}.SelectMany(
                 Function(m) Member(Of ToolStripMenuItem)(w, m).DropDownItems.OfType(Of ToolStripMenuItem)()).

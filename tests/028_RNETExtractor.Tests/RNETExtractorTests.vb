@@ -32,8 +32,8 @@ Public Class RNETExtractorTests
     Private Shared Function Browsed(dir As String) As frmRNETExtractor
         Dim f As New frmRNETExtractor
         f.Show()
-        PickFile(Member(Of OpenFileDialog)(f, "ofdRPTFile"), """" & Path.Combine(dir, "TORRIDOR05.rpt") & """ """ & Path.Combine(dir, "west.rpt") & """",
-                 Sub() Member(Of ToolStripMenuItem)(f, "BrowseToolStripMenuItem").PerformClick())
+        Answer(Sub() Member(Of ToolStripMenuItem)(f, "BrowseToolStripMenuItem").PerformClick(),
+               Sub(d) ChooseFile(d, """" & Path.Combine(dir, "TORRIDOR05.rpt") & """ """ & Path.Combine(dir, "west.rpt") & """"))
         Return f
     End Function
 
@@ -111,10 +111,11 @@ Public Class RNETExtractorTests
                 Dim f As New frmRNETExtractor
                 f.Show()
                 Dim title As String = Nothing
-                Answer("frmAbout", Sub(a)
-                                       title = a.Text
-                                       a.Close()
-                                   End Sub, Sub() Member(Of ToolStripMenuItem)(f, "mnuHelpAbout").PerformClick())
+                Answer(Sub() Member(Of ToolStripMenuItem)(f, "mnuHelpAbout").PerformClick(),
+                       Sub(a)
+                           title = a.Text
+                           a.Close()
+                       End Sub)
                 Assert.Equal("About RNETExtractor", title)
                 Member(Of ToolStripMenuItem)(f, "mnuFileExit").PerformClick()
                 Assert.True(f.IsDisposed)

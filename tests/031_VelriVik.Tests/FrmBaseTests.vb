@@ -55,10 +55,10 @@ Public Class FrmBaseTests
     ''' <summary>Opens the main form as the start does; the stand-in reports an unconfigured server.</summary>
     Private Function Open() As App.frmBase
         f = App.My.MyProject.Forms.frmBase
-        Dim box As Form = Modal.Answer(Sub()
-                                           f.Show()
-                                           Application.DoEvents()
-                                       End Sub, Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim box As Form = Answer(Sub()
+                                     f.Show()
+                                     Application.DoEvents()
+                                 End Sub, Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.Equal("License server needs configuration", box.Text)
         Assert.Equal("EVBETIX version: 9.31 - FNP version: 1.0.0.0", f.lblStatus.Text)
         Return f
@@ -77,7 +77,7 @@ Public Class FrmBaseTests
 
     ''' <summary>Clicks and returns the message box that follows (Nothing if none).</summary>
     Private Shared Function Box(ByVal click As Action) As Form
-        Return Modal.Answer(click, Sub(d) ModalDialogs.Click(d, "OK"))
+        Return Answer(click, Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
     End Function
 
     Private Shared Sub Key(ByVal form As Form, ByVal k As Keys)
@@ -87,7 +87,7 @@ Public Class FrmBaseTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.My.MyProject.Forms.frmBase = Nothing
-        Modal.DisposeForms()
+        DisposeForms()
     End Sub
 
     <Fact>
@@ -134,7 +134,7 @@ Public Class FrmBaseTests
         Open()
         Dim response As String = Path.Combine(s.Dir, "response.xml")
         File.WriteAllText(response, "<Response/>")
-        Modal.Answer(Sub() f.btnBrowse.PerformClick(), Sub(d) ModalDialogs.ChooseFile(d, response))
+        Answer(Sub() f.btnBrowse.PerformClick(), Sub(d) ModalDialogs.ChooseFile(d, response))
         Assert.Equal(response, f.txtFileName.Text)
         Dim refusal As Form = Box(Sub() f.btnProcess.PerformClick())
 
@@ -146,8 +146,10 @@ Public Class FrmBaseTests
     <Fact>
     Public Sub ReturnCancelAndPending()
         Open()
+        ' Special Operations and the other menus lie on the strip at the window's designed size.
+        Assert.All(f.MenuStrip1.Items.Cast(Of ToolStripItem)(), Sub(i) Assert.True(i.Placement = ToolStripItemPlacement.Main AndAlso i.Bounds.Right <= f.MenuStrip1.ClientSize.Width, i.Text))
         Dim messages As New List(Of String)
-        Dim returnForm As Form = Modal.Answer(
+        Dim returnForm As Form = Answer(
             Sub() f.ReturnLicenseToolStripMenuItem.PerformClick(),
             Sub(d)
                 Dim r As App.frmReturn = CType(d, App.frmReturn)
@@ -157,15 +159,15 @@ Public Class FrmBaseTests
                 Assert.True(r.btnCancel.Visible And r.btnPending.Visible)
                 ' Cancel goes through serveractutil, which reports nothing back.
                 Assert.Null(Box(Sub() r.btnCancel.PerformClick()))
-                Modal.Answer(Sub() r.btnPending.PerformClick(),
-                             Sub(p)
-                                 Dim pending As App.frmPending = CType(p, App.frmPending)
-                                 messages.Add(pending.txtRequests.Text)
-                                 messages.Add(ModalDialogs.MessageText(Box(Sub() pending.btnCancelAll.PerformClick())))
-                                 pending.Close()
-                             End Sub)
+                Answer(Sub() r.btnPending.PerformClick(),
+                       Sub(p)
+                           Dim pending As App.frmPending = CType(p, App.frmPending)
+                           messages.Add(pending.txtRequests.Text)
+                           messages.Add(ModalDialogs.MessageText(Box(Sub() pending.btnCancelAll.PerformClick())))
+                           pending.Close()
+                       End Sub)
                 r.Close()
-            End Sub)
+            End Sub).FirstOrDefault()
 
         Assert.IsType(Of App.frmReturn)(returnForm)
         Assert.Contains("servercomptranutil -new " & Path.Combine(s.WorkPath, "FID-7.xml") & " -return FID-7 -yes", messages(0))
@@ -178,13 +180,13 @@ Public Class FrmBaseTests
     Public Sub Repair_ReportsTheRefusal()
         Open()
         Dim message As String = Nothing
-        Modal.Answer(Sub() f.RepairLicenseToolStripMenuItem.PerformClick(),
-                     Sub(d)
-                         Dim r As App.frmRepair = CType(d, App.frmRepair)
-                         r.txtFID.Text = "FID-8"
-                         message = ModalDialogs.MessageText(Box(Sub() r.btnGenerate.PerformClick()))
-                         r.Close()
-                     End Sub)
+        Answer(Sub() f.RepairLicenseToolStripMenuItem.PerformClick(),
+               Sub(d)
+                   Dim r As App.frmRepair = CType(d, App.frmRepair)
+                   r.txtFID.Text = "FID-8"
+                   message = ModalDialogs.MessageText(Box(Sub() r.btnGenerate.PerformClick()))
+                   r.Close()
+               End Sub)
         Assert.Contains("-repair FID-8 -yes", message)
         Assert.Contains("Error: -new refused", message)
     End Sub
@@ -193,13 +195,13 @@ Public Class FrmBaseTests
     Public Sub Help_FlowChartInstructionsSpecialHelpAndAbout()
         Open()
         Dim copy As String = Path.Combine(s.Dir, "flow.pdf")
-        Modal.Answer(Sub() f.GraphicalFlowChartToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.ChooseFile(d, copy))
+        Answer(Sub() f.GraphicalFlowChartToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.ChooseFile(d, copy))
         Assert.StartsWith("%PDF", File.ReadAllText(copy))
 
-        Dim help As Form = Modal.Answer(Sub() Key(f, Keys.F1), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim help As Form = Answer(Sub() Key(f, Keys.F1), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.Equal("EVBETIX Offline Activation Tool - Help", help.Text)
         Assert.Contains("Activation ID", CType(help, App.formHelp).helpBox.Text)
-        Dim special As Form = Modal.Answer(Sub() f.SpecialOperationsToolStripMenuItem1.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim special As Form = Answer(Sub() f.SpecialOperationsToolStripMenuItem1.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.Contains("Return License", CType(special, App.frmHelpSpecial).helpBox.Text)
         Assert.IsType(Of App.frmAbout)(Box(Sub() f.AboutToolStripMenuItem.PerformClick()))
     End Sub

@@ -81,7 +81,7 @@ Public Class FrmBaseTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.My.MyProject.Forms.frmBase = Nothing
-        Modal.DisposeForms()
+        DisposeForms()
     End Sub
 
     <Fact>
@@ -131,15 +131,15 @@ Public Class FrmBaseTests
     Public Sub MultiplePredefined_RunsTheEntriesPicked()
         Open()
         f.rbnMultiple.Checked = True
-        Dim picked As Form = Modal.Answer(Sub() f.btnSelect.PerformClick(),
-                                          Sub(d)
-                                              Dim l As CheckedListBox = ModalDialogs.AllControls(d).OfType(Of CheckedListBox).First()
-                                              ' An entry whose replace holds a line break can't be one of them.
-                                              Assert.Equal({"Red to green", "Pump to fan"}, l.Items.Cast(Of String))
-                                              l.SetItemChecked(0, True)
-                                              l.SetItemChecked(1, True)
-                                              ModalDialogs.Click(d, "OK")
-                                          End Sub)
+        Dim picked As Form = Answer(Sub() f.btnSelect.PerformClick(),
+                                    Sub(d)
+                                        Dim l As CheckedListBox = ModalDialogs.AllControls(d).OfType(Of CheckedListBox).First()
+                                        ' An entry whose replace holds a line break can't be one of them.
+                                        Assert.Equal({"Red to green", "Pump to fan"}, l.Items.Cast(Of String))
+                                        l.SetItemChecked(0, True)
+                                        l.SetItemChecked(1, True)
+                                        ModalDialogs.Click(d, "OK")
+                                    End Sub).FirstOrDefault()
         Assert.IsType(Of App.frmSelect)(picked)
 
         Dim result As String = Run(True)
@@ -153,7 +153,7 @@ Public Class FrmBaseTests
         Open()
         f.rbnCust.Checked = True
         f.txtSearch.Text = ""
-        Dim box As Form = Modal.Answer(Sub() f.btnReplace.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim box As Form = Answer(Sub() f.btnReplace.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.Equal("Define search", box.Text)
         Assert.True(f.btnReplace.Enabled And f.grpRepl.Enabled)
     End Sub
@@ -181,9 +181,9 @@ Public Class FrmBaseTests
         Assert.StartsWith("explorer.exe " & Path.Combine(s.Dir, "appdata"), opened)
         Assert.EndsWith("TgmlSearchAndReplace", opened)
 
-        Dim help As Form = Modal.Answer(Sub() f.HelpToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK"))
+        Dim help As Form = Answer(Sub() f.HelpToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
         Assert.Equal("EVBETIX Search and Replace GUI - Help", help.Text)
         Assert.Contains("TgmlSearchAndReplace.exe", CType(help, App.formHelp).helpBox.Text)
-        Assert.IsType(Of App.frmAbout)(Modal.Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")))
+        Assert.IsType(Of App.frmAbout)(Answer(Sub() f.AboutToolStripMenuItem.PerformClick(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault())
     End Sub
 End Class

@@ -24,11 +24,14 @@ Public Class ImageExtractTests
                End Sub, responders)
     End Sub
 
+    ' Two frames of 3x2 pixels: a red, then a blue, pixel at (1, 1) on white.
+    Private Const TwoFrameGif As String = "R0lGODlhAwACAPABAP8AAP///yH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAAwACAAACA4wDUQAh+QQAMgAAACwAAAAAAwACAIAAAP////8CA4wDUQA7"
+
     <Fact>
     Public Sub ExtractWritesEveryImageAndAnimatedImageIntoATimestampedFolder()
         Dim tgml = Path.Combine(Path.GetTempPath(), "imageextract.tgml")
         File.WriteAllText(tgml, "<Tgml><Image><Content>" & Base64Of(Imaging.ImageFormat.Png) & "</Content></Image>" &
-                                "<Group><AnimatedImage><Content>" & Base64Of(Imaging.ImageFormat.Gif) & "</Content></AnimatedImage></Group></Tgml>")
+                                "<Group><AnimatedImage><Content>" & TwoFrameGif & "</Content></AnimatedImage></Group></Tgml>")
         Dim folder = Path.Combine(Path.GetTempPath(), "imageextract-out")
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Directory.CreateDirectory(folder)
@@ -44,6 +47,10 @@ Public Class ImageExtractTests
             Assert.Equal({"Image 0.png", "Image 1.gif"}, Directory.GetFiles(made).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n).ToArray())
             Using img = Image.FromFile(Path.Combine(made, "Image 0.png"))
                 Assert.Equal(New Size(3, 2), img.Size)
+            End Using
+            Using gif As New Bitmap(Path.Combine(made, "Image 1.gif"))
+                Assert.Equal(2, gif.GetFrameCount(Imaging.FrameDimension.Time))
+                Assert.Equal(Color.Red.ToArgb(), gif.GetPixel(1, 1).ToArgb())
             End Using
         Finally
             w.Close()
@@ -63,14 +70,6 @@ Public Class ImageExtractTests
             GetType(TGML_Image_extract.baseForm).GetMethod("txtFile_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                 Invoke(w, {w.txtFile, New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
             Assert.Equal(tgml, w.txtFile.Text)
-            File.WriteAllText(tgml, "<Tgml><Image/>")
-            Dim message As String = Nothing
-            Extract(w, folder, Sub(box)
-                                   message = box.Text
-                                   Click(box, "OK")
-                               End Sub)
-            Assert.Equal("Error loading TGML file", message)
-
             File.WriteAllText(tgml, "<Tgml><Text/></Tgml>")
             Extract(w, folder)
             Assert.Equal("No images found", w.lblStatus.Text)
@@ -82,6 +81,16 @@ Public Class ImageExtractTests
                                                          Click(box, "OK")
                                                      End Sub)
             Assert.Equal("Error extracting image #1", title)
+
+            ' A file that fails to load, after one with images: the error shows and no folder is asked for.
+            File.WriteAllText(tgml, "<Tgml><Image/>")
+            Dim titles As New List(Of String)
+            Dim answer As Action(Of Form) = Sub(d)
+                                                titles.Add(d.Text)
+                                                Click(d, If(d.Text = "Error loading TGML file", "OK", "Cancel"))
+                                            End Sub
+            Extract(w, folder, answer)
+            Assert.Equal({"Error loading TGML file"}, titles)
         Finally
             w.Close()
         End Try
