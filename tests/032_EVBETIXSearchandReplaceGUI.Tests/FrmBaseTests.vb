@@ -12,14 +12,14 @@ Public Class Setup032
     Public ReadOnly Server As String = Path.Combine(Dir, "server")
     Public ReadOnly Opened As String = Path.Combine(Dir, "opened.log")
     Public ReadOnly Library As String = Path.Combine(Path.GetDirectoryName(GetType(App.frmBase).Assembly.Location), "EVBETIX Search and Replace Library.xml")
+    Public ReadOnly Repo As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Sub New()
         IO.Directory.CreateDirectory(Path.Combine(Server, "subservers", "s1"))
-        Dim repo As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not IO.Directory.Exists(Path.Combine(repo, "stubs"))
-            repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
+        While Not IO.Directory.Exists(Path.Combine(Repo, "stubs"))
+            Repo = Path.GetDirectoryName(Repo.TrimEnd("/"c))
         End While
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(repo, "stubs", "WindowsShell") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(Repo, "stubs", "WindowsShell") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Environment.SetEnvironmentVariable("STUB_SHELL_LOG", Opened)
         Environment.SetEnvironmentVariable("TGML_SERVER_DIR", Server)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Dir, "appdata"))
@@ -125,6 +125,19 @@ Public Class FrmBaseTests
         Assert.Contains("/search:""Pump (\d)"" /replace:""Fan $1"" /execute /useregex", Run(True))
         Assert.Contains("Fan 1", s.Graphic("a.tgml"))
         Assert.Contains("Pump 2", s.Graphic("subservers/s1/b.tgml"))
+    End Sub
+
+    <Fact>
+    Public Sub Predefined_ShippedEntriesReplaceWhatTheirNamesSay()
+        File.Copy(Path.Combine(s.Repo, "032_EVBETIXSearchandReplaceGUI", "src", "EVBETIX Search and Replace Library.xml"), s.Library, True)
+        s.Graphic("a.tgml", "<Text Fill=""#FF0000"" FontSize=""10.0""/>")
+        Open()
+        f.rbnReplaces.Checked = True
+        For Each entry As String In {"Red fill to green", "Font size 10 to 12"}
+            f.cbxReplaces.SelectedItem = entry
+            Run(True)
+        Next
+        Assert.Equal("<Text Fill=""#00FF00"" FontSize=""12""/>", s.Graphic("a.tgml"))
     End Sub
 
     <Fact>
