@@ -44,11 +44,12 @@ for dll in tests/*/bin/Debug/*.Tests.dll; do
     export HOME="$results/$name.home" TMPDIR="$results/$name.tmp"
     # the runner runs from the test's own folder, so Application.StartupPath is the folder of the program under test
     cp -n "$(dirname "$runner")"/xunit.* "$(dirname "$dll")"/
-    # Mono's timer thread can die while the runner unloads the test domain, before the results are written:
-    # a run that leaves no results is run once more.
+    # Mono's timer thread can die while the runner unloads the test domain, before the results are written, and
+    # the runner then ends or hangs: a run that leaves no results within 5 minutes (the slowest takes 30 s) is run
+    # once more.
     for attempt in 1 2; do
         rm -rf "$HOME" "$TMPDIR"; mkdir -p "$HOME/Desktop" "$TMPDIR"
-        timeout 900 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
+        timeout 300 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
         [ -s "$xml" ] && break
     done
     if [ -s "$xml" ]; then
