@@ -44,9 +44,11 @@ for dll in tests/*/bin/Debug/*.Tests.dll; do
     export HOME="$results/$name.home" TMPDIR="$results/$name.tmp"
     # the runner runs from the test's own folder, so Application.StartupPath is the folder of the program under test
     cp -n "$(dirname "$runner")"/xunit.* "$(dirname "$dll")"/
-    # Mono's timer thread can die while the runner unloads the test domain, before the results are written, and
-    # the runner then ends or hangs: a run that leaves no results within 5 minutes (the slowest takes 30 s) is run
-    # once more.
+    # Mono: the timer thread that the unload of the test domain aborts dies with an unhandled exception, which ends
+    # or hangs the runner before the results are written; the legacy policy lets that thread die alone.
+    config="$(dirname "$dll")/xunit.console.exe.config"
+    grep -q legacyUnhandledExceptionPolicy "$config" || sed -i 's|<runtime>|<runtime><legacyUnhandledExceptionPolicy enabled="1" />|' "$config"
+    # A run that still leaves no results within 5 minutes (the slowest takes 30 s) is run once more.
     for attempt in 1 2; do
         rm -rf "$HOME" "$TMPDIR"; mkdir -p "$HOME/Desktop" "$TMPDIR"
         timeout 300 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -nologo -noshadow -parallel none -xml "$xml"
