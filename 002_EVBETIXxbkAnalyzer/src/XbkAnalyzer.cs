@@ -114,11 +114,12 @@ namespace EVBETIX_xbk_Analyzer
                     string xbkName = Path.GetFileName(xbk.XbkFileName);
                     serv.XbkName = xbkName;
                     
-                    // xbkSize is a running total over all archives, so each server's XbkSize is
-                    // this file plus every file before it. Files of 10 MB and 5 MB give 10 MB,
-                    // then 15 MB. The progress status shows the same total.
-                    xbkSize += (new FileInfo(xbk.XbkFileName)).Length;
-                    serv.XbkSize = xbkSize;
+                    // xbkSize is a running total over all archives, while each server's XbkSize
+                    // is the size of its own file. Files of 10 MB and 5 MB give 10 MB,
+                    // then 5 MB. The progress status shows the running total.
+                    long fileSize = (new FileInfo(xbk.XbkFileName)).Length;
+                    xbkSize += fileSize;
+                    serv.XbkSize = fileSize;
                     xbkCount = xbkCount + 1;
 
                     bgReport.Servers = xbks.Count;

@@ -151,11 +151,13 @@ public class MainWindowTests : IDisposable
     public void LoadCheck_CustomCheck_TakesEveryXbkOfTheFolder_AndReportDecryptsWithTheConfiguredKey()
     {
         string dir = XbkFiles.NewDir();
-        XbkFiles.Zip(Path.Combine(dir, "one.xbk"), XbkFiles.Entries());
-        XbkFiles.Tar(Path.Combine(dir, "two.xbk"), XbkFiles.Entries());
+        string one = XbkFiles.Zip(Path.Combine(dir, "one.xbk"), XbkFiles.Entries());
+        string two = XbkFiles.Tar(Path.Combine(dir, "two.xbk"), XbkFiles.Entries());
         using (frmMain frm = RunCheck(dir, true))
         {
             Assert.Equal(new[] { "one", "two" }, frm.analyzer.Servers.Select(x => x.ServerName));
+            // each server's backup size is that of its own file
+            Assert.Equal(new[] { new FileInfo(one).Length, new FileInfo(two).Length }, frm.analyzer.Servers.Select(x => x.XbkSize));
             string file = Path.Combine(dir, "report.txt");
             frm.SaveLoadReport(file);
             string key = ConfigurationManager.OpenExeConfiguration(typeof(frmMain).Assembly.Location).AppSettings.Settings["EncryptionKey"].Value;
