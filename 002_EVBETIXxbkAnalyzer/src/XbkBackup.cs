@@ -369,6 +369,7 @@ namespace EVBETIX_xbk_Analyzer
 			{
 				tar.UntarFromDir = xbkWorkFolder;
 				tar.NoAbsolutePaths = true;
+				tar.MustMatch = "";
 				// Pattern needs a dot, so entries with no extension are not extracted by this
 				// pass.
 				tar.UntarMatchPattern = "*.*";
@@ -915,13 +916,13 @@ namespace EVBETIX_xbk_Analyzer
 				sizeConfigurationReal = (new FileInfo(xbkWorkFolder + pathConfiguration[0])).Length;
 			}
 			// event
-			else if ( (name.ToLower().Contains("event.db")) || (name.ToLower() == "*.db" && hasEvent == true) )
+			if ( (name.ToLower().Contains("event.db")) || (name.ToLower() == "*.db" && hasEvent == true) )
 			{
 				isExtractedEvent = true;
 				sizeEventReal = (new FileInfo(xbkWorkFolder + pathEvent[0])).Length;
 			}
 			// trend
-			else if ( (name.ToLower().Contains("trend.db")) || (name.ToLower() == "*.db" && hasTrend == true) )
+			if ( (name.ToLower().Contains("trend.db")) || (name.ToLower() == "*.db" && hasTrend == true) )
 			{
 				isExtractedTrend = true;
 				sizeTrendReal = (new FileInfo(xbkWorkFolder + pathTrend[0])).Length;
