@@ -446,9 +446,9 @@ namespace EVBETIX_xbk_Analyzer
 			archiveType = ReadFileHeader();
 			try
 			{
-				// Exceptions from opening, validating or unpacking are caught below and dropped.
-				// Callers detect failure only through tempFileName, or through files that were
-				// never written.
+				// Exceptions from opening, validating or unpacking are caught below; the message
+				// is dropped and tempFileName is cleared. Callers detect failure through
+				// tempFileName, or through files that were never written.
 				if (archiveType == "zip")
 				{
 					zip.OpenZip(xbkWorkFolder + udtFileName);
@@ -471,6 +471,7 @@ namespace EVBETIX_xbk_Analyzer
 			catch (Exception ex)
 			{
 				string extraMessage = ex.Message;
+				tempFileName = "";
 			}
 		}
 
@@ -482,9 +483,8 @@ namespace EVBETIX_xbk_Analyzer
 					// Write Zip
 					ExtractFile();
 					// This runs only if an entry was found. A fresh instance has tempFileName
-					// null, not "", so that case still enters this block, and the File calls then
-					// throw on the null path.
-					if (tempFileName != "")
+					// null, not "", so both cases are skipped.
+					if (!string.IsNullOrEmpty(tempFileName))
 					{
 						if (evbetixType == "lon.devicetemplates.EmptyXenta" || evbetixType == "lon2.devicetemplates.EmptyXenta")
 						{
