@@ -84,6 +84,35 @@ public class FrmBaseTests
   }
 
   [Fact]
+  public void ShortOrUnusualLacNetTelegramsAndZeroPaddedAddressesDoNotStopTheParse()
+  {
+    string[] data = {
+      "62 00 03 41 42 43", "62 00 80 01 02", "63 80 01 02", "65 80 01", "65 00 05",
+      "A0 82 00 00 00 03 00 07 E8 03 05 8A 1E 00 0A", "B2 01 07 E8 03 05 8A 1E 00", "E0 00 01 00 00",
+      "E1 0A" + string.Concat(Enumerable.Repeat(" 80 01 02 03 04 05", 10)) };
+    string log = string.Concat(data.Select((d, i) => string.Format(
+      Head + "3.{0:000} ~38360144: nsp.pin.lon.comm.Log [MSG {1}] [AP [23] [T0000000000{0:000} [00/005] {2}\n", i, i == 1 || i == 4 || i == 7 ? "<-" : "->", d)));
+    string box = null;
+    var timer = new Timer { Interval = 100 };
+    timer.Tick += (s, e) =>
+    {
+      Form b = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Visible && x.GetType().Name == "MessageBoxForm");
+      if (b != null) { box = b.Text; b.Close(); }
+    };
+    timer.Start();
+    using (var f = Open(log))
+    {
+      timer.Dispose();
+      Assert.Null(box);
+      Assert.Equal(Enumerable.Repeat("[000/005]", data.Length), Column(f, "Device"));
+      string[] content = Column(f, "Content");
+      Assert.Equal("ABC", content[0]);
+      Assert.EndsWith("Time: 2024-03-05 10:30:00 DST: 1 - Data: unknown", content[5]);
+      Assert.StartsWith("Read 10 public signals: ", content[8]);
+    }
+  }
+
+  [Fact]
   public void ProgramIdGivesManufacturerOrDeviceName()
   {
     string pin = Head + "1.712 ~38360144: nsp.pin.lon.comm.Log [CRQ ->] [ND [7F] [T0000000000001 [01/0{0}] 01 02 03 04 05 06 {1}\n";

@@ -341,13 +341,13 @@ namespace EVBETIX
                     {
                         // Leading zeros are stripped before conversion. A plain "0" is left as is
                         // so that it still converts to 0.
-                        sub = sub.TrimStart(new char[]{'0'});
+                        sub = sub.TrimStart(new char[]{'0'}).PadLeft(1, '0');
                     }
 
                     string nod = adr.Split('/')[1];
                     if (nod != "0")
                     {
-                        nod = nod.TrimStart(new char[] { '0' });
+                        nod = nod.TrimStart(new char[] { '0' }).PadLeft(1, '0');
                     }
 
                     lwt.Subnet = Convert.ToInt16(sub);
@@ -712,7 +712,7 @@ namespace EVBETIX
                             int nameLength = Convert.ToInt16(lwt.DataNoSpaces.Substring(4, 2), 16);
                             lwt.Content = HexStringToString(lwt.DataNoSpaces.Substring(6, nameLength * 2));
                         }
-                        else if (lwt.DataNoSpaces.Length >= 8 && lwt.Direction == "Rx")
+                        else if (lwt.DataNoSpaces.Length >= 14 && lwt.Direction == "Rx")
                         {
                             int intLobjId1 = Convert.ToInt16(lwt.DataNoSpaces.Substring(4, 2), 16);
                             int intLobjId2 = Convert.ToInt16(lwt.DataNoSpaces.Substring(6, 2), 16);
@@ -723,7 +723,7 @@ namespace EVBETIX
                         break;
                     case "63":
                         lwt.Information = "LacNet [63] Read Value";
-                        if (lwt.DataNoSpaces.Length >= 6 && lwt.Direction == "Tx")
+                        if (lwt.DataNoSpaces.Length >= 12 && lwt.Direction == "Tx")
                         {
                             // The first two bytes of an object id select its kind in LObjId. The
                             // full 5-byte id (10 hex characters) is passed along for the index
@@ -807,14 +807,14 @@ namespace EVBETIX
 
                         // The request is only decoded when the object id starts with the hex digit
                         // 8, meaning the first id byte is 0x80 or higher.
-                        if (lwt.DataNoSpaces.Length >= 6 && lwt.Direction == "Tx" && lwt.DataNoSpaces.Substring(2, 1) == "8")
+                        if (lwt.DataNoSpaces.Length >= 12 && lwt.Direction == "Tx" && lwt.DataNoSpaces.Substring(2, 1) == "8")
                         {
                             int intLobjId1 = Convert.ToInt16(lwt.DataNoSpaces.Substring(2, 2), 16);
                             int intLobjId2 = Convert.ToInt16(lwt.DataNoSpaces.Substring(4, 2), 16);
 
                             lwt.Content = LObjId(intLobjId1, intLobjId2, lwt.DataNoSpaces.Substring(2, 10));
                         }
-                        else if (lwt.DataNoSpaces.Length >= 6 && lwt.Direction == "Rx" && lwt.DataNoSpaces.Substring(2, 2) == "00")
+                        else if (lwt.DataNoSpaces.Length >= 8 && lwt.Direction == "Rx" && lwt.DataNoSpaces.Substring(2, 2) == "00")
                         {
                             lwt.Content = "Type: " + LObjIdDataType010508(lwt.DataNoSpaces.Substring(4, 2)) + " - Override: ";
                             if (lwt.DataNoSpaces.Substring(7, 1) == "0")
@@ -938,7 +938,7 @@ namespace EVBETIX
                                           LObjId(intLobjId1, intLobjId2, lwt.DataNoSpaces.Substring(2, 10))
                                           + " - Event: " + Event(Convert.ToInt32(lwt.DataNoSpaces.Substring(12, 2), 16))
                                           + " - Time: " + TimeFromB0(lwt.DataNoSpaces.Substring(14, 14))
-                                          + " - Data: " + EventDataTag(Convert.ToInt32(lwt.DataNoSpaces.Substring(28, 2)));
+                                          + " - Data: " + EventDataTag(Convert.ToInt32(lwt.DataNoSpaces.Substring(28, 2), 16));
                         }
                         break;
                     case "A1":
@@ -952,7 +952,7 @@ namespace EVBETIX
                                           LObjId(intLobjId1, intLobjId2, lwt.DataNoSpaces.Substring(2, 10))
                                           + " - Event: " + Event(Convert.ToInt32(lwt.DataNoSpaces.Substring(12, 2), 16))
                                           + " - Time: " + TimeFromB0(lwt.DataNoSpaces.Substring(14, 14))
-                                          + " - Data: " + EventDataTag(Convert.ToInt32(lwt.DataNoSpaces.Substring(28, 2)));
+                                          + " - Data: " + EventDataTag(Convert.ToInt32(lwt.DataNoSpaces.Substring(28, 2), 16));
                         }
                         break;
                     case "A2":
@@ -996,17 +996,17 @@ namespace EVBETIX
                         break;
                     case "B2":
                         lwt.Information = "LacNet [B2] Set Time Data";
-                        if (lwt.DataNoSpaces.Length < 18)
+                        if (lwt.DataNoSpaces.Length < 38)
                         {
                             break;
                         }
                         // TimeFromB2 needs at least 36 hex characters from this point. The length
-                        // check here only guarantees 16.
+                        // check here guarantees them.
                         lwt.Content = TimeFromB2(lwt.DataNoSpaces.Substring(2));
                         break;
                     case "B3":
                         lwt.Information = "LacNet [B3] Get Time Data";
-                        if (lwt.DataNoSpaces.Length < 18)
+                        if (lwt.DataNoSpaces.Length < 40)
                         {
                             break;
                         }
@@ -1087,7 +1087,7 @@ namespace EVBETIX
                                 lwt.Content = "Completion Event Failure";
                                 break;
                             }
-                            if (lwt.DataNoSpaces.Length <= 4)
+                            if (lwt.DataNoSpaces.Length < 18)
                             {
                                 break;
                             }
@@ -1125,9 +1125,9 @@ namespace EVBETIX
                         {
                             break;
                         }
-                        // The count is the low digit of byte 1, read as a decimal digit, so it
-                        // only covers up to 9 values.
-                        int valueCount = Convert.ToInt16(lwt.DataNoSpaces.Substring(3, 1));
+                        // The count is the low digit of byte 1, read as a hex digit, so it
+                        // covers up to 15 values.
+                        int valueCount = Convert.ToInt16(lwt.DataNoSpaces.Substring(3, 1), 16);
                         if (lwt.Direction == "Tx")
                         {
                             lwt.Content = "Read " + valueCount + " public signals: ";
