@@ -249,7 +249,7 @@ namespace Transmutt
                 while (num3 < str.Length && num2 > -1)
                 {
                     num2 = str.IndexOf('.', num3);
-                    if (num2 == -1)
+                    if (num2 == -1 || (str.IndexOf(';', num3) != -1 && num2 > str.IndexOf(';', num3)))
                     {
                         break;
                     }
