@@ -60,12 +60,12 @@ namespace Transmutt
             bool flag = false;
             int k;
             // Starting at 1 skips the header line. Stopping at Length-2 skips the last line, which
-            // is empty when the file ends with a newline. If the output has fewer lines, indexing
-            // file2Array throws.
+            // is empty when the file ends with a newline. If the output has fewer lines, the
+            // missing lines are compared as empty.
             for (k = 1; endOfFile > checked(k + 1); k++)
             {
                 string line1 = file1Array[k];
-                string line2 = file2Array[k];
+                string line2 = k < file2Array.Length ? file2Array[k] : string.Empty;
                 // Only lines that differ as whole strings are checked cell by cell. '|=' keeps a
                 // failure once one is found.
                 if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(line1, line2, false) != 0) flag |= Conversions.ToBoolean(compareLineElements(line1, line2, k));
@@ -94,7 +94,7 @@ namespace Transmutt
             for (k = 1; endOfLine > (k + 1); k++)
             {
                 string element1 = file1Elements[k];
-                string element2 = file2Elements[k];
+                string element2 = k < file2Elements.Length ? file2Elements[k] : string.Empty;
 
                 // A difference is ignored when the converted cell holds "ES_02001" or "FSG", since
                 // those are the converted addresses.
