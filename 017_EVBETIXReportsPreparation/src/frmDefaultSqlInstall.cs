@@ -446,6 +446,7 @@ namespace EVBETIX_Reports_Preparation
             }
             catch (Exception ex)
             {
+                MessageBox.Show(ex.Message, "EVBETIX Reports Preparation", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
     }
