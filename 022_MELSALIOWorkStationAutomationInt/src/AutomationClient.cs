@@ -1160,9 +1160,10 @@ namespace MELSALIO.WorkStation.Automation.Interface
         private static String Format(String format, params Object[] args)
         {
             // A null or whitespace format yields an empty string, so a log with no prefix shows
-            // just the result message.
+            // just the result message. Text without arguments is taken as it is, so braces in it
+            // stay.
             return !String.IsNullOrWhiteSpace(format)
-                ? String.Format(CultureInfo.InvariantCulture, format, args)
+                ? (args.Length == 0 ? format : String.Format(CultureInfo.InvariantCulture, format, args))
                 : String.Empty;
         }
 

@@ -104,6 +104,10 @@ namespace AutomationClientTests
             var client = NewClient();
             client.SetPath(Path.GetTempPath());
             Assert.Contains("could not be found on specified location", client.Open(HostingType.InProcCurrentAppDomain).Message);
+            // a path with braces is logged as it is
+            client.SetPath(Path.Combine(Path.GetTempPath(), "{0}"));
+            Assert.Contains("could not be found on specified location", client.Open(HostingType.InProcCurrentAppDomain).Message);
+            Assert.Contains(log, e => e.Failed && e.Message.Contains("{0}"));
             foreach (var old in new[] { new Version(1, 6, 9), new Version(0, 9) })
             {
                 var result = NewClient().Open(HostingType.InProcCurrentAppDomain, versionOfStruxureWare: old);
