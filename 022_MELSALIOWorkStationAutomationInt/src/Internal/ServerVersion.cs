@@ -203,7 +203,7 @@ namespace MELSALIO.WorkStation.Automation.Interface.Internal
                 request.ContentLength = 0;
                 request.ConnectionGroupName = "csp";
                 request.CookieContainer = new CookieContainer();
-                request.Timeout = -1;
+                request.Timeout = 100000;
                 request.KeepAlive = false;
                 request.AllowWriteStreamBuffering = false;
 #pragma warning disable S4423
