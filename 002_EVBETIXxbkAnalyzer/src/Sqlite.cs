@@ -524,9 +524,8 @@ namespace EVBETIX_xbk_Analyzer
             if (db == null || db.State != System.Data.ConnectionState.Open)
             {
                 // FailIfMissing makes a wrong path throw instead of silently creating an empty
-                // database that every check would then pass. WAL is the journal mode requested for
-                // this connection.
-                db = new SQLiteConnection("DataSource=" + dbName + ";FailIfMissing=True;Journal Mode=WAL");
+                // database that every check would then pass.
+                db = new SQLiteConnection("DataSource=" + dbName + ";FailIfMissing=True");
                 db.Open();
             }
         }

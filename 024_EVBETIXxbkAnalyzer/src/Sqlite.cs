@@ -235,7 +235,7 @@ namespace EVBETIX_xbk_Analyzer
             {
                 // FailIfMissing makes a wrong path throw SQLiteException, which both callers
                 // catch, instead of creating a new empty database file.
-                db = new SQLiteConnection("DataSource=" + dbName + ";FailIfMissing=True;Journal Mode=WAL");
+                db = new SQLiteConnection("DataSource=" + dbName + ";FailIfMissing=True");
                 db.Open();
             }
         }

@@ -67,6 +67,10 @@ public class ToolWindowTests : IDisposable
         TextBox cfg = Field<TextBox>(frm, "txtCnfg"), evt = Field<TextBox>(frm, "txtEvt"), trd = Field<TextBox>(frm, "txtTrend");
         XbkFiles.Pump(() => trd.Text.StartsWith("OK") && evt.Text.StartsWith("OK") && !cfg.Text.Contains("..."));
         Assert.StartsWith("OK - Size: ", cfg.Text);
+        // the database is read in its own journal mode, not switched to WAL
+        ToolTip tip = Field<ToolTip>(frm, "ttInfo");
+        XbkFiles.Pump(() => tip.GetToolTip(cfg).Contains("Journal Mode"));
+        Assert.Contains("Journal Mode: delete", tip.GetToolTip(cfg));
         main.Close();
 
         frm = Open(bad, 0, out main);
