@@ -252,9 +252,10 @@ namespace EVBETIX_xbk_Analyzer
             }
             catch (Exception ex)
             {
-                // Any failure while reading ends the worker without a final report, so the status
-                // label keeps the last message it received.
+                // Any failure while reading ends the worker without a final report. The error is
+                // passed on to the completion handler, which shows it.
                 Console.WriteLine(ex.Message);
+                throw;
             }
         }
 
@@ -420,6 +421,7 @@ namespace EVBETIX_xbk_Analyzer
         {
             if (e.Error != null)
             {
+                lblStatus.Text = "Error reading database...";
                 MessageBox.Show(e.Error.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             else if (e.Cancelled == true)
