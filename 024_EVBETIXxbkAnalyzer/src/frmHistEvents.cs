@@ -349,10 +349,11 @@ namespace EVBETIX_xbk_Analyzer
             }
             catch (Exception ex)
             {
-                // Exceptions are caught here, so RunWorkerCompleted sees no Error for them and
-                // rebuilds the grid from whatever ds and dt already hold.
+                // Exceptions are logged here and passed on, so RunWorkerCompleted sees them as
+                // Error and does not rebuild the grid.
                 Console.WriteLine(ex.Message);
                 Console.WriteLine(ex.StackTrace);
+                throw;
             }
         }
         private void bgWork_ProgressChanged(object sender, ProgressChangedEventArgs e)
@@ -365,10 +366,13 @@ namespace EVBETIX_xbk_Analyzer
         }
         private void bgWorkEvt_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            // After an error or cancellation the menus stay disabled, because enblDsabl(true) is
-            // only reached on normal completion.
+            // After a cancellation the menus stay disabled, because enblDsabl(true) is only
+            // reached on normal completion or after an error.
             if (e.Error != null)
             {
+                lblStatus.Text = "Error reading database - " + e.Error.Message;
+                cleanUp((int)Frm.Databases.Events);
+                enblDsabl(true);
                 MessageBox.Show(e.Error.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return;
             }
