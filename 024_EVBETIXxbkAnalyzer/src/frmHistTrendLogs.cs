@@ -591,7 +591,7 @@ namespace EVBETIX_xbk_Analyzer
 
             cleanUp(1);
 
-            if (p.Count > 0)
+            if (p != null && p.Count > 0)
             {
                 foreach (EvbetixPropertyDb log in p)
                 {

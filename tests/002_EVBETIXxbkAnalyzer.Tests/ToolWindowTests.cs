@@ -266,6 +266,21 @@ public class HistoryWindowTests : IDisposable
     }
 
     [Fact]
+    public void TrendLogViewer_SplitTrendDatabaseIsReportedNotRead()
+    {
+        Dictionary<string, byte[]> e = XbkFiles.Entries();
+        e["db/trend.db.1"] = new byte[16];
+        frmMain main;
+        Form frm = ToolWindowTests.Open(XbkFiles.Zip(Path.Combine(XbkFiles.NewDir(), "split.xbk"), e), 4, out main);
+        ToolStripStatusLabel status = ToolWindowTests.Field<ToolStripStatusLabel>(frm, "lblStatus");
+        XbkFiles.Pump(() => !ToolWindowTests.Field<AbortableBackgroundWorker>(frm, "bgWorkCfg").IsBusy && status.Text.StartsWith("Db split in 2 files"));
+        // the window is done with the list: it has none, and it went through to the end
+        Assert.Equal(0, Grid(frm, "dgv").Rows.Count);
+        Assert.False(ToolWindowTests.Field<bool>(frm, "working"));
+        main.Close();
+    }
+
+    [Fact]
     public void TrendLogViewer_ListsLogs_ShowsSamples_FilterTimeZoneAndExport()
     {
         string dir = XbkFiles.NewDir();
