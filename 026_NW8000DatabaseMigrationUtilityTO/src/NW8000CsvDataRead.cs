@@ -116,7 +116,10 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                         }
 
                         // Capture descriptor into table
-                        values[10] = captureBlock;
+                        if (values.Length > 10)
+                        {
+                            values[10] = captureBlock;
+                        }
                         
                         // Add row
                         myData.Rows.Add(values);
@@ -169,6 +172,11 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     {
                         // Add item to column
                         myData.Columns.Add(header, typeof(System.String));
+                    }
+                    else
+                    {
+                        // Keep one column per item, using a default column name
+                        myData.Columns.Add(string.Empty, typeof(System.String));
                     }
                 }
             }
@@ -223,7 +231,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     }
 
                     // Check for rows
-                    if (rowArray.Count > 1)
+                    if (rowArray.Count > 1 || !this.EOS)
                     {
                         // Array of string from string collection
                         return (string[])rowArray.ToArray(typeof(string));
