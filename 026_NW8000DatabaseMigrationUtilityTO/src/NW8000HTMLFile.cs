@@ -362,7 +362,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             // The cell writers have no 9-column cap, so Value and CW need Columns entries.
             for (int c = 0; c < Columns; c++)
             {
-                HTMLWrite.Write("<TD style=\"FONT-SIZE:10px\" style=\"WORD-BREAK:BREAK-ALL\" WIDTH=" + CW[c].ToString() + "HEIGHT=12>" + Value[c] + "</TD>");
+                HTMLWrite.Write("<TD style=\"FONT-SIZE:10px;WORD-BREAK:BREAK-ALL\" WIDTH=\"" + CW[c].ToString() + "\" HEIGHT=12>" + Value[c] + "</TD>");
             }
 
             return false;
