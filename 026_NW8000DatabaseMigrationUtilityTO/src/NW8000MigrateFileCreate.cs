@@ -437,7 +437,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                         && (int)dr["IntUnits"] >= 0) {
                     items[3] = "1";
                     items = CaptureAndReportOnUnits(dr, items);
-                    if (!string.IsNullOrEmpty((string)dr["NSPAttribName"])) {
+                    if (!string.IsNullOrEmpty(dr["NSPAttribName"] as string)) {
                         items[1] = (string)dr["NSPAttribName"];
                     } else {
                         items[1] = " ";
@@ -658,7 +658,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                     }
                     items[10] = "7";
                 }
-                if (!string.IsNullOrEmpty((string)dr["NSPAttribName"])) {
+                if (!string.IsNullOrEmpty(dr["NSPAttribName"] as string)) {
                     items[1] = (string)dr["NSPAttribName"];
                 } else {
                     items[1] = " ";
