@@ -487,6 +487,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             // write out feedback if nothing was added to the table
             if (isEmpty)
             {
+                OutFile.CloseTable();
                 OutFile.WriteHeading4("All Blocks were migrated or converted to StruxureWare objects.");
             }
             else
