@@ -275,9 +275,8 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 DataRow[] drc = dt.Select("VType = 'IN_DI'");
                 foreach (DataRow dr in drc)
                 {
-                    // Contains, not equality, so any link whose text includes this table name is
-                    // rewritten.
-                    if (((String)dr["StrValue"]).Contains(objectName))
+                    // Only a link whose part before the "/" equals this table name is rewritten.
+                    if (((String)dr["StrValue"]).Split("/".ToCharArray())[0] == objectName)
                     {
                         // Assumes the link holds a "/" separator; without one, dArray[1] throws.
                         String[] dArray = ((String)dr["StrValue"]).Split("/".ToCharArray());
@@ -299,7 +298,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 DataRow[] drc = dt.Select("VType = 'IN_AI'");
                 foreach (DataRow dr in drc)
                 {
-                    if (((String)dr["StrValue"]).Contains(objectName))
+                    if (((String)dr["StrValue"]).Split("/".ToCharArray())[0] == objectName)
                     {
                         dr["StrValue"] = dtname;
                         dt.AcceptChanges();
@@ -367,7 +366,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
                     foreach (DataTable table in locData)
                     {
-                        if (table.TableName.Contains(arrayName))
+                        if (table.TableName.EndsWith(":" + arrayName, StringComparison.Ordinal))
                         {
                             if (table.TableName.Contains("DPT") || table.TableName.Contains("APT"))
                             {
@@ -408,11 +407,11 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     // poll.
                     reporter.CloseTable();
                     reporter.CloseTable();
+                    reporter.CloseColumnBlank();
+                    reporter.CloseRow();
+                    reporter.CloseTable();
                 }
             }
-            reporter.CloseColumnBlank();
-            reporter.CloseRow();
-            reporter.CloseTable();
         }
 
         //Conversion Line
