@@ -70,6 +70,10 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                         port.HostLogicalName = new String(convert);
                         address += 6;
                         break;
+
+                    default:
+                        address += 6;
+                        break;
                 }
                 groups.Add(port);
             }
