@@ -161,7 +161,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             //has holidays on this schedule
             if (!string.IsNullOrEmpty(OssSchedule.HolidaySchedule))
             {
-                // Any non-empty value goes here. Only values starting "On", "HOLI" or "CALEN"
+                // Any non-empty value goes here. Only values starting "ON", "On", "HOLI" or "CALEN"
                 // produce output; anything else writes nothing.
                 CreateTheExtendSchedule(OssSchedule.HolidaySchedule, writer);
             }
@@ -426,6 +426,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             {
                 // The match is case-sensitive. It writes the holiday occupied/vacancy times for
                 // day numbers 1 to 7.
+                case "ON":
                 case "On":      //this is "ON" HOLI:SCHED:+/test1:+/test2
                     for (int i = 0; i <= 6; i++)
                     {
