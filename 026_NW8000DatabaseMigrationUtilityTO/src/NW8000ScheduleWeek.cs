@@ -178,7 +178,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             int i = 0;
             // j runs one day ahead of i and wraps from 6 back to 0. For example, active day i=6
             // puts its off time at j=0, and active day i=0 puts its off time at j=1.
-            for (int j = 6; i < 7; i++, j++)
+            for (int j = 1; i < 7; i++, j++)
             {
                 if (j > 6)
                 {
