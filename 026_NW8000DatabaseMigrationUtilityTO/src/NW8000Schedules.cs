@@ -253,9 +253,8 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
             foreach (DataTable block in LocData)
             {
-                // Unlike the loader, this cast has no DBNull check, so every block must carry a
-                // boolean Schedule value.
-                if ((bool)block.Rows[0]["Schedule"])
+                // As in the loader, a DBNull Schedule flag counts as not a schedule.
+                if (!DBNull.Value.Equals(block.Rows[0]["Schedule"]) && (bool)block.Rows[0]["Schedule"])
                 {
                     TestAndPopulateConversionObjects(block.TableName, conversionTables);
                 }
