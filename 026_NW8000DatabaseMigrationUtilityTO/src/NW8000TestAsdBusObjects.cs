@@ -34,9 +34,9 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             {
                 int chk_address = (int)check["intValue"];
                 // Checked before the array lookup, which keeps the index inside the 256-entry
-                // table; a negative value is not caught here. An out-of-range address is reset to
+                // table; a negative value is caught here too. An out-of-range address is reset to
                 // 0 and not recorded.
-                if (chk_address > 254)
+                if (chk_address > 254 || chk_address < 0)
                 {
                     check["intValue"] = 0;
                     check["Results1"] = String.Format("{0} was {1}", NW8000MigrationPropertyMessages.ErrorLine(Messages.Issues.ADDRESS_RANGE), chk_address);
