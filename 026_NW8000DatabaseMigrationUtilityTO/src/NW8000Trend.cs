@@ -270,7 +270,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                                     // is under two characters. Otherwise the string wins, falling
                                     // back to DefStrVal when it is empty. "EMPTY" is shown as
                                     // "NA".
-                                    if (((int)dr["IntValue"] > -1) && ((string)dr["StrValue"]).Length < 2)
+                                    if (((int)dr["IntValue"] > -1) && !DBNull.Value.Equals(dr["StrValue"]) && ((string)dr["StrValue"]).Length < 2)
                                     {
                                         item[2] = string.Format(CultureInfo.CurrentCulture, "{0}", (int)dr["IntValue"]);
                                     }
