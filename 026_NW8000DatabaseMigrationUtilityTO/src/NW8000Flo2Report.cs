@@ -167,7 +167,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             outFile.CreateFile(nFilename);
             // string.Format with one argument and no placeholders returns that text unchanged. Any
             // braces in the site name would make it throw FormatException.
-            outFile.WriteHeading1(string.Format(header.gUserInformation));
+            outFile.WriteHeading1(header.gUserInformation);
             // With host 2 and TORRIDOR 5 this gives "Net2:TORRIDOR5:Local".
             outFile.WriteHeading2(string.Format("Net{0}:TORRIDOR{1}:Local", header.GetHost, header.GetTORRIDOR));
 

@@ -70,7 +70,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             BlockDefines blockDefines = new BlockDefines();
 
             myFile.CreateFile(nFilename);
-            myFile.WriteHeading1(string.Format(header.gUserInformation));
+            myFile.WriteHeading1(header.gUserInformation);
             myFile.WriteHeading2(string.Format("Net{0}:TORRIDOR{1}:Local", header.GetHost, header.GetTORRIDOR));
             System.DateTime Time = System.DateTime.Now;
             myFile.WriteHeading2(string.Format("{0:F}", Time));
@@ -78,9 +78,8 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             myFile.NewParagraph();
 
             int reportItems = 0;
-            // Only VeoBlocks 0-9 are reported: the status block plus the first nine tables. The
-            // tenth captured table is never read.
-            for (int i = 0; i < 10; i++)
+            // Every captured VeoBlock is reported: the status block plus all ten tables.
+            for (int i = 0; i < VeoBlocks.Count; i++)
             {
                 bool newTable = true;
                 DataTable useTable = LocateLabelBlock(ProgramBlocks, i);
