@@ -239,7 +239,7 @@ namespace TraceLogAnalysis {
             // IndexOf finds the first occurrence of the plugin text, which could fall inside the
             // timestamp or handle. The +1 skips the separating space.
             int pos = line.IndexOf(plugin);
-            string content = line.Substring(pos + plugin.Length + 1);
+            string content = line.Substring(Math.Min(pos + plugin.Length + 1, line.Length));
             return content;
         }
     }

@@ -35,10 +35,12 @@ public class TraceLogReaderTests {
         string path = Write(
             "2014-03-05 09:24:01.712 ~38360144: Modbus.ReadData field device FD148",
             "2014-03-05 09:24:01.713 ~38360144: Modbus.WriteData field device FD148",
-            "2014-03-05 09:24:01.714 ~38360144: Bacnet.ReadData field device FD148");
+            "2014-03-05 09:24:01.714 ~38360144: Bacnet.ReadData field device FD148",
+            "2014-03-05 09:24:01.715 ~38360144: Modbus.ReadDataWithoutAnyContent");
         var reader = new TraceLogReader(path);
-        Assert.True(reader.ReadTraceLog("Modbus."));
-        Assert.Equal(2, reader.TraceLogLines.Count);
+        Assert.True(reader.ReadTraceLog("Modbus."), reader.LastError);
+        Assert.Equal(3, reader.TraceLogLines.Count);
+        Assert.Equal("", reader.TraceLogLines[2].Content);
     }
 
     [Fact]
