@@ -72,10 +72,9 @@ namespace TGML_XBK_Extractor
                             String typename = rdr.GetString(idxTypeName);
                             String path = rdr.GetString(idxPath);
                             String name = rdr.GetString(idxName); // Not used
-                            // Dictionary.Add throws ArgumentException if two rows share a
-                            // TypeName, so one duplicate type aborts the whole load and leaves
-                            // tgmlDetails partly filled.
-                            tgmlDetails.Add(typename, path);
+                            // If two rows share a TypeName, only the first path read is kept.
+                            if (!tgmlDetails.ContainsKey(typename))
+                                tgmlDetails.Add(typename, path);
                         }
                     }
                 }

@@ -49,10 +49,12 @@ public class EVBETIXDatabaseTests
     }
 
     [Fact]
-    public void TwoInstancesOfOneType_Throw()
+    public void TwoInstancesOfOneType_KeepTheFirstPath()
     {
         string f = ConfigDb(true);
-        Assert.Throws<ArgumentException>(() => new EVBETIXDatabase(f));
+        EVBETIXDatabase db = new EVBETIXDatabase(f);
+        Assert.Equal(2, db.tgmlDetails.Count);
+        Assert.Equal("/ES1/Graphics/G1", db.tgmlDetails["private.Graphic1"]);
         File.Delete(f);
     }
 }
