@@ -105,6 +105,44 @@ public class MigrationTests {
         Assert.Contains("POLL REMOTE Apt: POLL REMOTE ", full);
         Assert.Contains("NAME AI:RAT/AV AInp NET02:TORRIDOR_05:AI:RAT/AV Issue: Link is external to this unit.", full);
         Assert.Contains("Polled block LcmAI:RAT/AV", full);
+
+        // a converted poll takes over only the links to itself, not those to a poll whose name starts alike
+        string path = new Nw8Database()
+            .Block("POLL", "P1").I(5).L(0x020505).R("DI", "X", "DV").B(1).R()
+            .Block("POLL", "P12").I(5).L(0x020300).R("AI", "RAT", "AV").B(0).R()
+            .Block("DO", "FAN1").I(5).B(33).R("POLL", "P12", "PV")
+            .Block("DO", "FAN2").I(5).B(33).R("POLL", "P1", "PV").Save();
+        Assert.Equal("", Migrate(path, out bool result));
+        string xml;
+        using (var zip = ZipFile.OpenRead(Path.ChangeExtension(path, ".zip")))
+        using (var reader = new StreamReader(zip.GetEntry("SITE.XML").Open())) xml = reader.ReadToEnd();
+        Assert.Matches("NAME=\"FAN1\"[^@]*?Application/POLL:P12/PV\"[^@]*NAME=\"FAN2\"[^@]*?Application/DPT:POLL P1/PV\"", xml);
+    }
+
+    [Fact]
+    public void ReportsTakePrintGroupsVeoTablesAndTheSiteTextWhole() {
+        var db = new Nw8Database().Block("AI", "OAT").I(5).B(0).B(1);
+        // the site text holds braces
+        Bytes(db, 316, "SITE {12}");
+        // the first print device has an unknown type, the second names a host
+        db[436] = 3;
+        db[443] = 1;
+        Bytes(db, 444, "HOST2");
+        // an entry in the last of the ten VEO tables
+        Bytes(db, 1818 + 9 * 421, "DO");
+        Bytes(db, 1818 + 9 * 421 + 6, "FAN1");
+        Bytes(db, 1818 + 9 * 421 + 15, "DV");
+        string path = db.Save();
+        Assert.Equal("", Migrate(path, out bool result));
+        using (var zip = ZipFile.OpenRead(Path.ChangeExtension(path, ".zip"))) {
+            Assert.Contains("Print Group#1 Type Host Name Node Address Host Name HOST2 ", Entry(zip, "SITEPrintGroup.htm"));
+            Assert.Contains("DO:FAN1/DV", Entry(zip, "SITEVEO.htm"));
+            Assert.Contains("SITE {12}", Entry(zip, "SITEFlo2.htm"));
+        }
+    }
+
+    static void Bytes(Nw8Database db, int offset, string text) {
+        for (int i = 0; i < text.Length; i++) db[offset + i] = (byte)text[i];
     }
 
     [Fact]
