@@ -3,7 +3,7 @@ using System.Data.SQLite;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using chilkat;
+using Chilkat;
 
 namespace EVBETIX_xbk_Analyzer
 {
