@@ -9,7 +9,7 @@ using System.Windows.Forms;
 using EVBETIX_xbk_Analyzer;
 using Xunit;
 
-/// <summary>Issue 15: the main window opens a backup, runs the load check, shows a server's report and saves the load report.</summary>
+/// <summary>The main window opens a backup, runs the load check, shows a server's report and saves the load report.</summary>
 public class MainWindowTests : IDisposable
 {
     public void Dispose()

@@ -9,7 +9,7 @@ using Microsoft.Win32;
 using EVBETIX_xbk_Analyzer;
 using Xunit;
 
-/// <summary>Issue 16: the five tool windows, each opened from the main window on a loaded backup.</summary>
+/// <summary>The five tool windows, each opened from the main window on a loaded backup.</summary>
 public class ToolWindowTests : IDisposable
 {
     public void Dispose()
