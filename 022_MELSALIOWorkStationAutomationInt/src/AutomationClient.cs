@@ -754,13 +754,13 @@ namespace MELSALIO.WorkStation.Automation.Interface
                 // From MSDN:
                 // WaitHandle.WaitTimeout: 258
                 // The timeout interval elapsed and the wait has ended. No waitHandle was set.
-                if (i == 0x0102)
+                if (i == WaitHandle.WaitTimeout)
                 {
                     return Result.CreateError(ResultStatus.OperationFailed, string.Format("Host process has not initialized itself in {0} seconds. Trying to kill host process {1}.\r\n", WaitForHostInitializeSeconds, this.process.Id));
                 }
 
                 // If we have exited prematurely, make an early termination
-                if (i == 0x01)
+                if (i == HostTerminatedIndex)
                 {
                     return Result.CreateError(ResultStatus.OperationFailed, "Host process terminated unexpectedly.");
                 }
