@@ -10,8 +10,6 @@ using System.Text.RegularExpressions;
 
 using MELSALIO.WorkStation.Automation.Interface.V0.Entities;
 
-using CPM = System.Net.ServicePointManager;
-
 namespace MELSALIO.WorkStation.Automation.Interface.Internal
 {
     internal static class ServerVersion
@@ -68,19 +66,19 @@ namespace MELSALIO.WorkStation.Automation.Interface.Internal
 
         private static Result<Version> TalmeTec190Compatible(bool? useHttp, string ipAddress)
         {
-            var expect100 = CPM.Expect100Continue;
-            var connectionLimit = CPM.DefaultConnectionLimit;
-            var useNagle = CPM.UseNagleAlgorithm;
-            var securityProtocol = CPM.SecurityProtocol;
-            var revoke = CPM.CheckCertificateRevocationList;
+            var expect100 = ServicePointManager.Expect100Continue;
+            var connectionLimit = ServicePointManager.DefaultConnectionLimit;
+            var useNagle = ServicePointManager.UseNagleAlgorithm;
+            var securityProtocol = ServicePointManager.SecurityProtocol;
+            var revoke = ServicePointManager.CheckCertificateRevocationList;
             try
             {
                 FitLastExecutedMethod = "TalmeTec190Compatible(setup)";
-                CPM.Expect100Continue = false;
-                CPM.DefaultConnectionLimit = 10;
-                CPM.UseNagleAlgorithm = false;
-                CPM.SecurityProtocol = SecurityProtocolType.Tls12;
-                CPM.CheckCertificateRevocationList = true;
+                ServicePointManager.Expect100Continue = false;
+                ServicePointManager.DefaultConnectionLimit = 10;
+                ServicePointManager.UseNagleAlgorithm = false;
+                ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
+                ServicePointManager.CheckCertificateRevocationList = true;
                 var result = Result<Version>.CreateError(ResultStatus.CannotDetectVersion, string.Empty);
                 if (useHttp == null || !useHttp.Value)
                 {
@@ -96,11 +94,11 @@ namespace MELSALIO.WorkStation.Automation.Interface.Internal
             }
             finally
             {
-                CPM.Expect100Continue = expect100;
-                CPM.DefaultConnectionLimit = connectionLimit;
-                CPM.UseNagleAlgorithm = useNagle;
-                CPM.SecurityProtocol = securityProtocol;
-                CPM.CheckCertificateRevocationList = revoke;
+                ServicePointManager.Expect100Continue = expect100;
+                ServicePointManager.DefaultConnectionLimit = connectionLimit;
+                ServicePointManager.UseNagleAlgorithm = useNagle;
+                ServicePointManager.SecurityProtocol = securityProtocol;
+                ServicePointManager.CheckCertificateRevocationList = revoke;
             }
         }
 
