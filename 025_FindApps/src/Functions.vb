@@ -628,10 +628,10 @@ Whoops:
             iCount = GetMenuItemCount(pMenu)
 
             If (iCount > 0) Then
-                ' &H1400 is MF_BYPOSITION Or MF_REMOVE. The last item is removed first so that
-                ' position iCount - 2 still names the same item for the second call.
-                RemoveMenu(pMenu, iCount - 1, &H1400)
-                RemoveMenu(pMenu, iCount - 2, &H1400)
+                ' The last item is removed first so that position iCount - 2 still names the same item
+                ' for the second call.
+                RemoveMenu(pMenu, iCount - 1, MF_BYPOSITION Or MF_REMOVE)
+                RemoveMenu(pMenu, iCount - 2, MF_BYPOSITION Or MF_REMOVE)
                 DrawMenuBar(frmForm.Handle)
             End If
         End If
@@ -663,10 +663,10 @@ Whoops:
         ' Only a menu of exactly 7 items is changed. Positions are removed from highest to lowest,
         ' so each removal leaves the lower positions where they were.
         If MenuItemCount = 7 Then
-            RemoveMenu(pMenu, 4, &H1400)
-            RemoveMenu(pMenu, 2, &H1400)
-            RemoveMenu(pMenu, 1, &H1400)
-            RemoveMenu(pMenu, 0, &H1400)
+            RemoveMenu(pMenu, 4, MF_BYPOSITION Or MF_REMOVE)
+            RemoveMenu(pMenu, 2, MF_BYPOSITION Or MF_REMOVE)
+            RemoveMenu(pMenu, 1, MF_BYPOSITION Or MF_REMOVE)
+            RemoveMenu(pMenu, 0, MF_BYPOSITION Or MF_REMOVE)
             DrawMenuBar(frmForm.Handle)
         End If
     End Sub
