@@ -460,14 +460,14 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                 // Digital units are folded into the 0..15 range of outDigitalUnits: 300 becomes 0,
                 // values above 15 drop by 32, and anything negative becomes 0. For example 33
                 // becomes 1, and 20 becomes -12 and then 0.
-                if (unit == 300) {
-                    unit = 0;
+                if (unit == TEST_DIGITAL_UNIT) {
+                    unit = BASE_DIGITAL_UNIT;
                 }
-                if (unit > 15) {
-                    unit -= 32;
+                if (unit > VALID_DIGITAL_UNIT) {
+                    unit -= OFFSET_DIGITAL_UNIT;
                 }
                 if (unit < 0) {
-                    unit = 0;
+                    unit = BASE_DIGITAL_UNIT;
                 }
                 items[9] = outDigitalUnits[unit];
                 items[10] = "8";
@@ -475,7 +475,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                 // Only indices 0..13 of outAnalogueUnits are used. Callers reach here only with
                 // IntUnits >= 0, so the lower bound is already met. Any higher unit gets an empty
                 // unit string.
-                if ((int)dr["IntUnits"] < 14) {
+                if ((int)dr["IntUnits"] < VALID_ANALOG_UNIT) {
                     items[9] = outAnalogueUnits[(int)dr["IntUnits"]];
                 } else {
                     items[9]  = "";
@@ -514,7 +514,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                                 (string)dr["VType"] == "OUT_AV") {
                                 int unit = (int)dr["IntUnits"];
                                 items[4] = "1";
-                                if(unit >= 0 && unit < 14) { // Valid New Units
+                                if(unit >= BASE_ANALOG_UNIT && unit < VALID_ANALOG_UNIT) { // Valid New Units
                                     items[9] = outAnalogueUnits[unit];
                                     items[10] = "7";
                                 }
@@ -574,7 +574,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                             var unit = (int)dr["IntUnits"];
                             items[4] = "1";
                             items[8] = USE_REFERENCE;
-                            if (unit >= 0 && unit < 14) { // unit is analog
+                            if (unit >= BASE_ANALOG_UNIT && unit < VALID_ANALOG_UNIT) { // unit is analog
                                 items[9] = outAnalogueUnits[unit];
                                 items[10] = "7";
                             }
@@ -598,14 +598,14 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                             }
                             // Same digital unit folding as ConfigureDigitalOutputUnits: 300
                             // becomes 0, above 15 subtract 32, then clamp at 0.
-                            if (unit == 300) {
-                                unit = 0;
+                            if (unit == TEST_DIGITAL_UNIT) {
+                                unit = BASE_DIGITAL_UNIT;
                             }
-                            if (unit > 15) {
-                                unit -= 32;
+                            if (unit > VALID_DIGITAL_UNIT) {
+                                unit -= OFFSET_DIGITAL_UNIT;
                             }
                             if (unit < 0) {
-                                unit = 0;
+                                unit = BASE_DIGITAL_UNIT;
                             }
                             items[9] = outDigitalUnits[unit];
                             items[10] = "8";
@@ -651,7 +651,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                 } else {
                     // The >= 0 check at the top of this branch keeps the index non-negative. Units
                     // of 14 and above get an empty unit string.
-                    if ((int)dr["IntUnits"] < 14) {
+                    if ((int)dr["IntUnits"] < VALID_ANALOG_UNIT) {
                         items[9] = outAnalogueUnits[(int)dr["IntUnits"]];
                     } else {
                         items[9] = "";
@@ -678,14 +678,14 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
             // 300 maps to 0 and values above 15 drop by 32, so 40 becomes 8 and 20 is clamped to
             // 0.
             int unit = (int)dr["IntUnits"];
-            if (unit == 300) {
-                unit = 0;
+            if (unit == TEST_DIGITAL_UNIT) {
+                unit = BASE_DIGITAL_UNIT;
             }
-            if (unit > 15) {
-                unit -= 32;
+            if (unit > VALID_DIGITAL_UNIT) {
+                unit -= OFFSET_DIGITAL_UNIT;
             }
             if (unit < 0) {
-                unit = 0;
+                unit = BASE_DIGITAL_UNIT;
             }
             items[9] = outDigitalUnits[unit];
             items[10] = "8";
