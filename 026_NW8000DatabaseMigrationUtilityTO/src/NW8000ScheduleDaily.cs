@@ -61,7 +61,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <returns></returns>
         public override DataTable CreateNSPSchedule()
         {
-            return CreateDigitalSchedule(this, (object)NW8000Schedules.BlockType.Daily);
+            return CreateDigitalSchedule(this, NW8000Schedules.BlockType.Daily);
         }
 
         /// <summary>

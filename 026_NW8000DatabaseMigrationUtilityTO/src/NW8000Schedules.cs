@@ -1251,7 +1251,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
                 // The NoAct select reads its rows from the "SLECT" definitions, while the Disab
                 // select uses the "SlectDv" conversion table.
-                foreach (DataRow dr in (DataRow[])NW8000BlockVariable.GetConversionDefine("SLECT"))
+                foreach (DataRow dr in NW8000BlockVariable.GetConversionDefine("SLECT"))
                 {
                     string[] convertedLines = new string[dr.Table.Columns.Count];
 
@@ -1591,7 +1591,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             dptObject.Rows.Add(newRow);
             dptObject.AcceptChanges();
 
-            foreach (DataRow dr in (DataRow[])NW8000BlockVariable.GetConversionDefine("DPT"))
+            foreach (DataRow dr in NW8000BlockVariable.GetConversionDefine("DPT"))
             {
                 string[] convertedLines = new string[dr.Table.Columns.Count];
                 for (int index = 0; index < dr.Table.Columns.Count; index++)

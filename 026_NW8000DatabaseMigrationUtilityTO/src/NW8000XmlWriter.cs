@@ -162,7 +162,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <inheritdoc />
         public void Dispose()
         {
-            ((IDisposable)this.writer)?.Dispose();
+            this.writer?.Dispose();
         }
 
         private void OpenObject(string type, string name, string description)
