@@ -171,10 +171,9 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             // With host 2 and TORRIDOR 5 this gives "Net2:TORRIDOR5:Local".
             outFile.WriteHeading2(string.Format("Net{0}:TORRIDOR{1}:Local", header.GetHost, header.GetTORRIDOR));
 
-            DateTime Date = DateTime.Now;
             // The "F" format gives the full date and the long time in the current culture, so the
             // heading depends on the machine's regional settings.
-            outFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", Date));
+            outFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", DateTime.Now));
             outFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "Conversion created using version: {0}", header.GetTransitionVersion()));
             outFile.NewParagraph();
         }

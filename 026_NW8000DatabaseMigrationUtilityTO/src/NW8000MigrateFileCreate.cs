@@ -83,8 +83,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
                     // Only the first five folders are opened here. The three network folders are
                     // opened in CheckAndSetCorrectFolder, and only when some table matches them.
                     if (i < 5) {
-                        var s = new[] { nwFolders[i], baseFolderType };
-                        MigrateFile.CreateFolderObject(s[0]);
+                        MigrateFile.CreateFolderObject(nwFolders[i]);
                         folderCreate = true;
                     }
                     CreateObjectsByFolder(nwFolders[i], nw8Data, folderCreate, baseFolderType);

@@ -152,9 +152,8 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             string temp;
 
             // add date
-            DateTime myDateTime = DateTime.Now;
             // "F" is the current culture's full date and long time pattern.
-            OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", myDateTime));
+            OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", DateTime.Now));
 
             // add a line identifying the version of NW8 conversion utility used for this conversion
             OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture,

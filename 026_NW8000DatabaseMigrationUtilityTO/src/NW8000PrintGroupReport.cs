@@ -26,14 +26,11 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             string[] data = new string[3];
             int[] width = new int[] { 200, 200, 200 };
 
-            DateTime rightNow;
-
             OutFile.CreateFile(nFilename);
 
             OutFile.WriteHeading1(header.gUserInformation);
             OutFile.WriteHeading2("NET" + header.GetHost.ToString() + ":TORRIDOR" + header.GetTORRIDOR.ToString() + ":Local");
-            rightNow = DateTime.Now;
-            OutFile.WriteHeading2(string.Format(System.Globalization.CultureInfo.CurrentCulture, "{0:F}", rightNow));
+            OutFile.WriteHeading2(string.Format(System.Globalization.CultureInfo.CurrentCulture, "{0:F}", DateTime.Now));
             OutFile.WriteHeading2(string.Format(System.Globalization.CultureInfo.CurrentCulture, "Conversion created using version: {0}", header.GetTransitionVersion()));
             OutFile.WriteHeading2("Print Group Report");
 

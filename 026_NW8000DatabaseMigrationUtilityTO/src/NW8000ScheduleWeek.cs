@@ -365,26 +365,22 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     case 8:
                         test[0] = this.selectItems[i];
                         test[1] = test[3] = this.ScheduleDisable;
-                        string[] temp8 = this.ScheduleName.Split(":".ToCharArray());
-                        test[4] = this.CheckScheduleDisabled(this.ScheduleDisable, temp8, this.ScheduleName);
+                        test[4] = this.CheckScheduleDisabled(this.ScheduleDisable, this.ScheduleName.Split(":".ToCharArray()), this.ScheduleName);
                         break;
                     case 7:
                         test[0] = this.selectItems[i];
                         test[1] = test[3] = this.ScheduleNotActive;
-                        string[] temp7 = this.ScheduleName.Split(":".ToCharArray());
-                        test[4] = this.CheckScheduleNotActive(this.ScheduleNotActive, temp7, this.ScheduleName);
+                        test[4] = this.CheckScheduleNotActive(this.ScheduleNotActive, this.ScheduleName.Split(":".ToCharArray()), this.ScheduleName);
                         break;
                     case 10:
                         test[0] = this.selectItems[i];
                         test[1] = test[3] = this.WeekScheduleAnalogInputOnValue;
-                        string[] temp10 = this.ScheduleName.Split(":".ToCharArray());
-                        test[4] = this.CheckAndSetWeekScheduleAnalogInputValue(this.WeekScheduleAnalogInputOnValue, temp10, this.ScheduleName);
+                        test[4] = this.CheckAndSetWeekScheduleAnalogInputValue(this.WeekScheduleAnalogInputOnValue, this.ScheduleName.Split(":".ToCharArray()), this.ScheduleName);
                         break;
                     case 11:
                         test[0] = this.selectItems[i];
                         test[1] = test[3] = this.WeekScheduleAnalogInputOffValue;
-                        string[] temp11 = this.ScheduleName.Split(":".ToCharArray());
-                        test[4] = this.CheckAndSetWeekScheduleAnalogInputValue(this.WeekScheduleAnalogInputOffValue, temp11, this.ScheduleName);
+                        test[4] = this.CheckAndSetWeekScheduleAnalogInputValue(this.WeekScheduleAnalogInputOffValue, this.ScheduleName.Split(":".ToCharArray()), this.ScheduleName);
                         break;
                     default:
                         break;

@@ -1970,8 +1970,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <returns></returns>
         protected string SetCurrentYear()
         {
-            DateTime timeCode = DateTime.Now;
-            return timeCode.Year.ToString();
+            return DateTime.Now.Year.ToString();
         }
 
         /// <summary>

@@ -48,8 +48,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion {
             OutFile.WriteHeading1(header.gUserInformation);
             OutFile.WriteHeading2("NET" + header.GetHost + ":TORRIDOR" + header.GetTORRIDOR + ":Local");
 
-            DateTime today = DateTime.Now;
-            OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", today));
+            OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "{0:F}", DateTime.Now));
             OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "Conversion created using version: {0}", header.GetTransitionVersion())); 
             OutFile.WriteHeading2(string.Format(CultureInfo.CurrentCulture, "Total Blocks = {0}", BlockCount));
 

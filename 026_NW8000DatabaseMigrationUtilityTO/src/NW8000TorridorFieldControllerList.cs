@@ -238,8 +238,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 }
                 else
                 {
-                    string tmp = NameRepair((string)sgrp["StrValue"]);
-                    TableReport[1] = string.Format(CultureInfo.CurrentCulture, "{0}", tmp);
+                    TableReport[1] = string.Format(CultureInfo.CurrentCulture, "{0}", NameRepair((string)sgrp["StrValue"]));
                     // The returned type is IntValue + 1. An IntValue of 0 gives 1.
                     floTypeOut = (int)sgrp["IntValue"] + 1;
                 }

@@ -72,8 +72,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             myFile.CreateFile(nFilename);
             myFile.WriteHeading1(header.gUserInformation);
             myFile.WriteHeading2(string.Format("Net{0}:TORRIDOR{1}:Local", header.GetHost, header.GetTORRIDOR));
-            System.DateTime Time = System.DateTime.Now;
-            myFile.WriteHeading2(string.Format("{0:F}", Time));
+            myFile.WriteHeading2(string.Format("{0:F}", System.DateTime.Now));
             myFile.WriteHeading2(string.Format("Conversion created using version: {0}", header.GetTransitionVersion()));
             myFile.NewParagraph();
 
@@ -96,17 +95,9 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     // does not affect the values that are read.
                     ClearTheArrays(blockDefines.BlockType, blockDefines.blockAttrib, blockDefines.blockName);
 
-                    int kj;
-                    blockDefines.BlockType = DoCopyBlockType(locBytes, j, out kj);
-                    j = kj;
-
-                    int kaj;
-                    blockDefines.blockName = DoCopyBlockName(locBytes, j, out kaj);
-                    j = kaj;
-
-                    int kl;
-                    blockDefines.blockAttrib = DoCopyBlockAttrib(locBytes, j, out kl);
-                    j = kl;
+                    blockDefines.BlockType = DoCopyBlockType(locBytes, j, out j);
+                    blockDefines.blockName = DoCopyBlockName(locBytes, j, out j);
+                    blockDefines.blockAttrib = DoCopyBlockAttrib(locBytes, j, out j);
 
                     // An entry whose type starts with 'N' or with NUL is treated as unused. It
                     // still advances itemLocation, so the label rows stay aligned by slot.
