@@ -182,21 +182,18 @@ namespace TraceLogAnalysis {
             if (isPortLog) {
                 if (dateString.IndexOf(">") == 24 || dateString.IndexOf("<") == 24) {
                     dateString = dateString.Substring(0, 23);
-                    DateTime dateValue = DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture);
-                    return dateValue;
+                    return DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture);
                 }
                 else if (dateString.IndexOf(">") == 55 || dateString.IndexOf("<") == 55) {
                     dateString = dateString.Substring(0, 30);
-                    DateTime dateValue = DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.ffffff UTC", System.Globalization.CultureInfo.InvariantCulture);
-                    return dateValue;
+                    return DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.ffffff UTC", System.Globalization.CultureInfo.InvariantCulture);
                 }
                 // A port line whose mark is at neither offset gets DateTime.MinValue. ParsableLine
                 // lets such lines through when the other mark sits at a known offset.
                 return new DateTime();
             }
             dateString = dateString.Substring(0, 23);
-            DateTime returnValue = DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture);
-            return returnValue;
+            return DateTime.ParseExact(dateString, "yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture);
         }
         private string GetHandle(string line) {
             if (isPortLog){
@@ -239,8 +236,7 @@ namespace TraceLogAnalysis {
             // IndexOf finds the first occurrence of the plugin text, which could fall inside the
             // timestamp or handle. The +1 skips the separating space.
             int pos = line.IndexOf(plugin);
-            string content = line.Substring(Math.Min(pos + plugin.Length + 1, line.Length));
-            return content;
+            return line.Substring(Math.Min(pos + plugin.Length + 1, line.Length));
         }
     }
 }
