@@ -972,8 +972,6 @@ namespace DordeRen
           throw new Exception("#ParseLines#\n\n" + lw.LastError);
         }
 
-        int count = lw.LonWorksTelegrams.Count();
-
         this.SetDevices();
 
         this.RenderResult();

@@ -649,7 +649,7 @@ namespace EVBETIX
                             lwt.DeviceVersion = lwt.DataNoSpaces.Substring(7, 1) + "." + lwt.DataNoSpaces.Substring(8, 2) + "-" + lwt.DataNoSpaces.Substring(10, 2);
                             lwt.DeviceHardware = lwt.DataNoSpaces.Substring(13, 1) + "." + lwt.DataNoSpaces.Substring(14, 2) + "-" + lwt.DataNoSpaces.Substring(16, 2);
                             // The type byte is parsed as hex and looked up in XentaType.
-                            lwt.DeviceType = XentaType(Convert.ToInt16(lwt.DataNoSpaces.Substring(4, 2), 16)).ToString();
+                            lwt.DeviceType = XentaType(Convert.ToInt16(lwt.DataNoSpaces.Substring(4, 2), 16));
                             lwt.Content = "Type: " + lwt.DeviceType + " - SW: " + lwt.DeviceVersion + " - HW: " + lwt.DeviceHardware;
                         }
                         break;
@@ -1988,7 +1988,7 @@ namespace EVBETIX
                 string strOffset = Convert.ToInt32(strHex.Substring(30, 2), 16).ToString();
                 string strGmtOffset = Convert.ToInt32(strHex.Substring(32, 4), 16).ToString();
 
-                return ("DST Mode: " + strDstMode + " - On time: " + strTimeOn + " - Off time: " + strTimeOff + " - Offset: " + strOffset).ToString();
+                return "DST Mode: " + strDstMode + " - On time: " + strTimeOn + " - Off time: " + strTimeOff + " - Offset: " + strOffset;
             }
 
             private static string DstMode(int mode)
