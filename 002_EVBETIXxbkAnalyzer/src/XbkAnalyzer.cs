@@ -111,8 +111,7 @@ namespace EVBETIX_xbk_Analyzer
                         serverName = Path.GetFileName(Path.GetDirectoryName(xbk.XbkFileName));
                     }
                     serv.ServerName = serverName;
-                    string xbkName = Path.GetFileName(xbk.XbkFileName);
-                    serv.XbkName = xbkName;
+                    serv.XbkName = Path.GetFileName(xbk.XbkFileName);
                     
                     // xbkSize is a running total over all archives, while each server's XbkSize
                     // is the size of its own file. Files of 10 MB and 5 MB give 10 MB,

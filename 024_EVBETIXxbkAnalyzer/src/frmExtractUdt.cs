@@ -487,8 +487,7 @@ namespace EVBETIX_xbk_Analyzer
 				lblStatus.Text = "Rendering result...";
 				Refresh();
 
-				DataView view = dt.DefaultView;
-				bs.DataSource = view;
+				bs.DataSource = dt.DefaultView;
 				SetFilter();
 				dgv.DataSource = bs;
 				ResizeDataGrid();
@@ -685,8 +684,7 @@ namespace EVBETIX_xbk_Analyzer
 		public static byte[] ImageToByte(Image x)
 		{
 			ImageConverter converter = new ImageConverter();
-			byte[] xByte = (byte[])converter.ConvertTo(x, typeof(byte[]));
-			return xByte;
+			return (byte[])converter.ConvertTo(x, typeof(byte[]));
 		}
 
 

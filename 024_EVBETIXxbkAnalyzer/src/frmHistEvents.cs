@@ -112,7 +112,7 @@ namespace EVBETIX_xbk_Analyzer
 
                 graphics.FillRectangle(grad, rectangle);
                 graphics.Dispose();
-                (grad as System.Drawing.Drawing2D.LinearGradientBrush).Dispose();
+                grad.Dispose();
                 BackgroundImage = bitmap;
             }
             catch (Exception ex)
