@@ -127,7 +127,7 @@ Public Class baseForm
             ' AllowHexSpecifier takes bare hex digits with no 0x prefix. Any other character
             ' throws FormatException, which is not caught here, so the click ends before any
             ' registry write.
-            nValue = CType(Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            nValue = Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultAccPerm(nStndx \ 2) = nValue
         Next
 
@@ -137,7 +137,7 @@ Public Class baseForm
         Dim n2Value As Byte
         For n2Stndx As Integer = i2 To DefaultLaunchPermission.Length - 3 Step 2
             s2SubValue = DefaultLaunchPermission.Substring(n2Stndx, 2)
-            n2Value = CType(Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n2Value = Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultLaunchPerm(n2Stndx \ 2) = n2Value
         Next
 
@@ -147,7 +147,7 @@ Public Class baseForm
         Dim n3Value As Byte
         For n3Stndx As Integer = i3 To MachineAccessRestriction.Length - 3 Step 2
             s3SubValue = MachineAccessRestriction.Substring(n3Stndx, 2)
-            n3Value = CType(Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n3Value = Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineAccRestr(n3Stndx \ 2) = n3Value
         Next
 
@@ -157,7 +157,7 @@ Public Class baseForm
         Dim n4Value As Byte
         For n4Stndx As Integer = i4 To MachineLaunchRestriction.Length - 3 Step 2
             s4SubValue = MachineLaunchRestriction.Substring(n4Stndx, 2)
-            n4Value = CType(Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n4Value = Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineLaunchRestr(n4Stndx \ 2) = n4Value
         Next
 
@@ -197,7 +197,7 @@ Public Class baseForm
         Dim nValue As Byte
         For nStndx As Integer = i1 To AccessPermission.Length - 3 Step 2
             sSubValue = AccessPermission.Substring(nStndx, 2)
-            nValue = CType(Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            nValue = Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrAccPerm(nStndx \ 2) = nValue
         Next
 
@@ -207,7 +207,7 @@ Public Class baseForm
         Dim n2Value As Byte
         For n2Stndx As Integer = i2 To LaunchPermission.Length - 3 Step 2
             s2SubValue = LaunchPermission.Substring(n2Stndx, 2)
-            n2Value = CType(Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n2Value = Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrLaunchPerm(n2Stndx \ 2) = n2Value
         Next
 
@@ -217,7 +217,7 @@ Public Class baseForm
         Dim n3Value As Byte
         For n3Stndx As Integer = i3 To DefaultAccessPermission.Length - 3 Step 2
             s3SubValue = DefaultAccessPermission.Substring(n3Stndx, 2)
-            n3Value = CType(Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n3Value = Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultAccPerm(n3Stndx \ 2) = n3Value
         Next
 
@@ -227,7 +227,7 @@ Public Class baseForm
         Dim n4Value As Byte
         For n4Stndx As Integer = i4 To DefaultLaunchPermission.Length - 3 Step 2
             s4SubValue = DefaultLaunchPermission.Substring(n4Stndx, 2)
-            n4Value = CType(Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n4Value = Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultLaunchPerm(n4Stndx \ 2) = n4Value
         Next
 
@@ -237,7 +237,7 @@ Public Class baseForm
         Dim n5Value As Byte
         For n5Stndx As Integer = i5 To MachineAccessRestriction.Length - 3 Step 2
             s5SubValue = MachineAccessRestriction.Substring(n5Stndx, 2)
-            n5Value = CType(Byte.Parse(s5SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n5Value = Byte.Parse(s5SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineAccRestr(n5Stndx \ 2) = n5Value
         Next
 
@@ -247,7 +247,7 @@ Public Class baseForm
         Dim n6Value As Byte
         For n6Stndx As Integer = i6 To MachineLaunchRestriction.Length - 3 Step 2
             s6SubValue = MachineLaunchRestriction.Substring(n6Stndx, 2)
-            n6Value = CType(Byte.Parse(s6SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n6Value = Byte.Parse(s6SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineLaunchRestr(n6Stndx \ 2) = n6Value
         Next
 
@@ -301,7 +301,7 @@ Public Class baseForm
         Dim nValue As Byte
         For nStndx As Integer = i1 To AccessPermission.Length - 3 Step 2
             sSubValue = AccessPermission.Substring(nStndx, 2)
-            nValue = CType(Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            nValue = Byte.Parse(sSubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrAccPerm(nStndx \ 2) = nValue
         Next
 
@@ -311,7 +311,7 @@ Public Class baseForm
         Dim n2Value As Byte
         For n2Stndx As Integer = i2 To LaunchPermission.Length - 3 Step 2
             s2SubValue = LaunchPermission.Substring(n2Stndx, 2)
-            n2Value = CType(Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n2Value = Byte.Parse(s2SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrLaunchPerm(n2Stndx \ 2) = n2Value
         Next
 
@@ -321,7 +321,7 @@ Public Class baseForm
         Dim n3Value As Byte
         For n3Stndx As Integer = i3 To DefaultAccessPermission.Length - 3 Step 2
             s3SubValue = DefaultAccessPermission.Substring(n3Stndx, 2)
-            n3Value = CType(Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n3Value = Byte.Parse(s3SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultAccPerm(n3Stndx \ 2) = n3Value
         Next
 
@@ -331,7 +331,7 @@ Public Class baseForm
         Dim n4Value As Byte
         For n4Stndx As Integer = i4 To DefaultLaunchPermission.Length - 3 Step 2
             s4SubValue = DefaultLaunchPermission.Substring(n4Stndx, 2)
-            n4Value = CType(Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n4Value = Byte.Parse(s4SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrDefaultLaunchPerm(n4Stndx \ 2) = n4Value
         Next
 
@@ -341,7 +341,7 @@ Public Class baseForm
         Dim n5Value As Byte
         For n5Stndx As Integer = i5 To MachineAccessRestriction.Length - 3 Step 2
             s5SubValue = MachineAccessRestriction.Substring(n5Stndx, 2)
-            n5Value = CType(Byte.Parse(s5SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n5Value = Byte.Parse(s5SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineAccRestr(n5Stndx \ 2) = n5Value
         Next
 
@@ -351,7 +351,7 @@ Public Class baseForm
         Dim n6Value As Byte
         For n6Stndx As Integer = i6 To MachineLaunchRestriction.Length - 3 Step 2
             s6SubValue = MachineLaunchRestriction.Substring(n6Stndx, 2)
-            n6Value = CType(Byte.Parse(s6SubValue, System.Globalization.NumberStyles.AllowHexSpecifier), Byte)
+            n6Value = Byte.Parse(s6SubValue, System.Globalization.NumberStyles.AllowHexSpecifier)
             arrMachineLaunchRestr(n6Stndx \ 2) = n6Value
         Next
 
