@@ -58,10 +58,8 @@ Class ListViewItemComparer
                     ' column as text.
                     If column = 0 Then
                         ' Convert the string to a number
-                        nX = Val(CType(X.SubItems(m_SortColumn), _
-                        ListViewItem.ListViewSubItem).Text)
-                        nY = Val(CType(Y.SubItems(m_SortColumn), _
-                        ListViewItem.ListViewSubItem).Text)
+                        nX = Val(X.SubItems(m_SortColumn).Text)
+                        nY = Val(Y.SubItems(m_SortColumn).Text)
                         ' Descending order swaps the operands rather than negating the result.
                         If m_SortOrder = SortOrder.Ascending Then
                             rc = nX.CompareTo(nY)
@@ -70,10 +68,8 @@ Class ListViewItemComparer
                         End If
                     Else
                         ' Convert to texts
-                        sX = CType(X.SubItems(m_SortColumn), _
-                        ListViewItem.ListViewSubItem).Text
-                        sY = CType(Y.SubItems(m_SortColumn), _
-                        ListViewItem.ListViewSubItem).Text
+                        sX = X.SubItems(m_SortColumn).Text
+                        sY = Y.SubItems(m_SortColumn).Text
                         If m_SortOrder = SortOrder.Ascending Then
                             ' String.CompareTo uses the current culture. Option Compare Text does
                             ' not affect it.
