@@ -53,7 +53,7 @@ Public Class ClassFunc
     Public Sub dbg(ByVal Entry As String)
         If m_bolDebug Then
             ' Appends to debug.log beside the executable, using the system ANSI code page.
-            Dim sw As New IO.StreamWriter(AppDomain.CurrentDomain.BaseDirectory.ToString & "debug.log", True, System.Text.Encoding.Default)
+            Dim sw As New IO.StreamWriter(AppDomain.CurrentDomain.BaseDirectory & "debug.log", True, System.Text.Encoding.Default)
             sw.WriteLine(Date.Now & " " & Entry)
             sw.Close()
             sw.Dispose()
@@ -141,7 +141,7 @@ Public Class ClassFunc
             'Load XML document
             If m_xmlDoc Is Nothing Then
                 m_xmlDoc = New Xml.XmlDocument
-                m_xmlDoc.Load(AppDomain.CurrentDomain.BaseDirectory.ToString + "\settings.xml")
+                m_xmlDoc.Load(AppDomain.CurrentDomain.BaseDirectory + "\settings.xml")
             End If
 
             ' Read XML
@@ -203,7 +203,7 @@ Public Class ClassFunc
             'Load XML document
             If m_xmlDoc Is Nothing Then
                 m_xmlDoc = New Xml.XmlDocument
-                m_xmlDoc.Load(AppDomain.CurrentDomain.BaseDirectory.ToString + "\settings.xml")
+                m_xmlDoc.Load(AppDomain.CurrentDomain.BaseDirectory + "\settings.xml")
             End If
 
             'Set XML elements

@@ -455,7 +455,6 @@ ReadFileError:
     ''' </summary>
     Public Function ShowSizes(ByVal b As Double) As String
         ' Format file or folder sizes
-        b = CDbl(b)
         Select Case b
             Case Is < 1000
                 Return CStr(CInt(b)) & " bytes"
@@ -680,7 +679,7 @@ ReadFileError:
 
             Catch err As Exception
                 ' Should catch any other error(s)
-                MessageBox.Show(err.Message.ToString)
+                MessageBox.Show(err.Message)
             End Try
 
             ' Archiver is set to Nothing after every run, so Progressor and cmdCancel_Click have

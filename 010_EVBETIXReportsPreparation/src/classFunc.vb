@@ -18,7 +18,7 @@ Public Class classFunc
     Public Sub DoDebug(strText As String)
         ' Appends to debug.log beside the executable. The file is opened and closed on every call,
         ' so written lines survive if the program stops later.
-        Dim debug As New StreamWriter(AppDomain.CurrentDomain.BaseDirectory.ToString & "debug.log", True, System.Text.Encoding.Default)
+        Dim debug As New StreamWriter(AppDomain.CurrentDomain.BaseDirectory & "debug.log", True, System.Text.Encoding.Default)
 
         Dim xs As New ArrayList
         ' Strips CR and splits on LF so each line of multi-line text, such as tool output, gets
@@ -37,7 +37,7 @@ Public Class classFunc
     Public Sub WriteLog(ByVal strText As String)
         ' Same format as DoDebug, but writes to the user temp folder, where InitLog clears the
         ' file.
-        Dim log As New StreamWriter(Path.GetTempPath.ToString() & "EvbetixReportsPreparation.log", True, System.Text.Encoding.Default)
+        Dim log As New StreamWriter(Path.GetTempPath() & "EvbetixReportsPreparation.log", True, System.Text.Encoding.Default)
 
         Dim xs As New ArrayList
         xs.AddRange(strText.Replace(vbCr, "").Split(vbLf))
@@ -53,8 +53,8 @@ Public Class classFunc
 
     Public Sub InitLog()
         ' Starts each run with a fresh log; all later WriteLog calls append to it.
-        If File.Exists(Path.GetTempPath.ToString() & "EvbetixReportsPreparation.log") Then
-            File.Delete(Path.GetTempPath.ToString() & "EvbetixReportsPreparation.log")
+        If File.Exists(Path.GetTempPath() & "EvbetixReportsPreparation.log") Then
+            File.Delete(Path.GetTempPath() & "EvbetixReportsPreparation.log")
         End If
         WriteLog("*******************************")
         WriteLog("*** EVBETIX Reports Preparation ***")

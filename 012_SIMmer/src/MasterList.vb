@@ -36,7 +36,7 @@ Module MasterList
 
         Sub New(ByVal line As String())
 
-            Dim typeNum As Integer = CInt(line.Length) - 2 'Number of data types
+            Dim typeNum As Integer = line.Length - 2 'Number of data types
 
             Index = Convert.ToInt32(line(0))
             Name = line(1)

@@ -19,7 +19,7 @@ Public Class frmBase
     ''' The folder of this executable, used for local log files and as the agent folder in debug
     ''' mode.
     ''' </summary>
-    Private strInstallDirDebug As String = AppDomain.CurrentDomain.BaseDirectory.ToString 'The install directory when debugging
+    Private strInstallDirDebug As String = AppDomain.CurrentDomain.BaseDirectory 'The install directory when debugging
 
     'Classes
     Dim bolChkOk As Boolean = True

@@ -155,7 +155,7 @@ Public Class frmBase
     Private Sub OpenLogFile()
         Try
             Dim p As New Process()
-            p.StartInfo.FileName = Path.GetTempPath().ToString() + "EvbetixReportsPreparation.log"
+            p.StartInfo.FileName = Path.GetTempPath() + "EvbetixReportsPreparation.log"
             p.Start()
             p.Close()
             p.Dispose()
