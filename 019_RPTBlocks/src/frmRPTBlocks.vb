@@ -143,7 +143,7 @@ Public Class frmRPTBlocks
                         If Pos > 0 Then
                             ' The type is the text before the first colon, upper-cased, and it
                             ' also serves as the collection key.
-                            Dim BlockType As String = UCase$(Strings.Left(str, CInt(Pos - 1)))
+                            Dim BlockType As String = UCase$(Strings.Left(str, Pos - 1))
                             If m_BlockTypes.Contains(BlockType) Then
                                 Dim MyBlock As Block = CType(m_BlockTypes(BlockType), Block)
                                 MyBlock.Count += 1

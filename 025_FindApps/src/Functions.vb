@@ -169,8 +169,8 @@ Whoops:
                 ' stays in 0..1728, Top in 0..972, Width in 192..1920 and Height in 108..1080.
                 .Left = iBound(0, CInt(RegKey.GetValue("MainLeft", 0)), CInt(0.9 * ScreenW))
                 .Top = iBound(0, CInt(RegKey.GetValue("MainTop", 0)), CInt(0.9 * ScreenH))
-                .Width = iBound(CInt(0.1 * ScreenW), CInt(RegKey.GetValue("MainWidth", 600)), CInt(ScreenW))
-                .Height = iBound(CInt(0.1 * ScreenH), CInt(RegKey.GetValue("MainHeight", 300)), CInt(ScreenH))
+                .Width = iBound(CInt(0.1 * ScreenW), CInt(RegKey.GetValue("MainWidth", 600)), ScreenW)
+                .Height = iBound(CInt(0.1 * ScreenH), CInt(RegKey.GetValue("MainHeight", 300)), ScreenH)
             End With
         End With
 

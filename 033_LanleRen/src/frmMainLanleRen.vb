@@ -448,7 +448,7 @@ Partial Public Class frmMainLanleRen
 
     ' GetString reads exactly MaxLength bytes, so the array must reach that far past Offset or an
     ' exception is raised.
-    Dim Result As String = System.Text.Encoding.ASCII.GetString(File, CInt(Offset), MaxLength)
+    Dim Result As String = System.Text.Encoding.ASCII.GetString(File, Offset, MaxLength)
     'Find first instance of null in string
     Dim InStrResult As Integer = InStr(Result, Chr(0))
     'Extract empty strings
