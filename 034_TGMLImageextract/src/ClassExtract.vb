@@ -11,8 +11,7 @@ Public Class ClassExtract
     Public Function Base64ToImage(ByVal base64Code As String) As Image
         Dim imageBytes As Byte() = System.Convert.FromBase64String(base64Code)
         Dim ms As New MemoryStream(imageBytes, 0, imageBytes.Length)
-        Dim i As Image = Image.FromStream(ms, True)
-        Return i
+        Return Image.FromStream(ms, True)
     End Function
 
     ''' <summary>

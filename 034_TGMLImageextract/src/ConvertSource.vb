@@ -90,10 +90,7 @@ Public Class ConvertSource
         ' of the image.
         Dim ms As New System.IO.MemoryStream(imageBytes, 0, imageBytes.Length)
 
-        Dim image As Image = Image.FromStream(ms, True)
-
-
-        Return image
+        Return Image.FromStream(ms, True)
 
     End Function
 

@@ -137,7 +137,6 @@ Public Class baseForm
                 ' written.
                 Try
                     For Each strCode As String In arrImages
-                        Dim base64Code As String = strCode
                         Dim objImage As Image = clsExtract.Base64ToImage(strCode)
                         Dim imgFormat As Imaging.ImageFormat = objImage.RawFormat
                         ' A MIME type such as "image/png" gives "png". "unknown" has no slash, so
@@ -146,7 +145,7 @@ Public Class baseForm
                         ' File names count from zero ("Image 0"), while the error title counts
                         ' from one.
                         ' Mono: the decoded bytes are written as they are; saving a multi-frame GIF again gives blank frames.
-                        File.WriteAllBytes(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp, "Image " & imgInt & "." & strExtension), Convert.FromBase64String(base64Code))
+                        File.WriteAllBytes(Path.Combine(sfilePath, "TGML Image Extract " & timeStamp, "Image " & imgInt & "." & strExtension), Convert.FromBase64String(strCode))
                         imgInt += 1
                     Next
                 Catch ex As Exception
