@@ -259,11 +259,9 @@ Whoops:
     Friend Function SIfPlural(ByVal N As Integer) As String
 
         'Purpose: if necessary to anglicize the si suffix for counts N.
-        Dim Ret As String
 
         ' A count of zero is plural: 0 gives "s" and 1 gives "".
-        Ret = IIf(N = 1, "", "s")
-        Return Ret
+        Return IIf(N = 1, "", "s")
     End Function
 #End Region
 
@@ -750,10 +748,8 @@ Whoops:
             ByVal SectionName As String, _
             ByVal KeyName As String, _
             Optional ByVal DefLong As Long = -1) As Long
-        Dim temp As Long
         ' A missing key returns DefLong, but a value that does not start with digits returns 0.
-        temp = GetPrivateProfileInt(SectionName, KeyName, DefLong, Filename)
-        Return temp
+        Return GetPrivateProfileInt(SectionName, KeyName, DefLong, Filename)
     End Function
 
     Friend Function BytesToString(ByVal Bytes() As Byte, ByVal Start As Integer, ByVal Length As Integer) As String
