@@ -69,8 +69,8 @@ Public Class frmAnalyze
                 If intLoop = 6 Then
                     ' Split on single spaces. Two spaces in a row create an empty field and shift
                     ' every later field onto the wrong description and decoder.
-                    Dim poplar As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
-                    For i As Integer = 0 To poplar.Count - 1
+                    Dim fields As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
+                    For i As Integer = 0 To fields.Count - 1
                         Dim strActual As String = ""
                         Dim strDescr As String
 
@@ -86,30 +86,30 @@ Public Class frmAnalyze
                         ' the decoded ECS bits.
                         If i = 2 Or i = 19 Then
                             ' Boolean fields
-                            strActual = ToBool(poplar.Item(i).ToString)
+                            strActual = ToBool(fields.Item(i).ToString)
                         ElseIf i >= 5 And i <= 10 Then
                             ' Buffer Count Fields
-                            strActual = EncodedBufferCount(poplar.Item(i).ToString)
+                            strActual = EncodedBufferCount(fields.Item(i).ToString)
                         ElseIf i >= 11 And i <= 14 Then
                             ' Buffer Size Fields
-                            strActual = EncodedBufferSize(poplar.Item(i).ToString)
+                            strActual = EncodedBufferSize(fields.Item(i).ToString)
                         ElseIf i = 15 Then
                             ' Application type
-                            strDescr &= ApplicationType(poplar.Item(i).ToString)
+                            strDescr &= ApplicationType(fields.Item(i).ToString)
                         ElseIf i = 20 Then
                             ' Optionality specifiers
-                            If poplar.Item(i).ToString <> "1" Then
+                            If fields.Item(i).ToString <> "1" Then
                                 ' Same text check: only exactly "1" passes.
                                 AddError("Line 6 field " & CStr(i + 1) & " is invalid - must be 1")
                             End If
                         ElseIf i >= 26 And i <= 27 Then
                             ' ECS Flag 0/1
-                            strDescr = EcsFlag(poplar.Item(i).ToString)
+                            strDescr = EcsFlag(fields.Item(i).ToString)
                         End If
 
                         ' Columns are field number (one-based), raw text, decoded value and
                         ' description. strActual stays empty for fields without a decoder.
-                        dgvLine06.Rows.Add(i + 1, poplar.Item(i), strActual, strDescr)
+                        dgvLine06.Rows.Add(i + 1, fields.Item(i), strActual, strDescr)
 
                         ' Only EncodedBufferCount and EncodedBufferSize return "NA". Other
                         ' decoders answer "Unknown" or a fixed text, which is shown in the grid
@@ -121,21 +121,21 @@ Public Class frmAnalyze
                     Next
                 End If
                 If intLoop = 7 Then
-                    Dim poplar As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
-                    For i As Integer = 0 To poplar.Count - 1
+                    Dim fields As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
+                    For i As Integer = 0 To fields.Count - 1
                         Dim strActual As String = ""
                         ' arrFl7 holds 14 descriptions; a fifteenth field throws here.
                         Dim strDescr As String = arrFl7.Item(i).ToString
 
                         If i = 0 Then
                             ' Processor model
-                            strActual = ProcessorModel(poplar.Item(i).ToString)
+                            strActual = ProcessorModel(fields.Item(i).ToString)
                         ElseIf i = 1 Then
                             ' Processor clock rate
-                            strActual = ProcessorClockRate(poplar.Item(i).ToString)
+                            strActual = ProcessorClockRate(fields.Item(i).ToString)
                         End If
 
-                        dgvLine07.Rows.Add(i + 1, poplar.Item(i), strActual, strDescr)
+                        dgvLine07.Rows.Add(i + 1, fields.Item(i), strActual, strDescr)
 
                         If strActual = "NA" Then
                             AddError("Line 7 field " & CStr(i + 1) & " is invalid")
@@ -144,35 +144,35 @@ Public Class frmAnalyze
                     Next
                 End If
                 If intLoop = 8 Then
-                    Dim poplar As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
-                    For i As Integer = 0 To poplar.Count - 1
+                    Dim fields As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
+                    For i As Integer = 0 To fields.Count - 1
                         Dim strActual As String = ""
                         ' arrFl8 holds 10 descriptions; an eleventh field throws here.
                         Dim strDescr As String = arrFl8(i).ToString
 
                         If i = 0 Then
                             ' Boolean fields
-                            strActual = ToBool(poplar.Item(i).ToString)
+                            strActual = ToBool(fields.Item(i).ToString)
                         ElseIf i = 1 Then
                             ' Standard transceiver Type
-                            strActual = TransceiverId(poplar.Item(i).ToString)
+                            strActual = TransceiverId(fields.Item(i).ToString)
                         ElseIf i = 2 Then
                             ' Compared as text, so "01" or "1 " fails.
-                            If poplar.Item(i).ToString <> "1" Then
+                            If fields.Item(i).ToString <> "1" Then
                                 AddError("Line 8 field " & CStr(i + 1) & " is invalid - must be 1")
                             End If
                         ElseIf i = 3 Then
                             ' Transceiver Interface Type
-                            strActual = TransceiverType(poplar.Item(i).ToString)
+                            strActual = TransceiverType(fields.Item(i).ToString)
                         ElseIf i = 4 Then
                             ' Transceiver Interface Rate
-                            strActual = TransceiverInterfaceRate(poplar.Item(i).ToString)
+                            strActual = TransceiverInterfaceRate(fields.Item(i).ToString)
                         ElseIf i = 6 Then
                             ' Processor Clock Rate
-                            strActual = ProcessorClockRate(poplar.Item(i).ToString)
+                            strActual = ProcessorClockRate(fields.Item(i).ToString)
                         End If
 
-                        dgvLine08.Rows.Add(i + 1, poplar.Item(i), strActual, strDescr)
+                        dgvLine08.Rows.Add(i + 1, fields.Item(i), strActual, strDescr)
 
                         If strActual = "NA" Then
                             AddError("Line 8 field " & CStr(i + 1) & " is invalid")
@@ -181,18 +181,18 @@ Public Class frmAnalyze
                     Next
                 End If
                 If intLoop = 9 Then
-                    Dim poplar As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
-                    For i As Integer = 0 To poplar.Count - 1
+                    Dim fields As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
+                    For i As Integer = 0 To fields.Count - 1
                         Dim strActual As String = ""
                         ' arrFl9 holds 12 descriptions; a thirteenth field throws here.
                         Dim strDescr As String = arrFl9(i).ToString
 
                         If i = 2 Or i = 4 Then
                             ' Boolean fields
-                            strActual = ToBool(poplar.Item(i).ToString)
+                            strActual = ToBool(fields.Item(i).ToString)
                         End If
 
-                        dgvLine09.Rows.Add(i + 1, poplar.Item(i), strActual, strDescr)
+                        dgvLine09.Rows.Add(i + 1, fields.Item(i), strActual, strDescr)
 
                         If strActual = "NA" Then
                             AddError("Line 9 field " & CStr(i + 1) & " is invalid")
@@ -201,21 +201,21 @@ Public Class frmAnalyze
                     Next
                 End If
                 If intLoop = 10 Then
-                    Dim poplar As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
-                    For i As Integer = 0 To poplar.Count - 1
+                    Dim fields As New ArrayList(Split(strData, " ", , CompareMethod.Binary))
+                    For i As Integer = 0 To fields.Count - 1
                         Dim strActual As String = ""
                         ' arrFl10 holds 15 descriptions; a sixteenth field throws here.
                         Dim strDescr As String = arrFl10(i).ToString
 
                         If i = 8 Then
                             ' Boolean fields
-                            strActual = ToBool(poplar.Item(i).ToString)
+                            strActual = ToBool(fields.Item(i).ToString)
                         ElseIf i = 9 Then
                             ' Processor clock rate
-                            strActual = ProcessorClockRate(poplar.Item(i).ToString)
+                            strActual = ProcessorClockRate(fields.Item(i).ToString)
                         End If
 
-                        dgvLine10.Rows.Add(i + 1, poplar.Item(i), strActual, strDescr)
+                        dgvLine10.Rows.Add(i + 1, fields.Item(i), strActual, strDescr)
 
                         If strActual = "NA" Then
                             AddError("Line 10 field " & CStr(i + 1) & " is invalid")
