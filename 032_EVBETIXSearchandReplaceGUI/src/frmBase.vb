@@ -282,13 +282,13 @@ Public Class frmBase
         processOutput = New StringBuilder
         processLine = New StringBuilder
 
-        Dim myCulure As System.Text.Encoding
+        Dim outputEncoding As System.Text.Encoding
         ' When the input code page is 1252 or 850, both output streams are decoded as code page
         ' 850.
         If Console.InputEncoding.CodePage = 1252 Or Console.InputEncoding.CodePage = 850 Then
-            myCulure = System.Text.Encoding.GetEncoding(850)
+            outputEncoding = System.Text.Encoding.GetEncoding(850)
         Else
-            myCulure = System.Text.Encoding.Default
+            outputEncoding = System.Text.Encoding.Default
         End If
 
         Try
@@ -301,9 +301,9 @@ Public Class frmBase
                 .CreateNoWindow = True
                 .RedirectStandardInput = False
                 .RedirectStandardOutput = True
-                .StandardOutputEncoding = myCulure
+                .StandardOutputEncoding = outputEncoding
                 .RedirectStandardError = True
-                .StandardErrorEncoding = myCulure
+                .StandardErrorEncoding = outputEncoding
             End With
 
             proc.Start()
