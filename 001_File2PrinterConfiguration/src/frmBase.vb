@@ -39,7 +39,7 @@ Public Class frmBase
     'Menu items
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles AboutToolStripMenuItem.Click
-        ' Show boxAbout
+        ' Show frmAbout
         frmAbout.ShowDialog()
     End Sub
 
