@@ -347,7 +347,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <param name="Blocks">Collection of all tables we are converting and making connections with.</param>
         private void CreateReportTable(Collection<DataTable> Blocks)
         {
-            string NW8000XmlWriter = "";
+            string blockType = "";
             string BlockName = "";
             int GcsAddress = 0;
             bool FirstTime = true;
@@ -380,7 +380,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     if (ReportAddrRows.Length != 0)
                     {
                         GcsAddress = (int)ReportAddrRows[0]["IntValue"];
-                        NW8000XmlWriter = (string)dt.Rows[0]["NSPType"];
+                        blockType = (string)dt.Rows[0]["NSPType"];
                         BlockName = (string)dt.Rows[0]["NSPName"];
                     }
                     else
@@ -389,7 +389,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                         // from the CvvNu lookup when one exists.
                         GcsAddress = -1;
                     }
-                    AddGcsAddressToReport(ReportAddrRows, NW8000XmlWriter, BlockName, GcsAddress, dt, j, out j);
+                    AddGcsAddressToReport(ReportAddrRows, blockType, BlockName, GcsAddress, dt, j, out j);
                 }
             }
 
@@ -406,19 +406,19 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// This will add the GCS address to the report.
         /// </summary>
         /// <param name="ReportAddrRows">If we found an ADDR attribute in the block.</param>
-        /// <param name="NW8000XmlWriter">The block type.</param>
+        /// <param name="blockType">The block type.</param>
         /// <param name="BlockName">The name of this block.</param>
         /// <param name="GcsAddress">The GCS address for this report.</param>
         /// <param name="TableForReport">Table for the block.</param>
         /// <param name="j">Index into the table.</param>
         /// <param name="out_j">The updated index into the table.</param>
-        private void AddGcsAddressToReport(DataRow[] ReportAddrRows, string NW8000XmlWriter, string BlockName,
+        private void AddGcsAddressToReport(DataRow[] ReportAddrRows, string blockType, string BlockName,
                                         int GcsAddress, DataTable TableForReport, int j, out int out_j)
         {
             out_j = j;
             if (ReportAddrRows.Length != 0)
             {
-                TableReport[out_j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", NW8000XmlWriter, BlockName);
+                TableReport[out_j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", blockType, BlockName);
                 // Addresses of -1 and 255 get a name cell but an empty address cell.
                 if ((GcsAddress != -1) && (GcsAddress != 255))
                 {
@@ -433,12 +433,12 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 if (GcsLocalAddress.Length != 0)
                 {
                     GcsAddress = (int)GcsLocalAddress[0]["IntValue"];
-                    NW8000XmlWriter = (string)TableForReport.Rows[0]["NSPType"];
+                    blockType = (string)TableForReport.Rows[0]["NSPType"];
                     BlockName = (string)TableForReport.Rows[0]["NSPName"];
                 }
                 if (GcsLocalAddress.Length != 0)
                 {
-                    TableReport[out_j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", NW8000XmlWriter, BlockName);
+                    TableReport[out_j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", blockType, BlockName);
                     if ((GcsAddress != -1) && (GcsAddress != 255))
                     {
                         TableReport[out_j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0:D}</CENTER>", GcsAddress);

@@ -38,7 +38,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         private void CreateReportTable(Collection<DataTable> Blocks)
         {
             int j = 0;
-            string NW8000XmlWriter = "";
+            string blockType = "";
             string blockName = "";
             int gcsPt = 0;
             int gcsAddress = 0;
@@ -75,7 +75,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     if (ReportAddrRows.Length != 0)
                     {
                         gcsAddress = (int)ReportAddrRows[0]["IntValue"];
-                        NW8000XmlWriter = (string)dt.Rows[0]["NSPType"];
+                        blockType = (string)dt.Rows[0]["NSPType"];
                         blockName = (string)dt.Rows[0]["NSPName"];
                     }
                     // gcsPt is read only when an Addrs row was found. When gcsAddress is -1, gcsPt
@@ -89,7 +89,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     // row.
                     if (ReportAddrRows.Length != 0)
                     {
-                        j = StartTheOutputTableAndFill(FirstTime, j, NW8000XmlWriter, blockName, gcsPt, gcsAddress);
+                        j = StartTheOutputTableAndFill(FirstTime, j, blockType, blockName, gcsPt, gcsAddress);
                         FirstTime = false;
                     }
                 }
@@ -139,12 +139,12 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// </summary>
         /// <param name="firstTime">True if this is our first time here.</param>
         /// <param name="j">Our index into the output updated by a routine call.</param>
-        /// <param name="NW8000XmlWriter">The type of device we are writing about.</param>
+        /// <param name="blockType">The type of device we are writing about.</param>
         /// <param name="blockName">The block we are working on.</param>
         /// <param name="gcsPt">GCS PT value from the block.</param>
         /// <param name="gcsAddress">GCS Address value from the block.</param>
         /// <returns></returns>
-        private int StartTheOutputTableAndFill(bool firstTime, int j, string NW8000XmlWriter, string blockName, int gcsPt, int gcsAddress)
+        private int StartTheOutputTableAndFill(bool firstTime, int j, string blockType, string blockName, int gcsPt, int gcsAddress)
         {
             if (firstTime)
             {
@@ -160,7 +160,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 j = 0;
             }
 
-            TableReport[j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", NW8000XmlWriter, blockName);
+            TableReport[j++] = string.Format(CultureInfo.CurrentCulture, "<CENTER>{0}:{1,-15}</CENTER>", blockType, blockName);
             // Addresses of -1 and 255 are shown as "Virtual" in the third cell, and the PT cell
             // stays blank. Either way, j moves forward by exactly 3.
             if ((gcsAddress != -1) && (gcsAddress != 255))
