@@ -197,7 +197,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 		#region ConvertAllTrends
 		private void ConversionTrends_BuildNewTrend(int sampleMode, Collection<DataTable> trends, DataTable CheckTrend, DataRow[] selectData)
 		{
-			int someInt = 0;
+			int inLinkPointer = 0;
 			// In modes 0 to 2 the trend is timed. In higher modes the SAINP trigger pointer is
 			// also copied back to the source block.
 			if (sampleMode < 3)
@@ -209,7 +209,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 					string[] testForStringType = inLink[i].Split(":/".ToCharArray());
 					if (testForStringType.Length > 2)
 					{
-						someInt = ConversionTrends_CheckStringType(testForStringType, someInt, trends, CheckTrend, i);
+						inLinkPointer = ConversionTrends_CheckStringType(testForStringType, inLinkPointer, trends, CheckTrend, i);
 						// inLink entries that were never set in this block are null and would
 						// throw at Split. The inputs are assumed to be present for all four slots.
 						CheckTrend.Select("NW8Name = 'ENABL'")[0]["StrValue"] = sampleEnable;
@@ -223,7 +223,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 					string[] testForStringType = inLink[i].Split(":/".ToCharArray());
 					if (testForStringType.Length > 2)
 					{
-						someInt = ConversionTrends_CheckStringType(testForStringType, someInt, trends, CheckTrend, i);
+						inLinkPointer = ConversionTrends_CheckStringType(testForStringType, inLinkPointer, trends, CheckTrend, i);
 					}
 					CheckTrend.Select("NW8Name = 'SAINP'")[0]["StrValue"] = samplePointer;
 					CheckTrend.Select("NW8Name = 'ENABL'")[0]["StrValue"] = sampleEnable;
@@ -246,34 +246,34 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 			}
 			return inLinkPointer;
 		}
-		private long ConnversionTrends_CheckAndSetSampleTime(int sampleMode, DataRow dr, int v)
+		private long ConnversionTrends_CheckAndSetSampleTime(int sampleMode, DataRow dr, int unitIndex)
 		{
-			int[] v1 = new int[] { 1000, 60000, 3600000 };
+			int[] millisecondsPerUnit = new int[] { 1000, 60000, 3600000 };
 			// Only the unit row that matches sampleMode sets the time. The other unit rows return
 			// the field unchanged, so row order in the block does not matter.
-			if (sampleMode == v)
+			if (sampleMode == unitIndex)
 			{
 				// The raw count is scaled to milliseconds: index 0 is seconds (x1000), 1 is
 				// minutes (x60000) and 2 is hours (x3600000). For example SRMIN = 5 in mode 1
 				// gives 300000. The product is int arithmetic, so very large counts overflow
 				// before they are widened to long.
-				sampleTime = (int)dr["IntValue"] * v1[v];
+				sampleTime = (int)dr["IntValue"] * millisecondsPerUnit[unitIndex];
 			}
 			return sampleTime;
 		}
 		private int ConversionTrends_CheckTimeLimit(bool noTimeLimit, DataRow dr)
 		{
-			int v = 0;
+			int timeLimit = 0;
 			if (!noTimeLimit)
 			{
-				v = (int)dr["IntValue"];
+				timeLimit = (int)dr["IntValue"];
 			}
-			return v;
+			return timeLimit;
 		}
-		private int ConversionTrends_CheckNewNumberOfPoints(string[] inLink, int v, int numberOfPoints)
+		private int ConversionTrends_CheckNewNumberOfPoints(string[] inLink, int index, int numberOfPoints)
 		{
 			// Links of 4 characters or fewer count as empty.
-			if (inLink[v].Length > 4)
+			if (inLink[index].Length > 4)
 			{
 				numberOfPoints++;
 			}

@@ -340,7 +340,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
         private bool CheckForEmptySchedule(string currentYear, string[] items, out string replyString)
         {
-            bool blackBegone = false;
+            bool issueFound = false;
             replyString = string.Empty;
             // This splits the formatted date on ':' and compares the third field with the current
             // year as a string. It works only when both have the same number of digits, for
@@ -348,23 +348,23 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
             if (string.Compare(items[3].Split(":".ToCharArray())[2], currentYear, true, CultureInfo.CurrentCulture) < 0)
             {
                 replyString = NW8000MigrationPropertyMessages.ErrorLine(Messages.Issues.EMPTY_SCHEDULE);
-                blackBegone = true;
+                issueFound = true;
             }
 
-            return blackBegone;
+            return issueFound;
         }
 
         private bool CheckScheduleLinks(bool scheduleFoundLinks, out string replyItem)
         {
-            bool blackBegone = false;
+            bool issueFound = false;
             replyItem = string.Empty;
             if (!scheduleFoundLinks)
             {
-                blackBegone = true;
+                issueFound = true;
                 replyItem = NW8000MigrationPropertyMessages.ErrorLine(Messages.Issues.SCHEDULE_LINK);
             }
 
-            return blackBegone;
+            return issueFound;
         }
 
         public override void ReportDptObject(NW8000HTMLFile reporter)
