@@ -137,16 +137,16 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
         /// <returns>Version string</returns>
         internal string GetTransitionVersion()
         {
-            Assembly RunningPath = Assembly.GetEntryAssembly();
-            string variableFileCombination = string.Empty;
+            Assembly entryAssembly = Assembly.GetEntryAssembly();
+            string version = string.Empty;
             // GetEntryAssembly can return null, for example when the code is hosted by unmanaged
             // code. In that case the version shown in the heading is an empty string.
-            if (RunningPath != null)
+            if (entryAssembly != null)
             {
-                Version AppVersion = RunningPath.GetName().Version;
-                variableFileCombination = string.Format(CultureInfo.CurrentCulture, "{0}", AppVersion);
+                Version AppVersion = entryAssembly.GetName().Version;
+                version = string.Format(CultureInfo.CurrentCulture, "{0}", AppVersion);
             }
-            return variableFileCombination;
+            return version;
         }
     }
 }
