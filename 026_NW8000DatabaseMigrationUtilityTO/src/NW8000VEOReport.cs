@@ -174,7 +174,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
         //
         // This function copies the block attribute out of the table
-        private char[] DoCopyBlockAttrib(byte[] locBytes, int j, out int kaj)
+        private char[] DoCopyBlockAttrib(byte[] locBytes, int j, out int next)
         {
             int index = 0;
             char[] blockAttrib = new char[6];
@@ -200,13 +200,13 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     index++;
                 }
             }
-            kaj = j;
+            next = j;
             return blockAttrib;
         }
 
         //
         // This function copies the name of the table from the object.
-        private char[] DoCopyBlockName(byte[] locBytes, int j, out int kj)
+        private char[] DoCopyBlockName(byte[] locBytes, int j, out int next)
         {
             int index = 0;
             char[] ret = new char[9];
@@ -231,13 +231,13 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     index++;
                 }
             }
-            kj = j;
+            next = j;
             return ret;
         }
 
         //
         // This function copies the block type for the item
-        private char[] DoCopyBlockType(byte[] locBytes, int j, out int kj)
+        private char[] DoCopyBlockType(byte[] locBytes, int j, out int next)
         {
             int index = 0;
             char[] blockType = new char[6];
@@ -262,7 +262,7 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                     index++;
                 }
             }
-            kj = j;
+            next = j;
             return blockType;
         }
         //
