@@ -216,55 +216,55 @@ namespace Transmutt
             // findItemName[<row of data within that topic>(lookups ie "HHgcm_2001"), <the value of that data(DB say AHU_1-HHgcm_2001)>]
             int val = Conversions.ToInteger(Module1.findItemName(ref refTable[checked(row + 1)], lookup));
 
-            object return2;
+            object found;
             try
             {
                 // An index past the value row throws, and that failure is caught and reported
                 // below.
-                return2 = refTable[checked(row + 2)][val];
+                found = refTable[checked(row + 2)][val];
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
                 Interaction.MsgBox(Conversions.ToString(checked(row + 1)) + " " + Conversions.ToString(val) + " looking for " + lookup + " under topic: " + topic + "\r\nThis value is probably not in refTable and will be marked as \"FIXME\"", MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
-                return2 = "\"FIXME\"";
+                found = "\"FIXME\"";
             }
 
-            return return2;
+            return found;
         }
 
         // breaks a montoring system translation (0B) into a list of predictable parts
         // [ (.), (.), (.), (.), (;), (rest)]
         private static object breakStr(string str)
         {
-            string[] array = new string[6];
-            int num = 0;
-            int num2 = 0;
-            int num3 = 0;
+            string[] parts = new string[6];
+            int part = 0;
+            int separator = 0;
+            int start = 0;
             checked
             {
                 // Every '.' before the ';' starts a new slot. The array holds six parts, so more
                 // than four dots overflows it.
-                while (num3 < str.Length && num2 > -1)
+                while (start < str.Length && separator > -1)
                 {
-                    num2 = str.IndexOf('.', num3);
-                    if (num2 == -1 || (str.IndexOf(';', num3) != -1 && num2 > str.IndexOf(';', num3)))
+                    separator = str.IndexOf('.', start);
+                    if (separator == -1 || (str.IndexOf(';', start) != -1 && separator > str.IndexOf(';', start)))
                     {
                         break;
                     }
 
-                    array[num] = str.Substring(num3, num2 - num3);
-                    num = checked(num + 1);
-                    num3 = checked(num2 + 1);
+                    parts[part] = str.Substring(start, separator - start);
+                    part = checked(part + 1);
+                    start = checked(separator + 1);
                 }
-                num2 = str.IndexOf(';', num3);
+                separator = str.IndexOf(';', start);
                 // With no ';' left, IndexOf returns -1 and Substring throws.
-                array[num] = str.Substring(num3, num2 - num3);
-                num3 = checked(num2 + 1);
-                num = checked(num + 1);
-                array[num] = str.Substring(num3);
-                return array;
+                parts[part] = str.Substring(start, separator - start);
+                start = checked(separator + 1);
+                part = checked(part + 1);
+                parts[part] = str.Substring(start);
+                return parts;
             }
         }
 
