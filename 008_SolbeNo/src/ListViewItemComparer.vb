@@ -30,10 +30,9 @@ Class ListViewItemComparer
     Friend Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
         Select Case m_Column
             Case frmBackup.Columns.Size
-                ' Size always reads sub-item 2, whatever the Size value is. Its Tag must convert
-                ' with CLng.
-                Dim l1 As Long = CLng(CType(x, ListViewItem).SubItems(2).Tag)
-                Dim l2 As Long = CLng(CType(y, ListViewItem).SubItems(2).Tag)
+                ' The Size sub-item's Tag must convert with CLng.
+                Dim l1 As Long = CLng(CType(x, ListViewItem).SubItems(frmBackup.Columns.Size).Tag)
+                Dim l2 As Long = CLng(CType(y, ListViewItem).SubItems(frmBackup.Columns.Size).Tag)
                 ' Descending swaps the operands instead of negating the result.
                 If m_SortOrder = SortOrder.Ascending Then
                     Return l1.CompareTo(l2)
@@ -41,8 +40,8 @@ Class ListViewItemComparer
                     Return l2.CompareTo(l1)
                 End If
             Case frmBackup.Columns.DateUpdated
-                Dim d1 As DateTime = CDate(CType(x, ListViewItem).SubItems(1).Tag)
-                Dim d2 As DateTime = CDate(CType(y, ListViewItem).SubItems(1).Tag)
+                Dim d1 As DateTime = CDate(CType(x, ListViewItem).SubItems(frmBackup.Columns.DateUpdated).Tag)
+                Dim d2 As DateTime = CDate(CType(y, ListViewItem).SubItems(frmBackup.Columns.DateUpdated).Tag)
                 If m_SortOrder = SortOrder.Ascending Then
                     Return d1.CompareTo(d2)
                 Else
