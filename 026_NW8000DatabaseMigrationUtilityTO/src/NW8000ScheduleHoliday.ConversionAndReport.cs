@@ -279,9 +279,9 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
 
             parts[0] = string.Format("schedule.{0}", "NSPDigitalSchedule");
             parts[1] = string.Format("Schedule:{0}", NW8000BlockVariable.NW8CheckBadCharacter(ScheduleName));
-            parts[2] = string.Format("Generated Schedule", Array.Empty<object>());
-            parts[3] = string.Format("Schedule.gif", Array.Empty<object>());
-            parts[4] = string.Format("400", Array.Empty<object>());
+            parts[2] = string.Format("Generated Schedule");
+            parts[3] = string.Format("Schedule.gif");
+            parts[4] = string.Format("400");
             localWriter.CreateObjectWithOIAttribute(parts);
 
             DefineDayCalendar();
