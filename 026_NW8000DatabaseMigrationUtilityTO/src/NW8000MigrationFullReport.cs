@@ -483,15 +483,12 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 }
             }
 
+            OutFile.CloseTable();
+
             // write out feedback if nothing was added to the table
             if (isEmpty)
             {
-                OutFile.CloseTable();
                 OutFile.WriteHeading4("All Blocks were migrated or converted to StruxureWare objects.");
-            }
-            else
-            {
-                OutFile.CloseTable();
             }
 
             // add separater line

@@ -276,10 +276,10 @@ namespace NW8000DatabaseMigrationUtility.TORRIDOR_Conversion
                 foreach (DataRow dr in drc)
                 {
                     // Only a link whose part before the "/" equals this table name is rewritten.
-                    if (((String)dr["StrValue"]).Split("/".ToCharArray())[0] == objectName)
+                    String[] dArray = ((String)dr["StrValue"]).Split("/".ToCharArray());
+                    if (dArray[0] == objectName)
                     {
                         // Assumes the link holds a "/" separator; without one, dArray[1] throws.
-                        String[] dArray = ((String)dr["StrValue"]).Split("/".ToCharArray());
                         dr["StrValue"] = dtname + "/" + dArray[1];
                         dt.AcceptChanges();
                     }
