@@ -123,15 +123,15 @@ public class MigrationTests {
     public void ReportsTakePrintGroupsVeoTablesAndTheSiteTextWhole() {
         var db = new Nw8Database().Block("AI", "OAT").I(5).B(0).B(1);
         // the site text holds braces
-        Bytes(db, 316, "SITE {12}");
+        db.Text(316, "SITE {12}", 14);
         // the first print device has an unknown type, the second names a host
         db[436] = 3;
         db[443] = 1;
-        Bytes(db, 444, "HOST2");
+        db.Text(444, "HOST2", 6);
         // an entry in the last of the ten VEO tables
-        Bytes(db, 1818 + 9 * 421, "DO");
-        Bytes(db, 1818 + 9 * 421 + 6, "FAN1");
-        Bytes(db, 1818 + 9 * 421 + 15, "DV");
+        db.Text(1818 + 9 * 421, "DO", 6);
+        db.Text(1818 + 9 * 421 + 6, "FAN1", 9);
+        db.Text(1818 + 9 * 421 + 15, "DV", 6);
         string path = db.Save();
         Assert.Equal("", Migrate(path, out bool result));
         using (var zip = ZipFile.OpenRead(Path.ChangeExtension(path, ".zip"))) {
@@ -141,9 +141,6 @@ public class MigrationTests {
         }
     }
 
-    static void Bytes(Nw8Database db, int offset, string text) {
-        for (int i = 0; i < text.Length; i++) db[offset + i] = (byte)text[i];
-    }
 
     [Fact]
     public void MicroNetAddressesOutOfRangeOrRepeatedAreResetAndReported() {

@@ -77,7 +77,8 @@ public class Nw8Database {
 
     void Int(int offset, int value) => BitConverter.GetBytes(value).CopyTo(data, offset);
 
-    void Text(int offset, string text, int length) {
+    /// <summary>Writes text at offset in a field of length bytes, the rest of the field zero.</summary>
+    public void Text(int offset, string text, int length) {
         Array.Clear(data, offset, length);
         Encoding.ASCII.GetBytes(text).CopyTo(data, offset);
     }
