@@ -88,8 +88,10 @@ Public Class ClassFunc
                     If (_tmpKey IsNot Nothing) AndAlso (_tmpKey.GetValue("InstallDir") IsNot Nothing) Then
                         tmpInstalls.Add(_tmpKey.GetValue("InstallDir"))
                     End If
+                    If _tmpKey IsNot Nothing Then _tmpKey.Close()
                 End If
             Next
+            tmpKey.Close()
             For Each _iPath As String In tmpInstalls
                 strPath = ""
                 ' dbpath.properties takes priority when present; otherwise server.properties is
