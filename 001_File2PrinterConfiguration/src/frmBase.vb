@@ -154,7 +154,12 @@ Public Class frmBase
                 If servCtrl.Status = ServiceProcess.ServiceControllerStatus.Running Then
                     ' Refresh is needed because ServiceController caches Status. Custom command
                     ' codes must lie between 128 and 255.
-                    servCtrl.ExecuteCommand(201)
+                    Try
+                        servCtrl.ExecuteCommand(201)
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, "Error reloading service configuration", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        lblStatus.Text = "Configuration saved, but service not reloaded"
+                    End Try
                 End If
             Catch ex As Exception
 
@@ -281,7 +286,7 @@ Public Class frmBase
         Try
             servCtrl.Stop()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error stopping service", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
     End Sub
 
