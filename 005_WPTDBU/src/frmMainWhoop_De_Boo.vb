@@ -285,9 +285,10 @@ Public Class frmMainWhoop_De_Boo
                     ' Read the Latest ".dbu" File as a Flat XML file
 
                     Dim xLatestFile As New System.Xml.XmlDocument 'Create an XML document object
+                    Dim xtrDbuFileReader As System.Xml.XmlTextReader = Nothing
                     Try
                         'Open the XML file in an XML text reader
-                        Dim xtrDbuFileReader As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(LatestFile)
+                        xtrDbuFileReader = New System.Xml.XmlTextReader(LatestFile)
                         'Set the white space handling so it parse correctly
                         xtrDbuFileReader.WhitespaceHandling = System.Xml.WhitespaceHandling.None
                         ' No external resources referenced from the file are fetched while it
@@ -409,6 +410,8 @@ Public Class frmMainWhoop_De_Boo
                         ' Nodes already added for this file stay in the tree. A file that fails
                         ' part way therefore still exports the properties read before the failure.
                         AddToolTipText(DeviceFileNode, ex.Message & vbCrLf & LatestFile & vbCrLf & ".dbu File will be ignored", Color.Red)
+                    Finally
+                        If xtrDbuFileReader IsNot Nothing Then xtrDbuFileReader.Close()
                     End Try
 
                 Next
@@ -643,7 +646,7 @@ EndAnotherBinaryTreeLoop:
         ' Handler for the Export (m_ClickedProjectNode) to a CSV file (of Property Name and Property Value)
         Dim sfd As SaveFileDialog = Me.sfdCSV
         sfd.Title = "Save CSV File As..."
-        sfd.InitialDirectory = m_CSVFileName
+        If Len(m_CSVFileName) > 0 Then sfd.InitialDirectory = System.IO.Path.GetDirectoryName(m_CSVFileName)
         If sfd.ShowDialog = DialogResult.OK Then
             m_CSVFileName = sfd.FileName
 
