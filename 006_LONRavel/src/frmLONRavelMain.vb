@@ -482,6 +482,7 @@ Public Class frmLONRavelMain
         lvw.Columns.Add("CH_String", "Template", 220, HorizontalAlignment.Left, "")
 
         DevicesNode = SubsystemNode.ParentNode.SelectSingleNode("AppDevices")
+        lvw.Tag = DevicesNode
 
         lvw.Items.Clear()
 
@@ -663,7 +664,6 @@ Public Class frmLONRavelMain
                     End If
 
                     NVNodesCollection = VariableNode.Nodes
-                    ListItem.SubItems.Add(Format$(NumNVIs, "#"))
 
                     For i As Integer = 0 To NumNVs - 1
 
@@ -696,7 +696,7 @@ Public Class frmLONRavelMain
                             ' Mid$ is 1-based, so starting one past the 13-character "Targeted by:
                             ' " prefix keeps only the four-part name. For example, "Targeted by:
                             ' A.B.C.D" gives "A.B.C.D".
-                            Dim TargetedBy As String = Mid$(NVNodesCollection(i).Text, "Targeted by: ".Length + 1)
+                            Dim TargetedBy As String = Mid$(NVNodesCollection(NumNVOs + i).Text, "Targeted by: ".Length + 1)
 
                             Dim NVISubItem As ListViewItem.ListViewSubItem = ListItem.SubItems.Add(TargetedBy)
                             ' lvw_MouseDown recognises a clickable inbound name by this subitem
@@ -1032,11 +1032,11 @@ Public Class frmLONRavelMain
 
             For Each SubsystemNode As TreeNode In Me.m_RootTreeNode.Nodes
                 For Each SubsystemChildNode As TreeNode In SubsystemNode.Nodes
-                    If SubsystemChildNode.Name = "<DEVICES>" Then
+                    If SubsystemChildNode.Name = "<DEVICES>" AndAlso SubsystemChildNode.Tag Is lvw.Tag Then
                         For Each DeviceNode As TreeNode In SubsystemChildNode.Nodes
-                            ' Matches on the start of the node text, and the first device across
-                            ' all subsystems whose text starts this way is selected.
-                            If Microsoft.VisualBasic.Left(DeviceNode.Text, SearchString.Length) = SearchString Then
+                            ' Matches the whole node text within the subsystem being shown, and
+                            ' the first such device is selected.
+                            If DeviceNode.Text = SearchString Then
                                 DeviceNode.EnsureVisible()
                                 Me.tvw.SelectedNode = DeviceNode
                                 Exit Sub

@@ -23,7 +23,8 @@ Public Class LONRavelTests
                "</NetworkVariables></FunctionalBlock></FunctionalBlocks></AppDevice>"
     End Function
 
-    ' DevA.FB1.nvoTemp is bound to DevB.FB2.nviTemp (the global "$" form) and to a variable the file lacks. DevB has no Template.
+    ' DevA.FB1.nvoTemp is bound to DevB.FB2.nviTemp (the global "$" form) and to a variable the file lacks, as is DevB.FB2.nviTemp.
+    ' DevB has no Template.
     Private Shared Function ExportFile() As String
         Dim xml As String = Path.Combine(Path.GetTempPath(), "lon006_" & Guid.NewGuid().ToString("N") & ".xml")
         File.WriteAllText(xml,
@@ -32,7 +33,7 @@ Public Class LONRavelTests
             "<Router><Name>R1</Name><NearRouterSide><Channel>ChA</Channel></NearRouterSide><FarRouterSide><Channel>ChB</Channel></FarRouterSide></Router>" &
             "</Routers><AppDevices>" &
             Device("DevA", 12, "FB1", Variable("nvoTemp", 3, "$Sub1.DevB.FB2.nviTemp", "Sub1.DevX.FB9.nviGone"), Variable("nviSet", 4)) &
-            Device("DevB", 3, "FB2", Variable("nviTemp", 1)).Replace("<Template>T-DevB</Template>", "") &
+            Device("DevB", 3, "FB2", Variable("nviTemp", 1, "Sub1.DevX.FB9.nviGone")).Replace("<Template>T-DevB</Template>", "") &
             "</AppDevices></Subsystem></Subsystems></Network>")
         Return xml
     End Function
@@ -108,7 +109,7 @@ Public Class LONRavelTests
                    Assert.Equal({"Targeting: Sub1.DevB.FB2.nviTemp", "Targeting: Sub1.DevX.FB9.nviGone"}, Texts(nvo.Nodes))
                    Assert.Empty(devA.Nodes(0).Nodes(1).Nodes)
                    Dim nvi = subsystem.Nodes(1).Nodes(1).Nodes(0).Nodes(0)
-                   Assert.Equal({"Targeted by: Sub1.DevA.FB1.nvoTemp"}, Texts(nvi.Nodes))
+                   Assert.Equal({"Targeting: Sub1.DevX.FB9.nviGone", "Targeted by: Sub1.DevA.FB1.nvoTemp"}, Texts(nvi.Nodes))
                End Sub)
     End Sub
 
@@ -129,14 +130,14 @@ Public Class LONRavelTests
                    subsystem.Nodes(1).Expand()
                    ClickNode(f, subsystem.Nodes(1).Nodes(0))
                    Assert.Equal("Network Variable", f.lvw.Columns(0).Text)
-                   Assert.Equal({"nvoTemp|nvoTemp|3|2 NVOs||", "|||Sub1.DevB.FB2.nviTemp|", "|||Sub1.DevX.FB9.nviGone|", "nviSet|nviSet|4"}, Rows(f.lvw))
+                   Assert.Equal({"nvoTemp|nvoTemp|3|2 NVOs|", "|||Sub1.DevB.FB2.nviTemp|", "|||Sub1.DevX.FB9.nviGone|", "nviSet|nviSet|4"}, Rows(f.lvw))
                    Assert.True(HeaderShows(f))
                    ClickCell(f, f.lvw.Items(1).SubItems(3))
                    Assert.Same(devB.Nodes(0).Nodes(0), Member(Of TreeView)(f, "tvw").SelectedNode)
 
-                   ' the target's block lists where its input comes from
+                   ' the target's block lists where its own output goes and where its input comes from
                    ClickNode(f, devB)
-                   Assert.Equal({"nviTemp|nviTemp|1||1 NVIs|1", "||||Sub1.DevA.FB1.nvoTemp"}, Rows(f.lvw))
+                   Assert.Equal({"nviTemp|nviTemp|1|1 NVOs|1 NVIs", "|||Sub1.DevX.FB9.nviGone|Sub1.DevA.FB1.nvoTemp"}, Rows(f.lvw))
                    ClickCell(f, f.lvw.Items(1).SubItems(4))
                    Assert.Same(subsystem.Nodes(1).Nodes(0).Nodes(0).Nodes(0), Member(Of TreeView)(f, "tvw").SelectedNode)
                End Sub)
