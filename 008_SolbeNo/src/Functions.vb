@@ -383,6 +383,7 @@ Err_GetLocation:
                 FullPath = ""
             End If
         Loop
+        gr.Dispose()
         Return FullPath
     End Function
 
