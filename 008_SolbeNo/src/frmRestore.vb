@@ -94,16 +94,21 @@ Partial Public Class frmRestore
         Archiver.PreservePath = True
         Archiver.Overwrite = Overwrite.Always
         Archiver.Clear()
-        Archiver.Open(txtBackupZipFile.Text)
-        ' The start time is taken after Open, so elapsed time covers only the unzip.
-        m_RestoreStartTime = Now
         Try
+            Archiver.Open(txtBackupZipFile.Text)
+            ' The start time is taken after Open, so elapsed time covers only the unzip.
+            m_RestoreStartTime = Now
             Archiver.Unzip(txtDestination.Text)
         Catch zipExcept As ZipException
             If zipExcept.ErrorCode <> ErrorCode.SetLastWriteTimeFailed Then
+                MessageBox.Show(zipExcept.Message, "SolbeNoUtility", _
+                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
                 'Do nothing - some day someone may add file setting code to get rid of this
             End If
         Catch e2 As Exception
+            MessageBox.Show(e2.Message, "SolbeNoUtility", _
+                MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Reached after Unzip returns or after any exception is caught, so the form always leaves
@@ -169,7 +174,9 @@ Partial Public Class frmRestore
 
     Private Function WillTextFit(ByVal txt As TextBox, ByVal str As String) As Boolean
         ' Measures at the box's current font against its client width.
-        Return txt.CreateGraphics.MeasureString(str, txt.Font).Width <= txt.ClientSize.Width
+        Using g As Graphics = txt.CreateGraphics
+            Return g.MeasureString(str, txt.Font).Width <= txt.ClientSize.Width
+        End Using
     End Function
 
     Friend Sub mnuFileExit_Click(ByVal s As Object, ByVal e As System.EventArgs)

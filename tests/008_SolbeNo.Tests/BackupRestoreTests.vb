@@ -122,6 +122,13 @@ Public Class BackupRestoreTests
         Assert.Equal("alpha", File.ReadAllText(old))
         Assert.Equal("bravo bravo", File.ReadAllText(Path.Combine(target, Rooted(Path.Combine(Src, "sub", "b.txt")))))
         Assert.EndsWith("% finished.", Ctl(Of Label)(Rst, "lblPctDone").Text)
+
+        ' A file that only looks like a zip is reported, and the screen leaves its busy state.
+        Dim bad = Path.Combine(Scratch, "bad.zip")
+        File.WriteAllText(bad, "not a zip")
+        Ctl(Of TextBox)(Rst, "txtBackupZipFile").Text = bad
+        Assert.Single(Answer(Sub() Ctl(Of Button)(Rst, "cmdRestore").PerformClick(), Sub(d) Click(d, "OK")))
+        Assert.True(Ctl(Of Button)(Rst, "cmdRestore").Visible)
     End Sub
     <Fact>
     Public Sub BackupOffersToMakeAMissingFolderAndAsksBeforeOverwriting()
