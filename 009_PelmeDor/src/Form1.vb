@@ -149,7 +149,7 @@ Partial Friend Class DBDump
                     ' One double-quote in quoted string is an embedded quote
                     ' Check for comma within the string
                     SecondQuote += 2
-                    While SecondQuote <= Line.Length
+                    While True
                         SecondQuote = InStr(SecondQuote, Line, """", vbBinaryCompare)
                         If SecondQuote = 0 Then
                             'this is the end of the string
@@ -191,8 +191,8 @@ metaloop:
 
             KeepGoing = 1
             While KeepGoing <> 0
-                ' A placeholder written as ",-3.00000001e+038" is shortened here to ",-3.00E+38".
-                KeepGoing = InStr(KeepGoing, NewLine, ",-3.", vbBinaryCompare)
+                ' A placeholder field written as "-3.00000001e+038" after a tab is shortened here to "-3.00E+38".
+                KeepGoing = InStr(KeepGoing, NewLine, vbTab & "-3.", vbBinaryCompare)
                 If KeepGoing > 0 Then
                     KeepGoing += 4
                     If Mid(NewLine, KeepGoing, 13) = "00000001e+038" Then
@@ -211,9 +211,9 @@ metaloop:
 
             KeepGoing = 1
             While KeepGoing <> 0
-                ' Searching for ",3." means the negative values, which read ",-3.", are not
-                ' matched again.
-                KeepGoing = InStr(KeepGoing, NewLine, ",3.", vbBinaryCompare)
+                ' Searching for a tab followed by "3." means the negative values, which read
+                ' a tab followed by "-3.", are not matched again.
+                KeepGoing = InStr(KeepGoing, NewLine, vbTab & "3.", vbBinaryCompare)
                 If KeepGoing > 0 Then
                     KeepGoing += 3
                     If Mid(NewLine, KeepGoing, 13) = "00000001e+038" Then
