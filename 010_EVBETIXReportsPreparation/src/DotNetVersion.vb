@@ -13,7 +13,7 @@ Public Class DotNetVersion
 
     Sub New()
         Try
-            Dim ndpKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False)
+            Using ndpKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False)
             If ndpKey IsNot Nothing Then
                 Dim _Release = ndpKey.GetValue("Release")
                 If _Release IsNot Nothing Then
@@ -63,6 +63,7 @@ Public Class DotNetVersion
                 Version = "NA"
                 Description = ".NET Framework 4 is not installed. Please install the correct version."
             End If
+            End Using
         Catch ex As Exception
             ' Version stays Nothing on this path.
             Release = 0
