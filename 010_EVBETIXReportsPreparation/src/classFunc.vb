@@ -134,7 +134,7 @@ Public Class classFunc
         Try
             ' Opens the key read-only. A missing key, a missing value or any error reports FIPS as
             ' off.
-            Dim regFipsKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Lsa\FipsAlgorithmPolicy", False)
+            Using regFipsKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Lsa\FipsAlgorithmPolicy", False)
             If Not (regFipsKey Is Nothing) Then
                 Dim regFipsValue As Object = regFipsKey.GetValue("Enabled")
                 If Not (regFipsValue Is Nothing) Then
@@ -145,6 +145,7 @@ Public Class classFunc
                     End If
                 End If
             End If
+            End Using
         Catch ex As Exception
             'Do nothing. At this point fail, and let us continue to false.
         End Try
