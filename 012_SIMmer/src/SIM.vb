@@ -65,6 +65,7 @@ Public Class SIM
                     index += 1
                     pointterList = SIMBlock(index)
                 End While
+                index -= 1
 
             ElseIf pointterList.Contains(" ANALOG INPUT ") Then
                 Dim pointNum As Integer
@@ -129,6 +130,7 @@ Public Class SIM
         'SNVTify each piece of text
         Dim SNVTsIN(SNVTsPlus.Length - 1 - shortened) As SNVT
         Dim indexing As String = ""
+        Dim slot As Integer = 0
         Dim pointIndex As String = 1
         For i As Integer = 0 To SNVTsPlus.Length - 1
             Dim pointdata As String = SNVTsPlus(i)
@@ -186,7 +188,8 @@ Public Class SIM
             End If
 
             pointIndex += 1
-            SNVTsIN(i - shortened) = newPoint
+            SNVTsIN(slot) = newPoint
+            slot += 1
 
             If IsNothing(newPoint) Then
                 System.Console.WriteLine("HOWWWW?")
@@ -267,6 +270,7 @@ Public Class SIM
     Public Sub SetSelectedXIF(ByVal x As HandleXIFs.XIF)
         selectedXIF = x
         For index As Integer = 0 To SNVTs.Length - 1
+            If SNVTs(index) Is Nothing Then Continue For
             SNVTs(index).SetSelectedXIF(x)
         Next
     End Sub

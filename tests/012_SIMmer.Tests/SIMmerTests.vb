@@ -52,7 +52,7 @@ Public Class SIMmerTests
     End Sub
 
     ''' <summary>A SIM block with two inputs, one analog and one digital output, and a PID block that reads the analog output.</summary>
-    Private Shared Function WriteRpt() As String
+    Private Shared Function WriteRpt(ParamArray changes As String()) As String
         Dim lines As String() = {
             "BLOCK DATA for SIM block", "TORRIDOR File 1", "   SIM:009C block 1 of 1",
             "SIM SIM TYPE 5", "NETAD NETWORK ADDRESS 12", "PARNT PARENT ADDRS 3", "ADDR ADDRS OF UNIT 4",
@@ -60,7 +60,11 @@ Public Class SIMmerTests
             "AIN01 ANALOG INPUT   ROOM TEMP", "AO01 ANALOG OUTPUT  ", "DO01 DIGITAL OUTPUT  ",
             "BLOCK DATA for PID block", "TORRIDOR File 1", "   PID05 block 1 of 1", "IN1 SIM:009C:AV1", ""}
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".rpt")
-        IO.File.WriteAllText(file, String.Join(vbCrLf, lines))
+        Dim text As String = String.Join(vbCrLf, lines)
+        For i As Integer = 0 To changes.Length - 2 Step 2
+            text = text.Replace(changes(i), changes(i + 1))
+        Next
+        IO.File.WriteAllText(file, text)
         Return file
     End Function
 
@@ -93,6 +97,11 @@ Public Class SIMmerTests
         Assert.Equal({"", "ROOM TEMP", "", "", "PID05:IN1"}, Cells("Reference"))
         Assert.Equal({"/bad", "/good", "Add a XIF..."}, XifChoices())
         Assert.True(main.SaveSIMsToolStripMenuItem.Enabled AndAlso main.ExportSNVTsToolStripMenuItem.Enabled)
+
+        ' The heartbeat may stand anywhere in the block data, and an input may follow it with no blank line between.
+        Open(WriteRpt("HEARTBEAT=5,AI=0#105,1#95,", "AI=0#105,1#95,HEARTBEAT=5,", "DO=3.1#95" & vbCrLf & vbCrLf, "DO=3.1#95" & vbCrLf))
+        Assert.Equal({"", "AIN1", "AIN2", "DV1", "AV1"}, Cells("PointType"))
+        Assert.Equal({"", "ROOM TEMP", "", "", "PID05:IN1"}, Cells("Reference"))
     End Sub
 
     <Fact>
