@@ -39,8 +39,11 @@ Module SaveLoad
         Dim FileStream As Stream = New FileStream(SIMsFileName, FileMode.Create)
         Dim BinaryFormatter As New BinaryFormatter
 
-        BinaryFormatter.Serialize(FileStream, allSIMS) 'Serialize the data.
-        FileStream.Close()
+        Try
+            BinaryFormatter.Serialize(FileStream, allSIMS) 'Serialize the data.
+        Finally
+            FileStream.Close()
+        End Try
         Return True 'everything has gone as well as it should
     End Function
 
@@ -74,7 +77,7 @@ Module SaveLoad
 
         ScanRPTFile(location)
 
-        Dim tempSIMs(255) As SIM '<- Max length is arbitrarily set
+        Dim tempSIMs(255) As SIM '<- Initial length is arbitrarily set; grows as needed
         Dim totalSIMs As Integer = 0
 
         'Read RPT file.
@@ -90,6 +93,7 @@ Module SaveLoad
             If lines.Length > 2 Then
                 If Mid(lines(2).Trim, 1, 4) = "SIM:" Then
                     'Create new SIM(), if SIM data is arranged in bricks.
+                    If totalSIMs > UBound(tempSIMs) Then ReDim Preserve tempSIMs(totalSIMs * 2 + 1)
                     tempSIMs(totalSIMs) = New SIM(lines, SIM_refs)
                     totalSIMs += 1
                 End If
@@ -109,6 +113,7 @@ Module SaveLoad
         Dim SIM_Ref_Num As String = ""
         Dim fileLine As String
         Dim done As Boolean = False
+        Try
         While Not done
             If myFile.EndOfStream Then
                 fileLine = "Block data for nothing, really."
@@ -142,7 +147,9 @@ Module SaveLoad
                 End If
             End If
         End While
-        myFile.Close()
+        Finally
+            myFile.Close()
+        End Try
 
     End Function
 
