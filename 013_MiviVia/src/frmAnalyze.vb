@@ -231,11 +231,11 @@ Public Class frmAnalyze
                     blnComment = True
                 End If
 
-                ' Each line of the self-documentation block is measured on its own. Only leading
-                ' double quotes are removed, so a closing quote counts: a quoted 60-character text
-                ' is 61 long and is reported. Clearing blnComment stops all further length checks,
+                ' Each line of the self-documentation block is measured on its own. Leading and
+                ' trailing double quotes are removed, so a quoted 60-character text is 60 long and
+                ' passes. Clearing blnComment stops all further length checks,
                 ' so at most one such error is raised.
-                If blnComment And strData.TrimStart(Chr(34)).Length > 60 Then
+                If blnComment And strData.Trim(Chr(34)).Length > 60 Then
                     ' More than 60 characters in self-documentation string have been entered. Raise an error.
                     blnComment = False
                     AddError("Device self-documentation string too long")
@@ -247,6 +247,7 @@ Public Class frmAnalyze
             End While
         Catch ex As Exception
             Console.WriteLine(ex.Message)
+            AddError("Parsing stopped, remaining lines were not checked: " & ex.Message)
         Finally
             ' In Finally so the file is released even when parsing stops on an exception.
             stmFile.Close()

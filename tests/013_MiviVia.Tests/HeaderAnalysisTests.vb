@@ -55,7 +55,8 @@ Public Class HeaderAnalysisTests
     Public Sub ValidHeaderIsDecodedIntoManufacturerAndGrids()
         Dim seen As frmAnalyze = Nothing
         Dim line6 As String() = Nothing, line7 As String() = Nothing, line10 As String() = Nothing
-        Analyze(WriteXif("80:00:0C:01:02:03:04:05", ValidLine6, "0 7 1", """short"""),
+        ' a quoted self-documentation text of the full 60 characters is no error
+        Analyze(WriteXif("80:00:0C:01:02:03:04:05", ValidLine6, "0 7 1", """" & New String("x"c, 60) & """"),
             Sub(f)
                 Assert.IsType(Of frmAnalyze)(f)
                 seen = CType(f, frmAnalyze)
