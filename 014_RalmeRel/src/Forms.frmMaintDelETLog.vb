@@ -112,8 +112,9 @@ Public Class frmMaintDelETLog
         End If
         ' Checked on every load; it decides whether the meter replacement step runs during delete.
         bolMeterTableExists = clsFunc.GetTableExists("tbMeterReplacement")
+        Dim dbConn As New SqlConnection
+        Dim sqlRead As SqlClient.SqlDataReader = Nothing
         Try
-            Dim dbConn As New SqlConnection
             dbConn.ConnectionString = m_ReportDBConnectionString
             Dim sqlComm As New SqlClient.SqlCommand
             dbConn.Open()
@@ -122,7 +123,6 @@ Public Class frmMaintDelETLog
             "FROM tbLoggedEntities " & _
             "WHERE Type = 'trend.ETLog' " & _
             "ORDER BY Path"
-            Dim sqlRead As SqlClient.SqlDataReader
             sqlRead = sqlComm.ExecuteReader
             ' Clears rows from any earlier load but keeps the columns.
             dt.Clear()
@@ -136,6 +136,8 @@ Public Class frmMaintDelETLog
             dbConn.Close()
             dbConn.Dispose()
         Catch ex As Exception
+            If sqlRead IsNot Nothing Then sqlRead.Close()
+            dbConn.Dispose()
             ' Code 1 means an error message; code 2 means the title needs the database version.
             bgWork.ReportProgress(1, ex.Message)
         End Try
@@ -164,6 +166,7 @@ Public Class frmMaintDelETLog
         dgv.Columns(0).ReadOnly = False
         dgv.ClearSelection()
         btnDelete.Enabled = True
+        btnClose.Enabled = True
         chkAll.Visible = True
         If dgv.RowCount > 0 Then
             chkAll.Enabled = True
@@ -176,8 +179,8 @@ Public Class frmMaintDelETLog
 #Region "BgWorkerDel 2"
 
     Private Sub bgWorkDel_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkDel.DoWork
+        Dim dbConn As New SqlConnection
         Try
-            Dim dbConn As New SqlConnection
             dbConn.ConnectionString = m_ReportDBConnectionString
             Dim sqlComm As New SqlClient.SqlCommand
             dbConn.Open()
@@ -246,7 +249,8 @@ Public Class frmMaintDelETLog
             dbConn.Dispose()
         Catch ex As Exception
             ' DoWork runs off the UI thread, so the message is passed to the UI through
-            ' ProgressChanged. The connection is not closed on this path.
+            ' ProgressChanged. The connection is disposed on this path as well.
+            dbConn.Dispose()
             bgWorkDel.ReportProgress(100, ex.Message)
         End Try
     End Sub
@@ -262,10 +266,10 @@ Public Class frmMaintDelETLog
 
     Private Sub bgWorkDel_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWorkDel.RunWorkerCompleted
         ' Reloads even after an error, so the grid shows only the logs that still exist.
-        ReadNewData()
-        btnClose.Enabled = True
         btnDelete.Enabled = True
         lblProgress.Text = ""
+        ' Close and Delete are turned back on by bgWork_RunWorkerCompleted once the list has loaded.
+        ReadNewData()
     End Sub
 
 #End Region
