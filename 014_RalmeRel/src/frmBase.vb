@@ -167,9 +167,10 @@ Public Class frmBase
         ' leaves the background unpainted.
         Try
             Dim rect As New Rectangle(New Point(0, 0), Me.ClientSize)
-            Dim brush As New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
-            brush.SetBlendTriangularShape(0.0F)
-            e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            Using brush As New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
+                brush.SetBlendTriangularShape(0.0F)
+                e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -968,7 +969,7 @@ Public Class frmBase
                 SqlCmd.WaitForExit()
                 SqlCmd.Close()
             Else
-                Dim sqlConnection As New SqlConnection
+                Using sqlConnection As New SqlConnection
                 sqlConnection.ConnectionString = m_ReportDBConnectionString
                 Dim sqlCmd As New SqlCommand
                 sqlConnection.Open()
@@ -1016,6 +1017,7 @@ Public Class frmBase
                 End If
                 sqlConnection.Close()
                 sqlConnection.Dispose()
+                End Using
             End If
         Catch ex As Exception
             ' The message text is the only error signal. The caller treats any non-empty,
