@@ -103,6 +103,8 @@ Public Class frmLogEvt
             .EvtBulkCopy = False
             .EvtDataTruncated = False
             .EtLogInvalidColumnData = False
+            .EvtReadLoop = False
+            .EtLogReadLoop = False
         End With
 
         dtFirst = Date.MinValue
@@ -158,6 +160,7 @@ Public Class frmLogEvt
     ''' </summary>
     Private Sub bgWork_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgWork.DoWork 'DoWork()
         Dim line As Integer = 0
+        Dim stmLogFile As StreamReader = Nothing
 
         Try
             m_strStatusMessage = "Copying log files..."
@@ -205,7 +208,7 @@ Public Class frmLogEvt
                 line = 0
 
                 ' Encoding.Default is the system ANSI code page.
-                Dim stmLogFile As New StreamReader(strLogFile, System.Text.Encoding.Default)
+                stmLogFile = New StreamReader(strLogFile, System.Text.Encoding.Default)
                 Dim strText As String = stmLogFile.ReadLine
 
                 Do Until strText Is Nothing
@@ -494,6 +497,7 @@ Public Class frmLogEvt
             Call AnalyzeEtLogs(lstEtLogsStat)
 
         Catch ex As Exception
+            If stmLogFile IsNot Nothing Then stmLogFile.Dispose()
             bgWork.ReportProgress(1, ex.Message)
         End Try
     End Sub
