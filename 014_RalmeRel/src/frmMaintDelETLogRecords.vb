@@ -119,8 +119,8 @@ Public Class frmMaintDelETLogRecords
                 bolDbVer = True
             End If
         End If
+        Dim cn As New SqlConnection
         Try
-            Dim cn As New SqlConnection
             cn.ConnectionString = m_ReportDBConnectionString
             Dim cmd As New SqlCommand
             cn.Open()
@@ -136,6 +136,7 @@ Public Class frmMaintDelETLogRecords
             cn.Close()
             cn.Dispose()
         Catch ex As Exception
+            cn.Dispose()
             bgWork.ReportProgress(1, ex.Message)
         End Try
     End Sub
@@ -176,8 +177,8 @@ Public Class frmMaintDelETLogRecords
     End Sub
 
     Private Sub bgWorkDel_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkDel.DoWork
+        Dim cn As New SqlConnection
         Try
-            Dim cn As New SqlConnection
             cn.ConnectionString = m_ReportDBConnectionString
             Dim cmd As New SqlCommand
             cn.Open()
@@ -230,6 +231,7 @@ Public Class frmMaintDelETLogRecords
             sqlBlock.WaitForExit()
             sqlBlock.Close()
         Catch ex As Exception
+            cn.Dispose()
             ' Code 100 marks an error. Codes 1 to 3 are step messages.
             bgWorkDel.ReportProgress(100, ex.Message)
         End Try
@@ -251,7 +253,6 @@ Public Class frmMaintDelETLogRecords
         rbnBefore.Enabled = True
         rbnAfter.Enabled = True
         btnClose.Enabled = True
-        btnDelete.Enabled = True
         lblProgress.Text = ""
     End Sub
     
