@@ -6,11 +6,12 @@ Public Class frmMaintDelEvt
         ' showing.
         Try
             Dim rect As Rectangle = New Rectangle(New Point(0, 0), Me.ClientSize)
-            Dim brush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
+            Using brush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
             ' A focus of 0 puts BackColor at the left edge and fades to the lighter shade at the
             ' right.
             brush.SetBlendTriangularShape(0.0F)
             e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -47,7 +48,7 @@ Public Class frmMaintDelEvt
         Dim sSQL As String = "DELETE FROM tbEvents WHERE DateTimeStamp < @DateLimit DELETE FROM tbAlarmsEvents WHERE TriggeredTimestamp < @DateLimit"
         Try
             'creates connection and command objects
-            Dim m_SQLConnection As New SqlClient.SqlConnection
+            Using m_SQLConnection As New SqlClient.SqlConnection
             m_SQLConnection.ConnectionString = m_ReportDBConnectionString
             ' CommandTimeout is in seconds, so 90000 allows up to 25 hours.
             Dim m_SQLCmd As New SqlClient.SqlCommand
@@ -68,6 +69,7 @@ Public Class frmMaintDelEvt
             m_SQLConnection.Close()
             'disposes of the connection
             m_SQLConnection.Dispose()
+            End Using
         Catch ex As Exception
             'displays any error as a Message Box
             MessageBox.Show(ex.Message, "Error deleting alarms and events", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -87,7 +89,7 @@ Public Class frmMaintDelEvt
         'reads the lowest date from the lowest value
         Try
             'creates connection and command objects
-            Dim m_SQLConnection As New SqlClient.SqlConnection
+            Using m_SQLConnection As New SqlClient.SqlConnection
             m_SQLConnection.ConnectionString = m_ReportDBConnectionString
             Dim m_SQLCmd As New SqlClient.SqlCommand
             'asks for a long time-out
@@ -100,8 +102,7 @@ Public Class frmMaintDelEvt
             m_SQLCmd.Connection = m_SQLConnection
 
             'executes our reader command to read the results of the query
-            Dim m_SQLReader As SqlClient.SqlDataReader
-            m_SQLReader = m_SQLCmd.ExecuteReader()
+            Using m_SQLReader As SqlClient.SqlDataReader = m_SQLCmd.ExecuteReader()
             'reads the dataReader
             While m_SQLReader.Read
                 'reads from the reader
@@ -111,10 +112,12 @@ Public Class frmMaintDelEvt
                     dtDate.Value = m_SQLReader(0)
                 End If
             End While
+            End Using
             'closes the connection
             m_SQLConnection.Close()
             'disposes of the connection
             m_SQLConnection.Dispose()
+            End Using
         Catch ex As Exception
             'displays any error as a Message Box
             MessageBox.Show(ex.Message, "Error deleting alarms and events", MessageBoxButtons.OK, MessageBoxIcon.Error)
