@@ -108,11 +108,11 @@ Public Class frmMaintDelMeters
         End If
 
         'Get data from db
+        Dim cnSQL As New SqlConnection
+        Dim dtrSQL As SqlDataReader = Nothing
         Try
-            Dim cnSQL As New SqlConnection
             cnSQL.ConnectionString = m_ReportDBConnectionString
             Dim cmSQL As New SqlCommand
-            Dim dtrSQL As SqlDataReader
 
             'Open connection to db
             cnSQL.Open()
@@ -134,6 +134,9 @@ Public Class frmMaintDelMeters
             cnSQL.Dispose()
         Catch ex As Exception
             bgWork.ReportProgress(1, ex.Message)
+        Finally
+            If dtrSQL IsNot Nothing Then dtrSQL.Close()
+            cnSQL.Dispose()
         End Try
     End Sub
 
@@ -216,7 +219,7 @@ Public Class frmMaintDelMeters
     End Sub
 
     Private Sub bgWorkDel_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkDel.DoWork
-        Dim cn As SqlConnection
+        Dim cn As SqlConnection = Nothing
         Dim cmdSQL As SqlCommand
         'Delete the selected meters
         Try
@@ -262,6 +265,8 @@ Public Class frmMaintDelMeters
             cn.Dispose()
         Catch ex As Exception
             bgWorkDel.ReportProgress(100, ex.Message)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
     End Sub
 
@@ -280,11 +285,11 @@ Public Class frmMaintDelMeters
     ''' Reloads so the grid matches the database after deleting.
     ''' </summary>
     Private Sub bgWorkDel_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWorkDel.RunWorkerCompleted
-        ReadNewData()
         btnClose.Enabled = True
         btnDelete.Enabled = True
         lblProgress.Text = ""
         cbxFilter.Enabled = True
+        ReadNewData()
     End Sub
 
     ''' <summary>
