@@ -92,7 +92,7 @@ Public Class frmMaintDelRep
         End If
 
         Try
-            Dim myConnection As New System.Data.SqlClient.SqlConnection
+            Using myConnection As New System.Data.SqlClient.SqlConnection
             myConnection.ConnectionString = m_ReportDBConnectionString
             Dim myCommand As New SqlCommand
             myConnection.Open()
@@ -109,6 +109,7 @@ Public Class frmMaintDelRep
             myReader.Close()
             myConnection.Close()
             myConnection.Dispose()
+            End Using
         Catch ex As Exception
             bgWork.ReportProgress(1, ex.Message)
         End Try
@@ -140,11 +141,12 @@ Public Class frmMaintDelRep
     End Sub
     Private Sub bgWorkDel_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkDel.DoWork
         Try
-            Dim myConnection As New System.Data.SqlClient.SqlConnection
+            Using myConnection As New System.Data.SqlClient.SqlConnection
             myConnection.ConnectionString = m_ReportDBConnectionString
             Dim myCommand As New SqlCommand
             myConnection.Open()
             myCommand.Connection = myConnection
+            myCommand.Transaction = myConnection.BeginTransaction()
             myCommand.CommandTimeout = 90000
             ' The same command runs both deletes, so these parameters are added once and serve
             ' both statements.
@@ -161,9 +163,11 @@ Public Class frmMaintDelRep
             bgWorkDel.ReportProgress(2, "Executing query 2/2 - Deleting reports")
             myCommand.CommandText = "DELETE FROM tbReportGroups WHERE ID IN " & strIds
             myCommand.ExecuteNonQuery()
+            myCommand.Transaction.Commit()
 
             myConnection.Close()
             myConnection.Dispose()
+            End Using
 
         Catch ex As Exception
             ' Progress value 100 marks an error; lower values carry step messages for the label.
@@ -182,7 +186,6 @@ Public Class frmMaintDelRep
         ' The list is reloaded after a failed delete as well as after a successful one.
         ReadNewData()
         btnClose.Enabled = True
-        btnDelete.Enabled = True
         lblProgress.Text = ""
     End Sub
 End Class

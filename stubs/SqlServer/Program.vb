@@ -1,7 +1,7 @@
 ' Stand-in for Microsoft SQL Server, for 014_RalmeRel (README: "Stand-ins in stubs/").
 ' Listens on 127.0.0.1 and speaks the part of the TDS protocol (7.4) that System.Data.SqlClient
 ' uses: pre-login without encryption, login (any SQL login is accepted), SQL batches, RPC calls
-' (sp_executesql with parameters, stored procedures), result sets, row counts, messages and errors.
+' (sp_executesql with parameters, stored procedures), transactions, result sets, row counts, messages and errors.
 ' Each batch runs on a SQLite database through TSqlEngine.
 '
 '   mono SqlServer.exe <port> <database file> [seed script]
@@ -76,6 +76,7 @@ Friend Class TdsSession
                     Case &H10 : Login(data)
                     Case &H1 : Batch(data)
                     Case &H3 : Rpc(data)
+                    Case &HE : Transaction(data)
                     Case &H6
                         Dim w As New TdsWriter
                         w.Done(&HFD, &H20, 0)
@@ -180,6 +181,32 @@ Friend Class TdsSession
         Dim w As New TdsWriter
         WriteResults(w, engine.Run(sql, Nothing), &HFD)
         w.Done(&HFD, 0, 0)
+        Send(w)
+    End Sub
+
+    ''' <summary>Transaction manager request: begin (5), commit (7) or roll back (8) the session's transaction.</summary>
+    Private Sub Transaction(data() As Byte)
+        Dim request As Integer = BitConverter.ToUInt16(data, BitConverter.ToInt32(data, 0))     'after ALL_HEADERS
+        Dim w As New TdsWriter
+        Try
+            Select Case request
+                Case 5
+                    engine.Execute("BEGIN")
+                    w.EnvChangeBytes(8, BitConverter.GetBytes(1L))                                'the transaction descriptor
+                Case 7
+                    engine.Execute("COMMIT")
+                    w.EnvChangeBytes(9, New Byte() {})
+                Case 8
+                    engine.Execute("ROLLBACK")
+                    w.EnvChangeBytes(10, New Byte() {})
+                Case Else
+                    Throw New NotSupportedException("The SQL Server stand-in does not handle transaction request " & request)
+            End Select
+            w.Done(&HFD, 0, 0)
+        Catch ex As Exception
+            w.ErrorToken(50000, ex.Message)
+            w.Done(&HFD, 2, 0)
+        End Try
         Send(w)
     End Sub
 

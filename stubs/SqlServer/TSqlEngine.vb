@@ -105,7 +105,7 @@ Friend Class TSqlEngine
         cn.Close()
     End Sub
 
-    Private Sub Execute(sql As String)
+    Friend Sub Execute(sql As String)
         Using cmd As New SQLiteCommand(sql, cn)
             cmd.ExecuteNonQuery()
         End Using

@@ -323,6 +323,30 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub AReportDeleteThatFailsHalfWayKeepsTheParameters()
+        db.Sql("DELETE FROM tbReportGroups; DELETE FROM tbReportParameters
+            INSERT INTO tbReportGroups VALUES (1, '/Energy', 'l', 0, 0, 1), (2, '/Alarms', 'l', 0, 0, 1)
+            INSERT INTO tbReportParameters VALUES (1, 'p', 'v'), (2, 'p', 'v')")
+        Ui.Run(Sub()
+                   Dim b As frmBase = Base()
+                   Dim f As frmMaintDelRep = Ui.Forms.frmMaintDelRep
+                   Ui.Click(b.btnMaintDelReport)
+                   Assert.True(Ui.Pump(Function() Rows(f.dgv) = 2 AndAlso f.btnDelete.Enabled))
+                   For Each r As DataGridViewRow In f.dgv.Rows
+                       If Not r.IsNewRow AndAlso CStr(r.Cells(2).Value) = "/Alarms" Then r.Cells(0).Value = True
+                   Next
+                   db.Sql("ALTER TABLE tbReportGroups RENAME TO tbReportGroupsAway")
+                   Try
+                       Ui.Click(f.btnDelete)
+                       Assert.True(Ui.Pump(Function() Ui.Messages.Any(Function(m) m.StartsWith("Error deleting data")) AndAlso Not f.bgWorkDel.IsBusy))
+                   Finally
+                       db.Sql("ALTER TABLE tbReportGroupsAway RENAME TO tbReportGroups")
+                   End Try
+                   Assert.Equal(2L, Count("SELECT COUNT(*) FROM tbReportParameters"))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeleteMeterAndExtendedTrendLogReferences()
         SeedTrendLogs()
         db.Sql("INSERT INTO tbEntityRelation VALUES ('m1', 'site1', 'Meter'), ('site1', NULL, 'Site')")
