@@ -79,8 +79,8 @@ Public Class frmMaintDelServ
             End If
         End If
 
+        Dim SQLConnectionData As New SqlConnection
         Try
-            Dim SQLConnectionData As New SqlConnection
             SQLConnectionData.ConnectionString = m_ReportDBConnectionString
             Dim sqlCmd As New SqlCommand
             SQLConnectionData.Open()
@@ -110,6 +110,8 @@ Public Class frmMaintDelServ
             SQLConnectionData.Dispose()
         Catch ex As Exception
             bgWork.ReportProgress(1, ex.Message)
+        Finally
+            SQLConnectionData.Dispose()
         End Try
     End Sub
 
@@ -137,8 +139,8 @@ Public Class frmMaintDelServ
 #End Region
 #Region "bgWorkDel"
     Private Sub bgWorkDel_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWorkDel.DoWork
+        Dim SQLConnectionData As New SqlConnection
         Try
-            Dim SQLConnectionData As New SqlConnection
             SQLConnectionData.ConnectionString = m_ReportDBConnectionString
             Dim sqlCmd As New SqlCommand
             SQLConnectionData.Open()
@@ -158,6 +160,8 @@ Public Class frmMaintDelServ
         Catch ex As Exception
             ' Progress 100 marks an error message. Values below 100 are status text for the label.
             bgWorkDel.ReportProgress(100, ex.Message)
+        Finally
+            SQLConnectionData.Dispose()
         End Try
     End Sub
 
@@ -173,7 +177,6 @@ Public Class frmMaintDelServ
         ' Reloads the grid even when a delete failed.
         ReadNewData()
         btnClose.Enabled = True
-        btnDelete.Enabled = True
         lblProgress.Text = ""
     End Sub
 #End Region
