@@ -3,7 +3,7 @@ Public Class frmSelectDebug
         Try
             ' A zero-size client area makes the brush constructor throw, so nothing is painted.
             Dim rect As Rectangle = New Rectangle(New Point(0, 0), Me.ClientSize)
-            Dim brush As System.Drawing.Drawing2D.LinearGradientBrush = New _
+            Using brush As System.Drawing.Drawing2D.LinearGradientBrush = New _
                    System.Drawing.Drawing2D.LinearGradientBrush(rect,
                    System.Windows.Forms.ControlPaint.LightLight(Me.BackColor), Me.BackColor,
                    System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
@@ -11,6 +11,7 @@ Public Class frmSelectDebug
             ' right.
             brush.SetBlendTriangularShape(0)
             e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
