@@ -59,15 +59,15 @@ Public Class frmSqlAlrTop
         End If
 
         Try
-            Dim sqlConn As New SqlConnection
+            Using sqlConn As New SqlConnection
             sqlConn.ConnectionString = m_ReportDBConnectionString
 
             Dim sqlCom As New SqlCommand
 
             sqlConn.Open()
             sqlCom.Connection = sqlConn
-            ' MonitoredPoint is grouped on but not selected, so the same device, text and priority
-            ' can appear on several rows.
+            ' Rows are grouped on the selected columns only, so each device, text and priority
+            ' appears on one row.
             sqlCom.CommandText = "SELECT TOP (@Count) te.OriginatedDevice, " & m_nl &
             "			tae.AlarmText, " & m_nl &
             "			tae.Priority, " & m_nl &
@@ -76,19 +76,19 @@ Public Class frmSqlAlrTop
             "			INNER JOIN tbEvents AS te ON te.SeqNo = tae.SeqNo " & m_nl &
             "            WHERE(tae.PreviousAlarmState = 3 Or tae.PreviousAlarmState = 1 Or tae.PreviousAlarmState = 0) " & m_nl &
             "			AND (te.DateTimeStamp >= @DateFrom)  " & m_nl &
-            "			AND (te.DateTimeStamp <= @DateTo)  " & m_nl &
+            "			AND (te.DateTimeStamp < @DateTo)  " & m_nl &
             "			AND (tae.AlarmState = 1)  " & m_nl &
-            "GROUP BY tae.MonitoredPoint, tae.AlarmText, tae.Priority, te.OriginatedDevice " & m_nl &
+            "GROUP BY tae.AlarmText, tae.Priority, te.OriginatedDevice " & m_nl &
             "ORDER BY CountAlarm DESC"
             ' nudCount has no Maximum set, so it keeps the default range of 1 to 100.
             sqlCom.Parameters.AddWithValue("@Count", CInt(nudCount.Value))
             sqlCom.Parameters.AddWithValue("@DateFrom", dtpFrom.Value)
-            ' The upper bound is inclusive; with the load default of Date.Today it is midnight, so
-            ' later events on that day are left out.
-            sqlCom.Parameters.AddWithValue("@DateTo", dtpTo.Value)
+            ' The upper bound is exclusive and is the start of the day after the chosen end date,
+            ' so all events on that day are counted.
+            sqlCom.Parameters.AddWithValue("@DateTo", dtpTo.Value.Date.AddDays(1))
 
 
-            Dim dbRead As SqlDataReader = sqlCom.ExecuteReader()
+            Using dbRead As SqlDataReader = sqlCom.ExecuteReader()
 
             While dbRead.Read()
                 Dim dbRow As New SqlAlrEvtCount
@@ -104,8 +104,10 @@ Public Class frmSqlAlrTop
             End While
 
             dbRead.Close()
+            End Using
             sqlConn.Close()
             sqlConn.Dispose()
+            End Using
         Catch ex As Exception
             ' RunWorkerCompleted still runs after an error, showing any rows already read and
             ' re-enabling the controls.
@@ -124,6 +126,8 @@ Public Class frmSqlAlrTop
     End Sub
 
     Private Sub bgWork_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWork.RunWorkerCompleted
+        If IsDisposed Then Return
+
         For Each dbRow In lstRows
             dgvEvt.Rows.Add(dbRow.Count, dbRow.SystemPath, dbRow.AlarmText, dbRow.Priority)
         Next
