@@ -70,7 +70,7 @@ Public Class frmSqlEntity
 
         Try
             'Open a new connection
-            Dim FOB_connection As New SqlConnection()
+            Using FOB_connection As New SqlConnection()
             'sets the connection string
             FOB_connection.ConnectionString = m_ReportDBConnectionString
             'Creates the command variable
@@ -105,6 +105,7 @@ Public Class frmSqlEntity
             'Closes the connection
             FOB_connection.Close()
             FOB_connection.Dispose()
+            End Using
 
         Catch ex As Exception
             ' Errors arrive as code 1, with the message in UserState. The grid is still rebound on
@@ -170,8 +171,8 @@ Public Class frmSqlEntity
             ' The meter button is enabled only while exactly one row is selected, so these cells
             ' come from that row. Index 10 needs at least 11 columns; otherwise the exception is
             ' caught below and shown.
-            Dim intID As Int32 = dgvEvt.SelectedCells(0).Value
-            Dim strKey As String = dgvEvt.SelectedCells(10).Value
+            Dim intID As Int32 = dgvEvt.SelectedRows(0).Cells(0).Value
+            Dim strKey As String = dgvEvt.SelectedRows(0).Cells(10).Value
 
             Dim frm As New frmSqlMeterManagement(intID, strKey)
             frm.ShowDialog()
