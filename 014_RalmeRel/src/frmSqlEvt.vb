@@ -57,7 +57,7 @@ Public Class frmSqlEvt
         End If
 
         Try
-            Dim sqlConn As New SqlConnection
+            Using sqlConn As New SqlConnection
             Dim sqlCmd As New SqlCommand
             Dim sqlDr As SqlDataReader
 
@@ -89,6 +89,7 @@ Public Class frmSqlEvt
 
             sqlConn.Close()
             sqlConn.Dispose()
+            End Using
 
         Catch ex As Exception
             ' Rows read before the failure stay in lstRows and are still shown.
