@@ -49,9 +49,9 @@ Public Class frmSqlEvtLog
             End If
         End If
         Try
-            Dim SqlConn As New SqlClient.SqlConnection
+            Using SqlConn As New SqlClient.SqlConnection
             SqlConn.ConnectionString = m_ReportDBConnectionString
-            Dim SqlCmd As New SqlClient.SqlCommand
+            Using SqlCmd As New SqlClient.SqlCommand
             Dim SqlReader As SqlClient.SqlDataReader
             SqlConn.Open()
             SqlCmd.Connection = SqlConn
@@ -84,6 +84,8 @@ Public Class frmSqlEvtLog
             SqlReader.Close()
             SqlConn.Close()
             SqlConn.Dispose()
+            End Using
+            End Using
         Catch ex As Exception
             ' Rows added before the failure stay in lstRows and are still shown when the worker
             ' completes.
