@@ -70,9 +70,9 @@ Public Class frmSqlEvtUpdate
 
             'Verifying SQL command and set values accordingly to screen
             If strSqlReturn.Contains("#") Then
-                ' Anything but exactly one updated row counts as failure, and the buttons are
+                ' No updated row counts as failure, and the buttons are
                 ' restored since no swap is left pending.
-                If strSqlReturn.Split("#")(3) <> "1" Then
+                If strSqlReturn.Split("#")(3) = "0" Then
                     MessageBox.Show(strSqlReturn.Split("#")(3), "Error setting GUID", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     btnClose.Enabled = True
                     btnReadSetGuid.Enabled = True
@@ -130,8 +130,8 @@ Public Class frmSqlEvtUpdate
     Public Function ExecuteSql(ByVal strGuidRefFirst As String, ByVal strGuidRefLast As String)
 
         Dim strReturn As String = ""
+        Dim tbConn As New SqlConnection
         Try
-            Dim tbConn As New SqlConnection
             tbConn.ConnectionString = m_ReportDBConnectionString
             Dim tbComm As New SqlCommand
             tbConn.Open()
@@ -176,6 +176,8 @@ Public Class frmSqlEvtUpdate
 
         Catch ex As Exception
             strReturn = ex.Message
+        Finally
+            tbConn.Dispose()
         End Try
 
         Return strReturn
@@ -204,8 +206,8 @@ Public Class frmSqlEvtUpdate
             timCheck.Enabled = False
             lblWait.Visible = False
 
+            Dim tbConn As New SqlConnection
             Try
-                Dim tbConn As New SqlConnection
                 tbConn.ConnectionString = m_ReportDBConnectionString
                 Dim tbComm As New SqlCommand
                 tbConn.Open()
@@ -226,6 +228,9 @@ Public Class frmSqlEvtUpdate
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+                Exit Sub
+            Finally
+                tbConn.Dispose()
             End Try
 
             'Enable read guid button
@@ -236,8 +241,8 @@ Public Class frmSqlEvtUpdate
     End Sub
 
     Private Sub updateLastStamp()
+        Dim tbConn As New SqlConnection
         Try
-            Dim tbConn As New SqlConnection
             tbConn.ConnectionString = m_ReportDBConnectionString
             Dim tbComm As New SqlCommand
             tbConn.Open()
@@ -258,6 +263,8 @@ Public Class frmSqlEvtUpdate
 
         Catch ex As Exception
             txtLastTimeStamp.Text = ex.Message
+        Finally
+            tbConn.Dispose()
         End Try
     End Sub
 
