@@ -52,10 +52,10 @@ Public Class frmSqlFirstLoggedValue
         End If
         Try
 
-            Dim cnStr As New SqlConnection
+            Using cnStr As New SqlConnection
             cnStr.ConnectionString = m_ReportDBConnectionString
 
-            Dim cmd = New SqlCommand
+            Using cmd = New SqlCommand
             cnStr.Open()
             cmd.Connection = cnStr
             ' In seconds: 90000 is 25 hours.
@@ -66,7 +66,7 @@ Public Class frmSqlFirstLoggedValue
                                 " GROUP BY dbo.tbLoggedEntities.ID, dbo.tbLoggedEntities.Path" &
                                 " ORDER BY DateTimeStamp"
 
-            Dim dr = cmd.ExecuteReader
+            Using dr = cmd.ExecuteReader
 
             ' Rows are cleared here rather than in ReadNewData, because CreateDataTable keeps the
             ' same table and columns across refreshes.
@@ -77,9 +77,12 @@ Public Class frmSqlFirstLoggedValue
                 dt.Rows.Add(New Object() {clsFunc.CheckDbNull(dr(0)), Convert.ToInt32(clsFunc.CheckDbNull(dr(1))), clsFunc.CheckDbNull(dr(2))})
             End While
             dr.Close()
+            End Using
             cnStr.Close()
 
             cnStr.Dispose()
+            End Using
+            End Using
 
         Catch ex As Exception
             bgWork.ReportProgress(1, ex.Message)
