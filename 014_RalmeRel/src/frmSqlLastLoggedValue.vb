@@ -51,9 +51,10 @@ Public Class frmSqlLastLoggedValue
             End If
         End If
 
+        Dim cnSQL As New SqlConnection
+        Dim dr As SqlDataReader = Nothing
         Try
 
-            Dim cnSQL As New SqlConnection
             cnSQL.ConnectionString = m_ReportDBConnectionString
             Dim cmd As New SqlCommand
             Dim strSQLWhere As String = ""
@@ -75,7 +76,7 @@ Public Class frmSqlLastLoggedValue
 
             cmd.CommandText = strSQLWhere
 
-            Dim dr As SqlDataReader = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader()
 
             ' dt lives across refreshes, so the old rows are removed before reading.
             dt.Clear()
@@ -95,6 +96,9 @@ Public Class frmSqlLastLoggedValue
 
             bgWork.ReportProgress(1, ex.Message)
 
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            cnSQL.Dispose()
         End Try
 
     End Sub
