@@ -51,8 +51,9 @@ Public Class frmSqlLogValues
             End If
         End If
 
+        Dim myConnection As New SqlConnection
+        Dim rdr As SqlDataReader = Nothing
         Try
-            Dim myConnection As New SqlConnection
             myConnection.ConnectionString = m_ReportDBConnectionString
             ' The right outer join keeps readings with no matching entity, and their Path comes
             ' back NULL.
@@ -66,7 +67,7 @@ Public Class frmSqlLogValues
             myConnection.Open()
             myCommand.Connection = myConnection
             myCommand.CommandText = mySelectQuery
-            Dim rdr As SqlDataReader = myCommand.ExecuteReader
+            rdr = myCommand.ExecuteReader
 
             Dim s As SqlLogValue
             ' Fields are read by position, so tbLogTimeValues must keep this column order, with
@@ -93,6 +94,9 @@ Public Class frmSqlLogValues
 
             bgWork.ReportProgress(1, ex.Message)
 
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            myConnection.Dispose()
         End Try
 
     End Sub
