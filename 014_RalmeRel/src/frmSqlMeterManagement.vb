@@ -12,7 +12,7 @@ Public Class frmSqlMeterManagement
 #Region " Skin "
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Dim backBrush As New System.Drawing.Drawing2D.LinearGradientBrush( _
+            Using backBrush As New System.Drawing.Drawing2D.LinearGradientBrush( _
                 New Rectangle(New Point(0, 0), Me.ClientSize), _
                 ControlPaint.LightLight(MyBase.BackColor), _
                 MyBase.BackColor, _
@@ -20,6 +20,7 @@ Public Class frmSqlMeterManagement
             ' Focus 0 puts BackColor at the left edge, fading to the lighter shade at the right.
             backBrush.SetBlendTriangularShape(0)
             e.Graphics.FillRectangle(backBrush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -57,7 +58,7 @@ Public Class frmSqlMeterManagement
 
     Private Sub frmSqlMeterManagement_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Dim cnDB As New SqlConnection
+            Using cnDB As New SqlConnection
             cnDB.ConnectionString = m_ReportDBConnectionString
             Dim cmDB As New SqlCommand
             cnDB.Open()
@@ -67,7 +68,7 @@ Public Class frmSqlMeterManagement
             ' and the assignments below turn that text back into a DateTime.
             cmDB.CommandText = "SELECT CONVERT(varchar,OldMeterEndTime,20), OldMeterEndValue, CONVERT(varchar,NewMeterStartTime,20), StartValue, MaxValue FROM tbMeterReplacement WHERE EntityID = @EntityID"
             cmDB.Parameters.AddWithValue("@EntityID", CStr(EntityId))
-            Dim dr As SqlDataReader = cmDB.ExecuteReader
+            Using dr As SqlDataReader = cmDB.ExecuteReader
             While dr.Read()
                 ' A NULL column keeps the field's default, which is Now for times and 0 for
                 ' values.
@@ -91,9 +92,11 @@ Public Class frmSqlMeterManagement
                 bolNew = False
             End While
             dr.Close()
+            End Using
 
             cnDB.Close()
             cnDB.Dispose()
+            End Using
 
             dtpEndDate.Value = dtEndDateTime
             dtpEndTime.Value = dtEndDateTime
@@ -106,6 +109,8 @@ Public Class frmSqlMeterManagement
             txtValueConstant.Text = valueConstant
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Failed to load meter data", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            btnOk.Enabled = False
         End Try
         Me.Focus()
     End Sub
@@ -116,11 +121,11 @@ Public Class frmSqlMeterManagement
         dtEndDateTime = dtpEndDate.Value.Date + dtpEndTime.Value.TimeOfDay
         dtStartDateTime = dtpStartDate.Value.Date + dtpStartTime.Value.TimeOfDay
 
+        Try
         valueEnd = txtValueEnd.Text
         valueStart = txtValueStart.Text
         valueMax = txtValueMax.Text
-        Try
-            Dim cnDB As New SqlConnection
+            Using cnDB As New SqlConnection
             cnDB.ConnectionString = m_ReportDBConnectionString
             Dim cmDB As New SqlCommand
             cnDB.Open()
@@ -151,6 +156,7 @@ Public Class frmSqlMeterManagement
             cmDB.ExecuteNonQuery()
             cnDB.Close()
             cnDB.Dispose()
+            End Using
             ' Setting this first means another OK on this instance, if the form stays open,
             ' updates the saved row rather than inserting a second one.
             bolNew = False
