@@ -49,11 +49,11 @@ Public Class frmSqlMeters
             End If
         End If
 
+        Dim CN As New Data.SqlClient.SqlConnection
+        Dim dataReader As Data.SqlClient.SqlDataReader = Nothing
         Try
-            Dim CN As New Data.SqlClient.SqlConnection
             CN.ConnectionString = m_ReportDBConnectionString
             Dim cmd As New Data.SqlClient.SqlCommand
-            Dim dataReader As Data.SqlClient.SqlDataReader
             CN.Open()
             cmd.Connection = CN
 
@@ -84,6 +84,9 @@ Public Class frmSqlMeters
             ' Code 1 carries the error text to the UI thread. The table keeps whatever it held
             ' when the failure hit, and that is still bound on completion.
             bgWork.ReportProgress(1, ex.Message)
+        Finally
+            If dataReader IsNot Nothing Then dataReader.Close()
+            CN.Dispose()
         End Try
     End Sub
 
