@@ -48,11 +48,11 @@ Public Class frmSqlRefLogValues
             End If
         End If
 
+        Dim CN As New Data.SqlClient.SqlConnection
+        Dim cmd As New Data.SqlClient.SqlCommand
+        Dim dataReader As Data.SqlClient.SqlDataReader = Nothing
         Try
-            Dim CN As New Data.SqlClient.SqlConnection
             CN.ConnectionString = m_ReportDBConnectionString
-            Dim cmd As New Data.SqlClient.SqlCommand
-            Dim dataReader As Data.SqlClient.SqlDataReader
             CN.Open()
             cmd.Connection = CN
 
@@ -82,6 +82,10 @@ Public Class frmSqlRefLogValues
             ' Code 1 carries the error text to the UI thread. The table keeps whatever it held
             ' when the failure hit, and that is still shown.
             bgWork.ReportProgress(1, ex.Message)
+        Finally
+            If dataReader IsNot Nothing Then dataReader.Close()
+            cmd.Dispose()
+            CN.Dispose()
         End Try
     End Sub
 
