@@ -48,7 +48,7 @@ Public Class frmSqlReports
             bolDbVer = True
         End If
         Try
-            Dim DbConn As New SqlClient.SqlConnection
+            Using DbConn As New SqlClient.SqlConnection
             DbConn.ConnectionString = m_ReportDBConnectionString
             Dim OdbcCmd As New SqlCommand
             DbConn.Open()
@@ -70,6 +70,7 @@ Public Class frmSqlReports
             OdbReader.Close()
             DbConn.Close()
             DbConn.Dispose()
+            End Using
         Catch ex As Exception
             ' DoWork runs off the UI thread, so errors are passed out as progress code 1 and shown
             ' on the UI thread. Rows read before the error are still displayed.
@@ -105,6 +106,7 @@ Public Class frmSqlReports
                             "This will make the agent check if all reports are present in the ES on next update which happens after max 5 minutes." + Environment.NewLine + Environment.NewLine +
                             "Are you sure you want to do this?", "Resync reports to ES", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             Me.btnRefresh.Enabled = False
+            Me.btnResync.Enabled = False
             bgWorkChange.RunWorkerAsync()
         End If
     End Sub
@@ -112,7 +114,7 @@ Public Class frmSqlReports
     Private Sub bgWorkChange_DoWork(sender As Object, e As DoWorkEventArgs) Handles bgWorkChange.DoWork
         'Change all isWinEsLinked to 0
         Try
-            Dim DbConn As New SqlClient.SqlConnection
+            Using DbConn As New SqlClient.SqlConnection
             DbConn.ConnectionString = m_ReportDBConnectionString
             Dim OdbcCmd As New SqlCommand
             DbConn.Open()
@@ -122,7 +124,8 @@ Public Class frmSqlReports
             OdbcCmd.ExecuteNonQuery()
             DbConn.Close()
             DbConn.Dispose()
-            ReadNewData()
+            End Using
+            e.Result = True
         Catch ex As Exception
             bgWorkChange.ReportProgress(1, ex.Message)
         End Try
@@ -137,5 +140,9 @@ Public Class frmSqlReports
     Private Sub bgWorkChange_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgWorkChange.RunWorkerCompleted
         dgvEvt.ClearSelection()
         Me.btnRefresh.Enabled = True
+        Me.btnResync.Enabled = True
+        If e.Error Is Nothing AndAlso e.Result IsNot Nothing AndAlso Not bgWork.IsBusy Then
+            ReadNewData()
+        End If
     End Sub
 End Class
