@@ -5,11 +5,12 @@ Public Class frmSqlSeqNoGaps
     Protected Overloads Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
         Try
             Dim rect As New Rectangle(New Point(0, 0), Me.ClientSize)
-            Dim brush As New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
-            ' Focus 0.0 puts BackColor at the left edge and fades to the lighter shade toward the
-            ' right.
-            brush.SetBlendTriangularShape(0.0F)
-            e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            Using brush As New Drawing2D.LinearGradientBrush(rect, ControlPaint.LightLight(Me.BackColor), Me.BackColor, Drawing2D.LinearGradientMode.Horizontal)
+                ' Focus 0.0 puts BackColor at the left edge and fades to the lighter shade toward the
+                ' right.
+                brush.SetBlendTriangularShape(0.0F)
+                e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -66,9 +67,9 @@ Public Class frmSqlSeqNoGaps
             End If
         End If
 
+        Dim cnSQL As New SqlConnection
         Try
 
-            Dim cnSQL As New SqlConnection
             cnSQL.ConnectionString = m_ReportDBConnectionString
             Dim cmd As New SqlCommand
 
@@ -114,6 +115,7 @@ Public Class frmSqlSeqNoGaps
 
         Catch ex As Exception
 
+            cnSQL.Dispose()
             bgWork.ReportProgress(1, ex.Message)
 
         End Try
@@ -139,8 +141,8 @@ Public Class frmSqlSeqNoGaps
         dgvEvt.ClearSelection()
         dgvEvt.Columns(0).Width = 110
         dgvEvt.Columns(0).Resizable = DataGridViewTriState.False
-        ' Column 2 is Previous SeqNo.
-        dgvEvt.Columns(2).Width = 108
+        ' Column 1 is Event SeqNo and column 2 Previous SeqNo.
+        dgvEvt.Columns(1).Width = 108
         dgvEvt.Columns(1).Resizable = DataGridViewTriState.False
         dgvEvt.Columns(2).Width = 108
         dgvEvt.Columns(2).Resizable = DataGridViewTriState.False
