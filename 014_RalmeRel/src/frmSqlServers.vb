@@ -45,7 +45,7 @@ Public Class frmSqlServers
 			End If
 		End If
 		Try
-			Dim sqlConn As New SqlConnection
+			Using sqlConn As New SqlConnection
 			sqlConn.ConnectionString = m_ReportDBConnectionString
 			Dim sqlCmd As New SqlCommand
 			sqlConn.Open()
@@ -73,6 +73,7 @@ Public Class frmSqlServers
 			sqlDr.Close()
 			sqlConn.Close()
 			sqlConn.Dispose()
+			End Using
 		Catch ex As Exception
 			' The error is reported rather than rethrown, so completion still shows rows read
 			' before the failure and re-enables Refresh.
