@@ -40,7 +40,7 @@ Public Class frmVersioner
         Dim c As New Collection
 
         Try
-            Dim tgmlReader As New XmlTextReader(m_TGMLFileName)
+            Using tgmlReader As New XmlTextReader(m_TGMLFileName)
             tgmlReader.WhitespaceHandling = WhitespaceHandling.None
             tgmlReader.XmlResolver = Nothing
             Dim tgml As New XmlDocument
@@ -109,9 +109,10 @@ Public Class frmVersioner
                 Next
             Next
             tgmlReader.Close()
+            End Using
 
         Catch ex As Exception
-            MessageBox.Show("Error in TGMLRead" & vbCrLf & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Question)
+            MessageBox.Show("Error in TGMLRead" & vbCrLf & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
