@@ -141,6 +141,9 @@ Public Class frmMainLonWorksCleanup
             Return True
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            lvwAccesses.Items.Clear()
+            lvwAccesses.Enabled = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "LonWorksCleanup - Error")
             Return False
         End Try
     End Function
@@ -207,7 +210,7 @@ Public Class frmMainLonWorksCleanup
                 Dim ColTagName As String = Strings.Left(Lvi.Text & Space(35), 35)
                 Dim ColAccess As String = Strings.Left(Lvi.SubItems(2).Text & Space(12), 12)
                 Dim ColIOName As String = Strings.Left(Lvi.SubItems(1).Text & Space(50), 50)
-                Dim ColIOType As String = Lvi.SubItems(4).Text
+                Dim ColIOType As String = Lvi.SubItems(3).Text
                 sb.Append(ColTagName & vbTab & ColAccess & vbTab & ColIOName & vbTab & ColIOType & vbCrLf)
             Next
             My.Computer.Clipboard.SetText(sb.ToString)
@@ -278,6 +281,7 @@ Public Class frmMainLonWorksCleanup
     Private Sub cmdReadVELNORELReport_Click(ByVal s As Object, ByVal e As System.EventArgs) Handles cmdReadVELNORELReport.Click
         ' These stay disabled while the report is read and are enabled again after a completed
         ' read.
+        Dim SaveWasEnabled As Boolean = cmdSaveDBDump.Enabled
         lvwAccesses.Enabled = False
         cmdReadVELNORELReport.Enabled = False
         cmdSaveDBDump.Enabled = False
@@ -292,6 +296,9 @@ Public Class frmMainLonWorksCleanup
             If MsgBox("No file was selected.  Are you giving up?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 End
             Else
+                lvwAccesses.Enabled = lvwAccesses.Items.Count > 0
+                cmdReadVELNORELReport.Enabled = True
+                cmdSaveDBDump.Enabled = SaveWasEnabled
                 Exit Sub
             End If
         End If
@@ -310,8 +317,10 @@ Public Class frmMainLonWorksCleanup
         lvwSubsystems.Items.Clear()
         lvwFunctionBlocks.Items.Clear()
         lvwDevices.Items.Clear()
+        lvwPoints.Items.Clear()
         Me.Cursor = Cursors.WaitCursor
         Dim rtr As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(m_RptFileName)
+        Try
         ' Each index stays -1 until an H row names that column.
         Dim lNameIx As Integer = -1
         Dim lDevIx As Integer = -1
@@ -437,7 +446,7 @@ Public Class frmMainLonWorksCleanup
                                 LonFBPath = LMOName
 
                                 Dim lvwi As ListViewItem = lvwFunctionBlocks.Items.Add(LMOName)
-                                lvwi.SubItems.Add(LMNVAccess.Name)
+                                If LMNVAccess IsNot Nothing Then lvwi.SubItems.Add(LMNVAccess.Name) Else lvwi.SubItems.Add("")
                                 lvwi.SubItems.Add(Line)
 
                             Case "lcaClassIdNetworkVariable"
@@ -456,8 +465,10 @@ Public Class frmMainLonWorksCleanup
                                 ' directly on the device.
                                 Dim Key As String
                                 If ObjPath Like "*.LonMarkObject-*" Then
+                                    If LMNVAccess Is Nothing Then Continue Do
                                     Key = LMNVAccess.Name & vbTab & DeviceName & vbTab & LonFBPath & vbTab & ItemName
                                 Else
+                                    If Access Is Nothing Then Continue Do
                                     Key = Access.Name & vbTab & DeviceName & vbTab & ItemName
                                 End If
                                 ' The first sighting of a key creates the point. A repeat under a
@@ -507,12 +518,14 @@ Public Class frmMainLonWorksCleanup
         Loop
 
         lblBlab.Text = ""
-        rtr.Close()
+        Finally
+            rtr.Close()
+        End Try
         ' Selecting the Points tab raises SelectedIndexChanged, which points lvw at lvwPoints.
         tab.SelectTab(1)
 
-        ' Sections are checked in the same order WriteErrorsCSV writes them. lvwPoints is not
-        ' cleared here, so each read appends its rows.
+        ' Sections are checked in the same order WriteErrorsCSV writes them. lvwPoints was
+        ' cleared above, so each read lists only its own rows.
         ProcessPointType("IOReal")
         ProcessPointType("IOInt")
         ProcessPointType("IODisc")
@@ -537,7 +550,10 @@ Public Class frmMainLonWorksCleanup
         For i As Integer = 1 To sec.LineCount
             Dim DataLine As String = sec.DataLine(i)
             Dim AccessName As String = sec.GetDataItem(DataLine, "AccessName")
-            If Not m_SelectedAccessNames.Contains(AccessName) Then Continue For
+            If Not m_SelectedAccessNames.Contains(AccessName) Then
+                sec(CStr(i)) = ""
+                Continue For
+            End If
             Dim TagName As String = sec.GetDataItem(DataLine, "Tagname")
             Dim IOServerItemName As String = sec.GetDataItem(DataLine, "ItemName")
             Dim lvwi As ListViewItem = lvwPoints.Items.Add(TagName)

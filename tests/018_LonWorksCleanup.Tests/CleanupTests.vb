@@ -131,6 +131,19 @@ Public Class CleanupTests
     End Sub
 
     <Fact>
+    Public Sub ANarrowerReadAgainListsAndWritesOnlyTheTagsOfItsAccess()
+        Start()
+        ReadReport()
+        ' AccD alone: the report's LonMark object rows belong to no selected access.
+        Ctl(Of ListView)(Form, "lvwAccesses").Items(1).Selected = False
+        Answer(Sub() Ctl(Of Button)(Form, "cmdReadVELNORELReport").PerformClick(), Sub(d) ChooseFile(d, Report))
+        Assert.Equal({"T5|Dev1.nvoStatus 1|AccD|IOInt| ", "T6|Dev1|AccD|IOInt|Invalid LonWorks item name"}, Rows("lvwPoints"))
+        Dim saved = Path.Combine(Scratch, "checked.csv")
+        Answer(Sub() Ctl(Of Button)(Form, "cmdSaveDBDump").PerformClick(), Sub(d) ChooseFile(d, saved))
+        Assert.Equal(DumpLines.Where(Function(l) Not l.StartsWith("T6,")), File.ReadAllLines(saved))
+    End Sub
+
+    <Fact>
     Public Sub ListsSortByTheClickedColumnAndCopyTheirRowsAsText()
         Start()
         ReadReport()
@@ -148,7 +161,7 @@ Public Class CleanupTests
         points.ContextMenu.MenuItems(0).PerformClick()
         Dim lines = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(7, lines.Length)
-        Assert.Equal("T1".PadRight(35) & vbTab & "AccL".PadRight(12) & vbTab & "Dev1.Dev1.nvoTemp".PadRight(50) & vbTab & " ", lines(0))
+        Assert.Equal("T1".PadRight(35) & vbTab & "AccL".PadRight(12) & vbTab & "Dev1.Dev1.nvoTemp".PadRight(50) & vbTab & "IOReal", lines(0))
     End Sub
     <Fact>
     Public Sub ReadingWarnsOfOddAccessesAndBrokenSections()
