@@ -102,6 +102,11 @@ Public Class frmRPTBlocks
         ' This is the number of block types that already have a row in the list view.
         Dim MaxBlockCount As Integer = 0
 
+        ' Rows must stay in collection order while they are added, and the columns are rebuilt.
+        lvw.ListViewItemSorter = Nothing
+        m_SortColumn = 0
+        m_SortOrder = SortOrder.None
+
         lvw.Items.Clear()
         ' Clearing the columns also removes the designer's columns. The table is rebuilt with one
         ' column per file.

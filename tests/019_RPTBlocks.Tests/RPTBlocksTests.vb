@@ -38,6 +38,13 @@ Public Class RPTBlocksTests
             Assert.Equal({"SIM|0|1", "POLL|1|0", "RNET|2|1"}, Rows(lvw))
             columnClick.Invoke(w, {lvw, New ColumnClickEventArgs(0)})
             Assert.Equal({"POLL|1|0", "RNET|2|1", "SIM|0|1"}, Rows(lvw))
+
+            ' Browsing again while a file column is sorted: each row keeps its own count, and the sort starts anew.
+            columnClick.Invoke(w, {lvw, New ColumnClickEventArgs(2)})
+            Answer(Sub() Member(Of Button)(w, "cmdBrowse").PerformClick(), Sub(d) ChooseFile(d, a))
+            Assert.Equal({"RNET|2", "POLL|1"}, Rows(lvw))
+            columnClick.Invoke(w, {lvw, New ColumnClickEventArgs(0)})
+            Assert.Equal({"POLL|1", "RNET|2"}, Rows(lvw))
         Finally
             w.Close()
         End Try
