@@ -122,9 +122,8 @@ Module Functions
         ' returns DefaultValue without touching the registry.
         Select Case MachineOrUser
             Case "HKEY_LOCAL_MACHINE"
-                ' CreateSubKey creates the key if it is missing, so reading an absent key still
-                ' leaves the key behind.
-                darParityKey = My.Computer.Registry.LocalMachine.CreateSubKey(KeyName)
+                ' OpenSubKey opens the key read-only and returns Nothing if the key is missing.
+                darParityKey = My.Computer.Registry.LocalMachine.OpenSubKey(KeyName)
 
             Case "HKEY_CURRENT_USER"
                 darParityKey = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
@@ -134,7 +133,12 @@ Module Functions
 
         End Select
 
-        Return CStr(darParityKey.GetValue(ValueName, DefaultValue))
+        If darParityKey Is Nothing Then Return DefaultValue
+        Try
+            Return CStr(darParityKey.GetValue(ValueName, DefaultValue))
+        Finally
+            darParityKey.Close()
+        End Try
 
     End Function
 
@@ -151,6 +155,7 @@ Module Functions
         Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(RegName)
         SetAppScreenLocation(RegKey, frmMain)
 L0:
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
     Friend Sub SetAppScreenLocation(ByRef RegKey As Microsoft.Win32.RegistryKey, ByVal frmMain As Form)
 
@@ -186,6 +191,7 @@ L0:
         Dim RegKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(RegName)
         GetAppScreenLocation(RegKey, frmMain)
 L0:
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
     Friend Sub GetAppScreenLocation(ByVal RegKey As Microsoft.Win32.RegistryKey, ByRef frmMain As Form)
         ' Any failure, such as a stored value CInt cannot convert, skips the remaining lines. The
@@ -438,7 +444,7 @@ L0:
         Dim I As Integer
         If StartIndex < 0 Then StartIndex = LBound(lpName)
         ExtractStringFromBytes = ""
-        For I = StartIndex To UBound(lpName) - 1
+        For I = StartIndex To UBound(lpName)
             ' Stops at the first zero byte, and each byte maps to one character through Chr.
             If lpName(I) = 0 Then Exit For
             ExtractStringFromBytes = ExtractStringFromBytes & Chr(lpName(I))
@@ -575,6 +581,7 @@ L0:
             End If
         Loop
 
+        FormGraphics.Dispose()
         Return FullPath
 
     End Function
