@@ -54,6 +54,7 @@ Public Class frmMain_AlarmCompare
         ' Save values in System Registry
         SetAppScreenLocation(m_RegKey, Me)
         m_RegKey.SetValue("CSVFile", txtCSVFileName.Text)
+        m_RegKey.Close()
     End Sub
 
 
@@ -74,6 +75,7 @@ Public Class frmMain_AlarmCompare
         ' " plus the input's file name.
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
         AlarmFile.NewLine = vbCrLf ' Mono: WriteLine ends lines in LF
+        Try
         AlarmFile.WriteLine(":MODE=REPLACE")
 
         ' ALARM GROUP
@@ -187,7 +189,9 @@ Public Class frmMain_AlarmCompare
         AddLine("", Records & " of " & Section.LineCount & " I/O Real entries copied.")
 
         ' Finished!
-        AlarmFile.Close()
+        Finally
+            AlarmFile.Close()
+        End Try
         AddLine(AlarmFilename & " written successfully.")
     End Sub
 
@@ -200,6 +204,7 @@ Public Class frmMain_AlarmCompare
         AlarmFilename = ExtractPathFromFullFileName(txtCSVFileName.Text) & "\LOGGED TAGS FROM " & ExtractFileNameFromPath(txtCSVFileName.Text, True)
         AlarmFile = My.Computer.FileSystem.OpenTextFileWriter(AlarmFilename, False)
         AlarmFile.NewLine = vbCrLf ' Mono: WriteLine ends lines in LF
+        Try
         AlarmFile.WriteLine(":MODE=REPLACE")
 
         ' Sections appear in the output in this call order.
@@ -212,7 +217,9 @@ Public Class frmMain_AlarmCompare
         LoggedGroup("MemoryReal", AlarmFile)
         LoggedGroup("IOReal", AlarmFile)
 
-        AlarmFile.Close()
+        Finally
+            AlarmFile.Close()
+        End Try
         AddLine(AlarmFilename & " written successfully.")
     End Sub
 
@@ -260,12 +267,13 @@ Public Class frmMain_AlarmCompare
                 ' stops at the first quote not followed by another.
                 Do
                     QuoteEnd = InStr(QuoteStart + 1, Line, Chr(34), CompareMethod.Text)
+                    If QuoteEnd = 0 Then Line = Strings.Left(Line, Line.Length - 1) & Chr(34) & "," : Continue Do
                     If Mid(Line, QuoteEnd + 1, 1) <> Chr(34) Then Exit Do
                     QuoteStart = QuoteEnd + 1
                 Loop
 
                 NumItems += 1
-                Items(NumItems) = Strings.Left(Line, QuoteEnd - 1)
+                Items(NumItems) = Mid(Line, 2, QuoteEnd - 2)
                 Debug.Assert(Mid(Line, QuoteEnd + 1, 1) = ",")
                 Line = Mid(Line, QuoteEnd + 2)
             Else

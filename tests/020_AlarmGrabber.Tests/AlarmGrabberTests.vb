@@ -80,6 +80,16 @@ Public Class AlarmGrabberTests
     End Sub
 
     <Fact>
+    Public Sub AFieldWhoseQuoteIsNotClosedEndsTheSplit()
+        Start()
+        Dim getItems = GetType(AlarmGrabber.frmMain_AlarmCompare).GetMethod("GetItems", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim args As Object() = {"Tag,""a,Off,No", Nothing}
+        Dim split = Threading.Tasks.Task.Run(Function() CInt(getItems.Invoke(Form, args)))
+        Assert.True(split.Wait(5000), "the split never ends")
+        Assert.Equal({"Tag", "a,Off,No"}, CType(args(1), String()).Skip(1))
+    End Sub
+
+    <Fact>
     Public Sub ReadFailuresAreReportedAndKeepTheButtonsOff()
         Start()
         Dim box = Ctl(Of TextBox)(Form, "txtCSVFileName")
