@@ -45,13 +45,17 @@ Public Class frmMainMelnoNo
 
         cmdBrowse.Text = "Reading VELNOREL Report"
         cmdBrowse.Enabled = False
+        lvw.Items.Clear()
 
         Dim lvwName As Integer = -1
         Dim lvwObjectType As Integer = -1
         Dim lvwObjectPath As Integer = -1
+        Dim sPending As String = Nothing
 
-        Do While Not sr.EndOfStream
-            Dim sLine As String = Trim(sr.ReadLine())
+        Try
+        Do While sPending IsNot Nothing OrElse Not sr.EndOfStream
+            Dim sLine As String = If(sPending, Trim(sr.ReadLine()))
+            sPending = Nothing
 
             If sLine.Length Then
                 Dim sa As String() = Split(sLine, ",")
@@ -77,7 +81,10 @@ Public Class frmMainMelnoNo
                         Do While Not sr.EndOfStream
                             sLine = Trim(sr.ReadLine())
                             sa = Split(sLine, ",")
-                            If sa(0) <> "O" Then Exit Do
+                            If sa(0) <> "O" Then
+                                sPending = sLine
+                                Exit Do
+                            End If
                             ' Each channel starts at a count of "0" and keeps its path in the
                             ' zero-width Path column.
                             If sa(lvwObjectType) = "Channel" Then
@@ -106,8 +113,12 @@ Public Class frmMainMelnoNo
                 End If
             End If
         Loop
+        Finally
+            sr.Close()
+            cmdBrowse.Text = "Browse for VELNOREL Report"
+            cmdBrowse.Enabled = True
+        End Try
 
-        sr.Close()
         CollisionDevices = 0
         ' Summed before the Total row is added, so the total never includes itself.
         For Each i In lvw.Items
@@ -115,8 +126,6 @@ Public Class frmMainMelnoNo
         Next
 
         lvw.Items.Add("Total").SubItems.Add(CStr(CollisionDevices))
-        cmdBrowse.Text = "Browse for VELNOREL Report"
-        cmdBrowse.Enabled = True
     End Sub  'cmdBrowse_Click
 
     ' Handle the user clicking on a column header.

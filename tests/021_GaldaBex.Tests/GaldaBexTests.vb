@@ -37,6 +37,12 @@ Public Class GaldaBexTests
             Assert.Equal({"Total|3", "Ch10|2|Net.Ch10", "Ch1|1|Net.Ch1"}, Rows(lvw))
             columnClick.Invoke(w, {lvw, New ColumnClickEventArgs(1)})
             Assert.Equal({"Ch1|1|Net.Ch1", "Ch10|2|Net.Ch10", "Total|3"}, Rows(lvw))
+
+            ' A second report replaces the list; a header right after a block starts a block of its own.
+            File.WriteAllLines(report, {"H,Name,(ObjectType),(ObjectPath)", "O,Ch1,Channel,Net.Ch1",
+                                        "H,Name,(ObjectType),(ObjectPath)", "O,Dev1,AppDevice,Net.Ch1.AppDevice-1"})
+            Answer(Sub() Member(Of Button)(w, "cmdBrowse").PerformClick(), Sub(d) ChooseFile(d, report))
+            Assert.Equal({"Ch1|1|Net.Ch1", "Total|1"}, Rows(lvw))
         Finally
             w.Close()
         End Try
