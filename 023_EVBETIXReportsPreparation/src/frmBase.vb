@@ -273,6 +273,7 @@ Public Class frmBase
                     + "Do you want to run the program anyway?", "EVBETIX Reports Preparation - Administrator rights", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = Windows.Forms.DialogResult.No) Then
                     Me.Close()
                     Me.Dispose()
+                    Exit Sub
                 End If
             End If
 
@@ -291,6 +292,7 @@ Public Class frmBase
                 If (res = Windows.Forms.DialogResult.No) Then
                     Me.Close()
                     Me.Dispose()
+                    Exit Sub
                 End If
             End If
 
@@ -303,6 +305,7 @@ Public Class frmBase
                     + "Do you want to run the program anyway?", "EVBETIX Reports Preparation - .NET Framework Version", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = Windows.Forms.DialogResult.No) Then
                     Me.Close()
                     Me.Dispose()
+                    Exit Sub
                 End If
             End If
 
