@@ -75,17 +75,23 @@ Module Functions
 
         Select Case MachineOrUser
             Case "HKEY_LOCAL_MACHINE"
-                ' CreateSubKey opens the key for writing and creates it when absent, so even a
-                ' lookup leaves an empty key behind. Under Option Compare Text the hive names
+                ' OpenSubKey opens the machine key read-only and gives Nothing when it is absent.
+                ' For the user hive, CreateSubKey creates the key when absent, so even a lookup
+                ' leaves an empty key behind. Under Option Compare Text the hive names
                 ' match without regard to case.
-                RegKey = My.Computer.Registry.LocalMachine.CreateSubKey(KeyName)
+                RegKey = My.Computer.Registry.LocalMachine.OpenSubKey(KeyName)
             Case "HKEY_CURRENT_USER"
                 RegKey = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
             Case Else
                 Return DefaultValue
         End Select
 
-        Return CType(RegKey.GetValue(ValueName, DefaultValue), String)
+        If RegKey Is Nothing Then Return DefaultValue
+        Try
+            Return CType(RegKey.GetValue(ValueName, DefaultValue), String)
+        Finally
+            RegKey.Close()
+        End Try
     End Function
 #End Region
 
@@ -104,6 +110,7 @@ Module Functions
         RegKey = My.Computer.Registry.CurrentUser.CreateSubKey(RegName)
         SetAppScreenLocation(RegKey, frmMain)
 Whoops:
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
 
     Friend Sub SetAppScreenLocation(ByRef RegKey As Microsoft.Win32.RegistryKey, ByVal frmMain As Form)
@@ -139,6 +146,7 @@ Whoops:
         RegKey = My.Computer.Registry.CurrentUser.CreateSubKey(RegName)
         GetAppScreenLocation(RegKey, frmMain)
 Whoops:
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
 
     Friend Sub GetAppScreenLocation(ByVal RegKey As Microsoft.Win32.RegistryKey, ByRef frmMain As Form)
@@ -434,9 +442,9 @@ Whoops:
         Dim lTemp As String = ""
         j = UBound(lpName)
 
-        ' Reading stops at the first zero byte and never reaches the last element. Chr maps each
+        ' Reading stops at the first zero byte or after the last element. Chr maps each
         ' byte through the current ANSI code page.
-        For i = StartIndex To j - 1
+        For i = StartIndex To j
             If lpName(i) = 0 Then Exit For
             lTemp = lTemp & Chr(lpName(i))
         Next i
@@ -562,6 +570,7 @@ Whoops:
 
         Loop
 
+        gr.Dispose()
         Return FullPath
 
     End Function
