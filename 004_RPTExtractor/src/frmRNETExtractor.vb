@@ -23,7 +23,7 @@ Partial Public Class frmRNETExtractor
     Private Sub Me_Load(ByVal s As Object, ByVal e As EventArgs) Handles Me.Load
         ' This makes sure the key exists. GetValue and SetValue below need the full name including
         ' the hive.
-        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
         RegistryEntry = "HKEY_LOCAL_MACHINE\" & RegistryEntry
         ' *********************************************************************
         ' ** Get full path and name of the .rpt file to work with

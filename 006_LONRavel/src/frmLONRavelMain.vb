@@ -26,7 +26,7 @@ Public Class frmLONRavelMain
         End If
 
         ' Create the "settings" registration in Registry if it does not exist
-        My.Computer.Registry.CurrentUser.CreateSubKey(m_RegistryEntry)
+        My.Computer.Registry.CurrentUser.CreateSubKey(m_RegistryEntry).Close()
 
         ' Place us in the Current User path
         m_RegistryEntry = "HKEY_CURRENT_USER\" & m_RegistryEntry

@@ -29,7 +29,7 @@ Public Class frmMainPelmeDor
 
     Private Sub Me_Load(s As Object, e As EventArgs) Handles Me.Load
         ' Open the key
-        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry).Close()
         ' The subkey is created with a relative path, but My.Computer.Registry.GetValue and
         ' SetValue need the hive prefix. Every later read and write uses this prefixed form, so
         ' this line must run once, before any of them.

@@ -14,7 +14,7 @@ Public Class FrmMainSIMmer
         LoadSNVTLookup()
 
         Try
-            My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+            My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
 
 
         Catch ex As System.UnauthorizedAccessException

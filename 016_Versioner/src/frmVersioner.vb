@@ -6,7 +6,7 @@ Public Class frmVersioner
 
     Private Sub Me_Load(ByVal s As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' With the key present, GetValue returns the "" default instead of Nothing on first run.
-        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry).Close()
         ' CreateSubKey takes a path relative to CurrentUser, but Registry.GetValue and SetValue
         ' need the hive in the name, so the prefix is added only after the key exists.
         RegistryEntry = "HKEY_CURRENT_USER\" & RegistryEntry

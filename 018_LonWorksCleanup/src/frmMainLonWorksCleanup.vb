@@ -35,7 +35,7 @@ Public Class frmMainLonWorksCleanup
     Private Sub Me_Load(ByVal s As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' CreateSubKey takes a path relative to the hive. Registry.GetValue and SetValue need the
         ' full name, so the hive prefix is added only after the key exists.
-        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
         RegistryEntry = "HKEY_LOCAL_MACHINE\" & RegistryEntry
         m_DBDumpCSV = My.Computer.Registry.GetValue(RegistryEntry, "DBDumpName", "")
         m_RptFileName = My.Computer.Registry.GetValue(RegistryEntry, "RPTFileName", "")

@@ -39,7 +39,7 @@ Public Class frmRPTBlocks
         ' if necessary.  After a CreateSubKey, if a key already exists it 
         ' will exist when the call returns; if a key did not previously exist,
         ' it's created.
-        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
 
         ' Now read required value from the registry key.
         RegistryEntry = "HKEY_LOCAL_MACHINE\" & RegistryEntry

@@ -9,7 +9,7 @@ Public Class frmMainMelnoNo
         ' CreateSubKey takes a path relative to CurrentUser, while GetValue and SetValue need the
         ' full name with the hive root, so the prefix is added only after the key exists. With the
         ' key present, a missing value returns the "" default.
-        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry).Close()
         RegistryEntry = "HKEY_CURRENT_USER\" & RegistryEntry
 
         m_RptFileName = CStr(My.Computer.Registry.GetValue(RegistryEntry, "RPTFileName", ""))

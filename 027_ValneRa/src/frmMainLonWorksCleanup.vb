@@ -17,7 +17,7 @@ Public Class frmMainLonWorksCleanup
     Private Sub Me_Load(ByVal s As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Create (Find) The App Certificate Registry Key
-        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+        My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
         ' Prefixed only after CreateSubKey because that call takes a path relative to
         ' LocalMachine, while GetValue and SetValue need the full key name including the hive.
         RegistryEntry = "HKEY_LOCAL_MACHINE\" & RegistryEntry
@@ -76,6 +76,7 @@ Public Class frmMainLonWorksCleanup
         ' Slot 0 is never filled; rows start at index 1, which the save loop relies on.
         cnt = 0
 
+        Try
         Do Until FPointer.EndOfStream
 
             'Read a line & trim leading & trailing blanks
@@ -181,7 +182,11 @@ Public Class frmMainLonWorksCleanup
             m_VELNORELReport(cnt) = line
 
         Loop
-        FPointer.Close()
+        Finally
+            FPointer.Close()
+            cmdBrowse.Text = "Browse for VELNOREL Report"
+            cmdBrowse.Enabled = True
+        End Try
 
         'If last line is a H, then remove it
         If Strings.Left(m_VELNORELReport(cnt), 2) = "H," Then
@@ -191,8 +196,6 @@ Public Class frmMainLonWorksCleanup
 
         ' With no kept rows cnt is 0, leaving only the empty slot 0, so saving writes nothing.
         ReDim Preserve m_VELNORELReport(cnt)
-        cmdBrowse.Text = "Browse for VELNOREL Report"
-        cmdBrowse.Enabled = True
 
         cmdSaveDBDump.Enabled = True
 

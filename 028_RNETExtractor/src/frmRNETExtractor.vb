@@ -10,7 +10,7 @@ Public Class frmRNETExtractor
 
         Try
             ' Creating a key under HKLM needs elevation. After Close, the rest of Load still runs.
-            My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry)
+            My.Computer.Registry.LocalMachine.CreateSubKey(RegistryEntry).Close()
         Catch ex As UnauthorizedAccessException
             MsgBox("try running as administrator!")
             Me.Close()

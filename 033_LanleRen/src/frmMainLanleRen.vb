@@ -93,7 +93,7 @@ Partial Public Class frmMainLanleRen
     ' The key is created first because Registry.GetValue returns Nothing, not the supplied
     ' default, when the key itself is missing. CreateSubKey takes a path relative to the hive, so
     ' the hive name is added only afterwards, for GetValue and SetValue.
-    My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry)
+    My.Computer.Registry.CurrentUser.CreateSubKey(RegistryEntry).Close()
     RegistryEntry = "HKEY_CURRENT_USER\" & RegistryEntry
     m_NW8PointsFileName = CStr(My.Computer.Registry.GetValue(RegistryEntry, "NW8FileName", ""))
     m_BACnetPointsFileName = CStr(My.Computer.Registry.GetValue(RegistryEntry, "BACnetFileName", ""))
