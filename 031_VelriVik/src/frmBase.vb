@@ -205,9 +205,9 @@ Public Class frmBase
     Private Sub btnProcess_Click(sender As Object, e As EventArgs) Handles btnProcess.Click
         lblStatus.Text = ""
         EnableDisableGUI(False)
-        ' txtFileName is read-only and set only from dlgOpenFile, so the dialog's FileName is the
-        ' path shown to the user.
-        Api.ProcessRequestFile(dlgOpenFile.FileName)
+        ' txtFileName is read-only and set only from dlgOpenFile when a file is chosen, so it
+        ' holds the path shown to the user.
+        Api.ProcessRequestFile(txtFileName.Text)
         Notify()
         EnableDisableGUI(True)
     End Sub
