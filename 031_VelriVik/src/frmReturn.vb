@@ -17,7 +17,7 @@ Public Class frmReturn
         Try
             Dim r As New Rectangle(New Point(0, 0), Me.ClientSize)
 
-            Dim b As New System.Drawing.Drawing2D.LinearGradientBrush(r, _
+            Using b As New System.Drawing.Drawing2D.LinearGradientBrush(r, _
                 ControlPaint.LightLight(Me.BackColor), _
                 Me.BackColor, _
                 System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
@@ -25,6 +25,7 @@ Public Class frmReturn
             ' Focus 0.5 puts BackColor at the centre, fading to the lighter shade at both edges.
             b.SetBlendTriangularShape(0.5)
             e.Graphics.FillRectangle(b, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
