@@ -90,9 +90,9 @@ Public Class frmBase
                         .UseRegEx = nodeList(i).ChildNodes(3).InnerText
                         cbxReplaces.Items.Add(.Name)
                         ' Each multiple-selection entry becomes exactly two lines of the input
-                        ' file. An entry whose Replace holds a line break would split that pair,
-                        ' so it is kept out of the checklist.
-                        If Not .Replace.Contains(ControlChars.Cr) Then
+                        ' file. An entry whose Search or Replace holds a line break would split
+                        ' that pair, so it is kept out of the checklist.
+                        If Not .Replace.Contains(ControlChars.Lf) AndAlso Not .Replace.Contains(ControlChars.Cr) AndAlso Not .Search.Contains(ControlChars.Lf) AndAlso Not .Search.Contains(ControlChars.Cr) Then
                             fSelect.chkLstReplaces.Items.Add(.Name)
                         End If
 
@@ -113,7 +113,7 @@ Public Class frmBase
             cbxReplaces.Items.Add("No library file found")
         End If
 
-        cbxReplaces.SelectedIndex = 0
+        If cbxReplaces.Items.Count > 0 Then cbxReplaces.SelectedIndex = 0
     End Sub
 #End Region
 
@@ -256,6 +256,7 @@ Public Class frmBase
 
     Private Shared processOutput As StringBuilder = Nothing
     Private Shared processLine As StringBuilder = Nothing
+    Private Shared ReadOnly outputLock As New Object
 
     Private Shared Sub OutputHandler(sendingProcess As Object, outLine As DataReceivedEventArgs)
         ' Data is null at end of stream. Empty lines are skipped as well.
@@ -264,9 +265,11 @@ Public Class frmBase
 
             ' processLine holds only the latest line, which feeds the status label. processOutput
             ' keeps everything for the result box.
-            processLine.Clear()
-            processLine.AppendLine(outLine.Data)
-            processOutput.AppendLine(outLine.Data)
+            SyncLock outputLock
+                processLine.Clear()
+                processLine.AppendLine(outLine.Data)
+                processOutput.AppendLine(outLine.Data)
+            End SyncLock
 
         End If
     End Sub
@@ -324,7 +327,9 @@ Public Class frmBase
     Private Sub bgWork_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles bgWork.ProgressChanged
         Dim strCurOP As String
         Try
-            strCurOP = processLine.ToString
+            SyncLock outputLock
+                strCurOP = processLine.ToString
+            End SyncLock
             ' The label keeps only the text before ", saving as filename".
             If strCurOP.Contains(", saving as filename") Then strCurOP = strCurOP.Substring(0, strCurOP.IndexOf(", saving as filename"))
             lblCurOp.Text = strCurOP

@@ -50,7 +50,7 @@ Public Class FrmBaseTests
         File.WriteAllText(s.Library, "<SnRs>" &
             "<SnR><Name>Red to green</Name><Search>#FF0000</Search><Replace>#00FF00</Replace><UseRegEx>0</UseRegEx></SnR>" &
             "<SnR><Name>Pump to fan</Name><Search>Pump (\d)</Search><Replace>Fan $1</Replace><UseRegEx>TRUE</UseRegEx></SnR>" &
-            "<SnR><Name>Two lines</Name><Search>x</Search><Replace>a&#13;b</Replace><UseRegEx>0</UseRegEx></SnR></SnRs>")
+            "<SnR><Name>Two lines</Name><Search>x</Search><Replace>a" & vbLf & "b</Replace><UseRegEx>0</UseRegEx></SnR></SnRs>")
     End Sub
 
     Private Function Open() As App.frmBase
@@ -177,6 +177,14 @@ Public Class FrmBaseTests
         Open()
         Assert.False(f.rbnReplaces.Enabled Or f.rbnMultiple.Enabled)
         Assert.Equal("No library file found", f.cbxReplaces.SelectedItem)
+    End Sub
+
+    <Fact>
+    Public Sub BrokenLibrary_IsReportedAndTheFormStillOpens()
+        File.WriteAllText(s.Library, "<SnRs><SnR>")
+        Dim box As Form = Answer(Sub() Open(), Sub(d) ModalDialogs.Click(d, "OK")).FirstOrDefault()
+        Assert.Equal("Load error", box.Text)
+        Assert.True(f.Visible)
     End Sub
 
     <Fact>
