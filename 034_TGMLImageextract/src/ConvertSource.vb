@@ -15,7 +15,7 @@ Public Class ConvertSource
 
     Private Sub btnOpen_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim dialogOpen As New OpenFileDialog
-        dialogOpen.Filter = "Images(*.jpg;.*png;*.gif;*.bmp)|*.jpg;.*png;*.gif;*.bmp"
+        dialogOpen.Filter = "Images(*.jpg;*.png;*.gif;*.bmp)|*.jpg;*.png;*.gif;*.bmp"
 
         If (dialogOpen.ShowDialog() = DialogResult.OK) Then
 
@@ -27,6 +27,8 @@ Public Class ConvertSource
     End Sub
 
     Private Sub btnImagetoBase64_Click(ByVal sender As Object, ByVal e As EventArgs)
+
+        If String.IsNullOrEmpty(Me.pbPreview.ImageLocation) Then Return
 
         Me.txtSourceCode.Clear()
 
@@ -57,6 +59,7 @@ Public Class ConvertSource
         decodingString = prefix
         ' The picture is re-encoded from the decoded image rather than copied from the file bytes,
         ' so a JPEG is recompressed.
+        If Me.pbPreview.Image Is Nothing Then Me.pbPreview.Load()
         Me.txtSourceCode.Text = prefix & ImageToBase64(Me.pbPreview.Image, encodeType)
         Me.pbPreview.Image = Nothing
 
@@ -78,7 +81,13 @@ Public Class ConvertSource
             ' that call throws on it.
             Me.txtSourceCode.Text = Me.txtSourceCode.Text.Replace(decodingString, "")
         End If
-        Me.pbPreview.Image = Base64ToImage(Me.txtSourceCode.Text)
+        Try
+            Dim oldImage As Image = Me.pbPreview.Image
+            Me.pbPreview.Image = Base64ToImage(Me.txtSourceCode.Text)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
+        Catch ex As FormatException
+            MessageBox.Show(ex.Message)
+        End Try
 
     End Sub
 
