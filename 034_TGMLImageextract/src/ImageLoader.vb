@@ -164,6 +164,7 @@ Public Class ImageLoader
         'Disassemble header
         Offset = 0
         FS = New FileStream(FilePath, FileMode.Open, FileAccess.Read, FileShare.Read)
+        Try
         BuffLoadLen = FS.Read(Buffer, 0, BuffLen)
 
         ' Files shorter than 25 bytes skip every check and end in error 531.
@@ -309,7 +310,7 @@ Public Class ImageLoader
                                 If count = 2 Then ImageBPP += Mult(Buffer(Index + 10), Buffer(Index + 11), NormalByteOrder)
                             Else
                                 Index = Mult(Buffer(Index + 8), Buffer(Index + 9), Buffer(Index + 10), Buffer(Index + 11), NormalByteOrder)
-                                If Index > Offset + BuffLoadLen - 2 Then
+                                If Index < Offset OrElse Index + count * 2 > Offset + BuffLoadLen Then
                                     Offset = Index
                                     If Offset < FS.Length Then
                                         FS.Position = Index
@@ -318,6 +319,7 @@ Public Class ImageLoader
                                         FileType = ImageType.xNone
                                     End If
                                 End If
+                                Index -= Offset
                                 'Total bits per pixel
                                 For n = 0 To count - 1
                                     ' Sums the per-sample depths, e.g. 8, 8, 8 gives 24.
@@ -408,9 +410,11 @@ Public Class ImageLoader
 
         End If 'end of BuffLoadLen >= 25 test
 
-        ' The stream is closed before the error is raised, so a failed parse does not leave the
-        ' file open.
-        FS.Close()
+        Finally
+            ' The stream is closed before the error is raised, so a failed parse does not leave the
+            ' file open.
+            FS.Close()
+        End Try
         If FileType = ImageType.xNone Then Err.Raise(531, "ImageParser", "Unable to decode image headers.")
     End Sub
 
