@@ -25,10 +25,11 @@ Public Class frmSqlEvtAlrInfo
     'Paint background
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Dim brush As New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(New Point(0, 0), Me.ClientSize), _
+            Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(New Point(0, 0), Me.ClientSize), _
          ControlPaint.LightLight(Me.BackColor), Me.BackColor, LinearGradientMode.Horizontal)
             brush.SetBlendTriangularShape(0)
             e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -86,7 +87,7 @@ Public Class frmSqlEvtAlrInfo
         ' Any failure ends here silently, leaving the previous values to be shown again.
         Try
             'Declare
-            Dim sqlConn As New SqlClient.SqlConnection()
+            Using sqlConn As New SqlClient.SqlConnection()
             sqlConn.ConnectionString = m_ReportDBConnectionString
             Dim sqlCmd As New SqlCommand()
             Dim dbReader As SqlClient.SqlDataReader
@@ -115,6 +116,7 @@ Public Class frmSqlEvtAlrInfo
             'Close database connection 
             sqlConn.Close()
             sqlConn.Dispose()
+            End Using
         Catch ex As Exception
 
         End Try
