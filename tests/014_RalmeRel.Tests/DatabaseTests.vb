@@ -93,6 +93,10 @@ Public Class DatabaseTests
                                     mm.txtValueEnd.Text = endValue
                                     mm.txtValueStart.Text = "5"
                                     mm.txtValueMax.Text = "99999"
+                                    ' an empty value is refused and the form stays for the next try
+                                    mm.txtValueEnd.Text = ""
+                                    mm.btnOk.PerformClick()
+                                    mm.txtValueEnd.Text = endValue
                                     mm.btnOk.PerformClick()
                                     Return True
                                 End Function
@@ -103,6 +107,7 @@ Public Class DatabaseTests
                        Ui.Click(f.btnMeterManagement)
                    Next
                    Assert.Equal({"kWh", "kWh"}, units)
+                   Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Failed to update meter data"))
                    Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbMeterReplacement WHERE EntityID = 1"))
                    Assert.Equal(250L, Count("SELECT OldMeterEndValue FROM tbMeterReplacement WHERE EntityID = 1"))
                    Assert.Equal(99999L, Count("SELECT MaxValue FROM tbMeterReplacement WHERE EntityID = 1"))
@@ -114,7 +119,7 @@ Public Class DatabaseTests
         SeedTrendLogs()
         db.Sql("DELETE FROM tbEvents; DELETE FROM tbAlarmsEvents
             INSERT INTO tbEvents (DateTimeStamp, TYPE, SeqNo, OriginatedDevice, OriginalSeqNo, Guid) VALUES ('2024-05-01 10:00:00', 'Alarm', 1, '/S/Pump', 1, 'A'), ('2024-05-01 11:00:00', 'Alarm', 2, '/S/Pump', 2, 'B'), ('2024-05-02 10:00:00', 'Alarm', 5, '/S/Fan', 5, 'C')
-            INSERT INTO tbAlarmsEvents VALUES (1, '2024-05-01 10:00:00', 0, 1, '/S/Pump/Alarm', 'Pump fault', 2), (2, '2024-05-01 11:00:00', 1, 1, '/S/Pump/Alarm', 'Pump fault', 2), (5, '2024-05-02 10:00:00', 0, 1, '/S/Fan/Alarm', 'Fan fault', 3)")
+            INSERT INTO tbAlarmsEvents VALUES (1, '2024-05-01 10:00:00', 0, 1, '/S/Pump/Alarm', 'Pump fault', 2), (2, '2024-05-01 11:00:00', 1, 1, '/S/Pump/Alarm 2', 'Pump fault', 2), (5, '2024-05-02 10:00:00', 0, 1, '/S/Fan/Alarm', 'Fan fault', 3)")
         Ui.Run(Sub()
                    Dim b As frmBase = Base()
                    Ui.Click(b.btnLogSqlServerInformation)
@@ -125,10 +130,12 @@ Public Class DatabaseTests
                    Ui.Click(b.btnLogSqlTop10Alr)
                    Assert.True(Ui.Pump(Function() top.btnRefresh.Enabled))
                    top.dtpFrom.Value = New Date(2024, 4, 1)
-                   top.dtpTo.Value = New Date(2024, 6, 1)
+                   top.dtpTo.Value = New Date(2024, 5, 2)
                    Ui.Click(top.btnRefresh)
                    Assert.True(Ui.Pump(Function() Rows(top.dgvEvt) = 2 AndAlso top.btnRefresh.Enabled))
-                   Assert.Equal("Pump fault", CStr(top.dgvEvt.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) CStr(c.Value) Like "*fault").Value))
+                   ' the whole end day counts, and one device's alarm text is one row whatever point raised it
+                   Assert.Equal({"2|/S/Pump|Pump fault|2", "1|/S/Fan|Fan fault|3"},
+                                top.dgvEvt.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))))
 
                    Ui.Click(b.btnLogSqlEventAlarmLast)
                    Dim info As frmSqlEvtAlrInfo = Ui.Forms.frmSqlEvtAlrInfo
@@ -140,6 +147,7 @@ Public Class DatabaseTests
                    Dim gaps As frmSqlSeqNoGaps = Ui.Forms.frmSqlSeqNoGaps
                    Assert.True(Ui.Pump(Function() Rows(gaps.dgvEvt) = 1))
                    Assert.Equal({"5", "2"}, gaps.dgvEvt.Rows(0).Cells.Cast(Of DataGridViewCell).Skip(1).Take(2).Select(Function(c) CStr(c.Value)).ToArray())
+                   Assert.Equal(108, gaps.dgvEvt.Columns(1).Width)
 
                    Ui.Click(b.btnLogSqlFirstLogged)
                    Ui.Click(b.btnLogSqlLastLogged)
@@ -232,7 +240,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub EventsNotUpdatingSetsAndResetsTheEventGuid()
         db.Sql("DELETE FROM tbEvents
-            INSERT INTO tbEvents (DateTimeStamp, TYPE, SeqNo, OriginalSeqNo, Guid) VALUES ('2024-05-01 10:00:00', 'Alarm', 1, 41, 'OLD'), ('2024-05-01 11:00:00', 'Alarm', 2, 42, 'SQLGUID')")
+            INSERT INTO tbEvents (DateTimeStamp, TYPE, SeqNo, OriginalSeqNo, Guid) VALUES ('2024-05-01 10:00:00', 'Alarm', 1, 41, 'OLD'), ('2024-05-01 11:00:00', 'Alarm', 2, 42, 'SQLGUID'), ('2024-05-01 11:00:00', 'Alarm', 4, 42, 'SQLGUID')")
         Ui.Run(Sub()
                    Dim dir As String = Ui.NewFolder()
                    File.WriteAllText(Path.Combine(dir, "StruxureWareReportingAgentLog.txt"),
@@ -245,11 +253,12 @@ Public Class DatabaseTests
                    f.timCheck.Interval = 300
                    Ui.Click(f.btnReadSetGuid)
                    Assert.Equal("42", f.txtOriginalSeqNo.Text)
-                   Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbEvents WHERE Guid = 'AGENTGUID' AND OriginalSeqNo = 42"))
+                   ' both rows of the sequence number take the agent's GUID and get their own back
+                   Assert.Equal(2L, Count("SELECT COUNT(*) FROM tbEvents WHERE Guid = 'AGENTGUID' AND OriginalSeqNo = 42"))
                    db.Sql("INSERT INTO tbEvents (DateTimeStamp, TYPE, SeqNo, OriginalSeqNo, Guid) VALUES ('2024-05-01 12:30:00', 'Alarm', 3, 43, 'NEW')")
                    Assert.True(Ui.Pump(Function() f.btnResetGuid.Enabled))
                    Ui.Click(f.btnResetGuid)
-                   Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbEvents WHERE Guid = 'SQLGUID' AND OriginalSeqNo = 42"))
+                   Assert.Equal(2L, Count("SELECT COUNT(*) FROM tbEvents WHERE Guid = 'SQLGUID' AND OriginalSeqNo = 42"))
                    f.Close()
                    Assert.True(b.btnFixEventsNotUpdating.Enabled)
                End Sub)
