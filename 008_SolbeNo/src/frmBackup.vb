@@ -619,11 +619,13 @@ ReadFileError:
                     Return
                 End If
                 strFileToBackup = lvwBackup.Items(i).Text
-                If lblItemName.CreateGraphics.MeasureString(strFileToBackup, lblItemName.Font).Width <= lblItemName.ClientSize.Width Then
+                Using g As Graphics = lblItemName.CreateGraphics
+                If g.MeasureString(strFileToBackup, lblItemName.Font).Width <= lblItemName.ClientSize.Width Then
                     lblItemName.Text = strFileToBackup
                 Else
                     lblItemName.Text = strFileToBackup
                 End If
+                End Using
                 lblPctDone.Text = "Item " & CStr(i + 1) & " of " & CStr(lvwBackup.Items.Count)
                 ' Entries that no longer exist are skipped without a message, and failures from
                 ' Add are swallowed.
@@ -1339,7 +1341,9 @@ ReadFileError:
     Private Function WillTextFit(ByVal txt As TextBox, ByVal str As String) As Boolean
         Dim size As SizeF
         ' Find the size of the text
-        size = txt.CreateGraphics.MeasureString(str, txt.Font)
+        Using g As Graphics = txt.CreateGraphics
+            size = g.MeasureString(str, txt.Font)
+        End Using
         ' Is it all visible?
         Return size.Width <= txt.ClientSize.Width
     End Function
