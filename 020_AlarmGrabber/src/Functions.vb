@@ -116,28 +116,28 @@ Module Functions
     Friend Function GetRegistryStringValue(ByVal MachineOrUser As String, ByVal KeyName As String, _
             ByVal ValueName As String, ByVal DefaultValue As String) As String
 
-        Dim darParityKey As Microsoft.Win32.RegistryKey
+        Dim RegKey As Microsoft.Win32.RegistryKey
 
         ' Option Compare Text makes the hive names match case-insensitively. Any other name
         ' returns DefaultValue without touching the registry.
         Select Case MachineOrUser
             Case "HKEY_LOCAL_MACHINE"
                 ' OpenSubKey opens the key read-only and returns Nothing if the key is missing.
-                darParityKey = My.Computer.Registry.LocalMachine.OpenSubKey(KeyName)
+                RegKey = My.Computer.Registry.LocalMachine.OpenSubKey(KeyName)
 
             Case "HKEY_CURRENT_USER"
-                darParityKey = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
+                RegKey = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
 
             Case Else
                 Return DefaultValue
 
         End Select
 
-        If darParityKey Is Nothing Then Return DefaultValue
+        If RegKey Is Nothing Then Return DefaultValue
         Try
-            Return CStr(darParityKey.GetValue(ValueName, DefaultValue))
+            Return CStr(RegKey.GetValue(ValueName, DefaultValue))
         Finally
-            darParityKey.Close()
+            RegKey.Close()
         End Try
 
     End Function
