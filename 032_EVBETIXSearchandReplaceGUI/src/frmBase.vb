@@ -92,7 +92,7 @@ Public Class frmBase
                         ' Each multiple-selection entry becomes exactly two lines of the input
                         ' file. An entry whose Search or Replace holds a line break would split
                         ' that pair, so it is kept out of the checklist.
-                        If Not .Replace.Contains(ControlChars.Lf) AndAlso Not .Replace.Contains(ControlChars.Cr) AndAlso Not .Search.Contains(ControlChars.Lf) AndAlso Not .Search.Contains(ControlChars.Cr) Then
+                        If (.Search & .Replace).IndexOfAny({ControlChars.Cr, ControlChars.Lf}) < 0 Then
                             fSelect.chkLstReplaces.Items.Add(.Name)
                         End If
 
