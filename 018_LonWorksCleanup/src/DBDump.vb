@@ -136,7 +136,7 @@ Class DBDump
           j += 2
           ' Doubled quotes count as one escaped quote. Skip each pair and stop at the first lone
           ' quote.
-          Do While j <= TempOrig.Length
+          Do
             j = InStr(j, TempOrig, chr(34))
             If j = 0 Then
               TempNew &= TempOrig

@@ -178,5 +178,10 @@ Public Class CleanupTests
         Assert.StartsWith("Invalid format, reading IOReal section.", MessageText(seen(1)))
         Assert.Equal("Invalid Access found." & vbCrLf & "Application = C:\InTouch\VELNORELDde" & vbCrLf & "Topic = Site.AHU3.Odd", MessageText(seen(2)))
         Assert.Equal({"AccQ|C:\InTouch\VELNORELDde|Site.AHU3.Odd", "AccL|C:\InTouch\VELNORELDde|Site.AHU1.LMNV"}, Rows("lvwAccesses"))
+
+        ' A quoted field whose last quote is one of a doubled pair is never closed.
+        File.WriteAllText(Dump, String.Join(vbCr, {":mode=ask", ":IOAccess,Application,Topic,Comment", "AccL,C:\InTouch\VELNORELDde,Site.AHU1.LMNV,""say """"hi"""""}) & vbCr)
+        seen = Answer(Sub() Ctl(Of Button)(Form, "cmdBrowse").PerformClick(), Sub(d) ChooseFile(d, Dump), Sub(d) Click(d, "OK"))
+        Assert.StartsWith("Invalid format, reading IOAccess section.", MessageText(seen(1)))
     End Sub
 End Class
