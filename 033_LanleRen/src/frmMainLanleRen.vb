@@ -471,7 +471,7 @@ Partial Public Class frmMainLanleRen
         m_NW8PointsFileName = .FileName
 
         ' A read-only target is refused before the registry or the file is written.
-        If My.Computer.FileSystem.FileExists(m_NW8PointsFileName) AndAlso GetAttr(m_NW8PointsFileName) And vbReadOnly Then
+        If My.Computer.FileSystem.FileExists(m_NW8PointsFileName) AndAlso (GetAttr(m_NW8PointsFileName) And vbReadOnly) Then
           MsgBox(m_NW8PointsFileName & vbCrLf & "is a write protected file.  You cannot save to it.", MsgBoxStyle.Exclamation, "Error - ReadOnly file")
           Exit Sub
         End If
@@ -567,7 +567,7 @@ Partial Public Class frmMainLanleRen
 
         m_BACnetPointsFileName = .FileName
 
-        If My.Computer.FileSystem.FileExists(m_BACnetPointsFileName) AndAlso GetAttr(m_BACnetPointsFileName) And vbReadOnly Then
+        If My.Computer.FileSystem.FileExists(m_BACnetPointsFileName) AndAlso (GetAttr(m_BACnetPointsFileName) And vbReadOnly) Then
           MsgBox(m_BACnetPointsFileName & vbCrLf & "is a write protected file.  You cannot save to it.", MsgBoxStyle.Exclamation, "Error - ReadOnly file")
           Exit Sub
         End If
@@ -1043,7 +1043,7 @@ Partial Public Class frmMainLanleRen
         m_AlteredCSV = .FileName
       End With
 
-      If My.Computer.FileSystem.FileExists(m_AlteredCSV) AndAlso GetAttr(m_AlteredCSV) And vbReadOnly Then
+      If My.Computer.FileSystem.FileExists(m_AlteredCSV) AndAlso (GetAttr(m_AlteredCSV) And vbReadOnly) Then
         If MsgBox(m_AlteredCSV & vbCrLf & "is a write protected file.  You cannot save to it.", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo Or MsgBoxStyle.OkCancel, "Error - ReadOnly file") = MsgBoxResult.Cancel Then Exit Sub
       Else
         Exit Do
