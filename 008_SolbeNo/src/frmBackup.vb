@@ -674,6 +674,8 @@ ReadFileError:
 
             Catch err As ZipException
                 ' Something screwed up
+                MessageBox.Show(err.Message)
+                m_BackupCancelled = True
 
             Catch err As BusyException
                 '  Invalid action for the current state.
@@ -682,6 +684,7 @@ ReadFileError:
             Catch err As Exception
                 ' Should catch any other error(s)
                 MessageBox.Show(err.Message)
+                m_BackupCancelled = True
             End Try
 
             ' Archiver is set to Nothing after every run, so Progressor and cmdCancel_Click have
@@ -698,7 +701,7 @@ ReadFileError:
             Catch err As Exception
             End Try
 
-            ' A cancel can also come from the Cancel button in Archiver_Exception.
+            ' A cancel can also come from the Cancel button in Archiver_Exception, or from a failed Zip.
             If m_BackupCancelled Then
                 frmConfigure.g_AutoBackup = False
                 lblMessage.Text = "Backup cancelled"

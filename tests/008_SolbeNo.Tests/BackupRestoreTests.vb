@@ -176,6 +176,13 @@ Public Class BackupRestoreTests
         Backup(Sub(d) Click(d, "Cancel"))
         Assert.Equal("Backup cancelled", Ctl(Of Label)(Bak, "lblMessage").Text)
         Assert.False(File.Exists(Path.Combine(Dest, "Failed (2) Backup " & Date.Now.ToString("yyyy-MM-dd") & ".zip")))
+
+        ' An archive that cannot be made is reported, and is not remembered as the last backup.
+        Dim unmade = Path.Combine(Scratch, "gone", "unmade.zip")
+        Ctl(Of TextBox)(Bak, "txtDestination").Text = unmade
+        Assert.Single(Backup(Sub(d) Click(d, "OK")))
+        Assert.Equal("Backup cancelled", Ctl(Of Label)(Bak, "lblMessage").Text)
+        Assert.NotEqual(unmade, GetSetting("CSRestore", "Files", "BackupZipFile"))
     End Sub
     <Fact>
     Public Sub FileMenuSavesAndOpensTheListAndRemembersItsFolder()
