@@ -264,9 +264,8 @@ Public Class frmMainPelmeDor
                 Dim NW8Tags As New Collection
                 Do While True
                     Buffer = Trim(SR.ReadLine)
-                    ' EndOfStream is tested after ReadLine, so a section that runs to the end of
-                    ' the file never scans its final line.
-                    If SR.EndOfStream OrElse Trim(Buffer).Length = 0 Then Exit Do   ' End of Section found
+                    ' At the end of the file ReadLine gives Nothing, which Trim turns into an empty line.
+                    If Trim(Buffer).Length = 0 Then Exit Do   ' End of Section found
                     ' Only the first and last space-separated fields are looked up. Repeated
                     ' spaces produce empty fields.
                     Dim Items() = Split(Buffer, " ")

@@ -20,7 +20,7 @@ Public Class PelmeDorTests
                        ":IOReal,Group,ItemName", "Temp,$System,E:001.TORRIDOR_11.LCM_02.AI5"})
         File.WriteAllText(Dump, String.Join(vbCr, rows) & vbCr)
         File.WriteAllLines(Print, {"Print of application", "", "Database entries used in ""Main""",
-            "Fan   Temp", "Local", "Big3 R", "", "Database entries used in ""Empty""", "Local", "", ""})
+            "Fan   Temp", "Local", "Big3 R", "", "Database entries used in ""Empty""", "Local", "", "Database entries used in ""Last""", "Big1"})
         Form = PelmeDor.My.MyProject.Forms.frmMainPelmeDor
         Form.Show()
     End Sub
@@ -58,8 +58,9 @@ Public Class PelmeDorTests
     Public Sub PrintOutputGivesWindowsWithTheirKnownTags()
         Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForDBDump").PerformClick(), Sub(d) ChooseFile(d, Dump))
         Answer(Sub() Ctl(Of Button)(Form, "cmdBrowseForApplicationPrintFile").PerformClick(), Sub(d) ChooseFile(d, Print))
-        Assert.Equal({"Main|3"}, Rows("lvwWindows"))
-        Assert.Equal("1 Windows, 3 Tags", Ctl(Of Label)(Form, "lblWindows").Text)
+        ' The last window runs to the end of the file.
+        Assert.Equal({"Main|3", "Last|1"}, Rows("lvwWindows"))
+        Assert.Equal("2 Windows, 4 Tags", Ctl(Of Label)(Form, "lblWindows").Text)
         ClickRow("lvwWindows", 0)
         Assert.Equal({"Fan|IODisc|FAN1", "Temp|IOReal|AI5", "Big3|IODisc|POINT3"}, Rows("lvwTagsByWindow"))
     End Sub
