@@ -52,7 +52,7 @@ Module SaveLoad
         If My.Computer.FileSystem.FileExists(fileName) Then
             'declare file and binary formatter
             Dim FileStream As Stream = New FileStream(fileName, FileMode.Open)
-            Dim BinaryFormatter As New BinaryFormatter
+            Dim BinaryFormatter As New BinaryFormatter With {.Binder = New SIMmerBinder}
             Dim loadedSIMs As SIM()
 
             Try
@@ -71,6 +71,19 @@ Module SaveLoad
         End If
 
     End Function
+
+    ''' <summary>
+    ''' Lets the load read only the types that Save writes; any other type in the file ends the load.
+    ''' </summary>
+    Private Class SIMmerBinder
+        Inherits Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName)
+            If t IsNot Nothing AndAlso (t.Assembly Is GetType(SIM).Assembly OrElse t Is GetType(Color) OrElse t Is EqualityComparer(Of Integer).Default.GetType() OrElse
+                t Is GetType(Dictionary(Of Integer, HandleXIFs.XIFEntry)) OrElse t Is GetType(KeyValuePair(Of Integer, HandleXIFs.XIFEntry))) Then Return t
+            Throw New Runtime.Serialization.SerializationException(typeName)
+        End Function
+    End Class
 
     Public Function ReadRPT(ByVal location As String) As SIM()
         'Loads SIMS, by reading an RPT file into the SIM() data structure.
