@@ -13,7 +13,7 @@ Public Class ConvertSource
 
     End Sub
 
-    Private Sub btnOpen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOpen.Click
         Dim dialogOpen As New OpenFileDialog
         dialogOpen.Filter = "Images(*.jpg;*.png;*.gif;*.bmp)|*.jpg;*.png;*.gif;*.bmp"
 
@@ -26,7 +26,7 @@ Public Class ConvertSource
 
     End Sub
 
-    Private Sub btnImagetoBase64_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnImagetoBase64_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnImagetoBase64.Click
 
         If String.IsNullOrEmpty(Me.pbPreview.ImageLocation) Then Return
 

@@ -13,7 +13,7 @@ Public Class baseForm
         btnExtract.Enabled = False
         ' Both buttons stay disabled until RunWorkerCompleted, because starting the worker while
         ' it is busy throws.
-        bgWorker.RunWorkerAsync()
+        bgWorker.RunWorkerAsync(txtFile.Text)
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
@@ -66,7 +66,7 @@ Public Class baseForm
         Try
             ' The list is cleared so images from a previous file are not saved again.
             arrImages.Clear()
-            Dim TGMLfilePath As String = txtFile.Text
+            Dim TGMLfilePath As String = e.Argument
             Dim xml As New XmlDocument
             ' With no resolver, external DTDs and entities referenced by the file are not fetched.
             xml.XmlResolver = Nothing

@@ -57,6 +57,39 @@ Public Class ImageExtractTests
         End Try
     End Sub
 
+    ' ChooseFile for a folder of pictures: Mono makes their thumbnails on a thread that deadlocks with a dialog closed
+    ' before it ends, so the file is chosen once they are made.
+    Private Shared Sub ChoosePicture(dialog As Form, file As String)
+        Dim owner = Member(Of Object)(dialog, "owner"), view = Member(Of Object)(owner, "mwfFileView")
+        view.GetType().GetMethod("ChangeDirectory", {GetType(Object), GetType(String)}).Invoke(view, {Nothing, Path.GetDirectoryName(file)})
+        Dim until = Date.Now.AddSeconds(2)
+        Do While Date.Now < until
+            Application.DoEvents()
+        Loop
+        Member(Of ComboBox)(owner, "fileNameComboBox").Text = file
+        Member(Of Button)(owner, "openSaveButton").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ConvertSourceTurnsAnOpenedPictureIntoADataUriAndBack()
+        Dim png = Path.Combine(Path.GetTempPath(), "convertsource.png")
+        File.WriteAllBytes(png, Convert.FromBase64String(Base64Of(Imaging.ImageFormat.Png)))
+        Using w As New TGML_Image_extract.ConvertSource
+            w.Show()
+            Answer(Sub() w.btnOpen.PerformClick(), Sub(d) ChoosePicture(d, png))
+            Assert.Equal(png, w.txtPath.Text)
+            ' The preview loads the picture in the background.
+            Dim deadline = Date.Now.AddSeconds(10)
+            Do Until (w.pbPreview.Image IsNot Nothing AndAlso w.pbPreview.Image.Width = 3) OrElse Date.Now > deadline
+                Application.DoEvents()
+            Loop
+            w.btnImagetoBase64.PerformClick()
+            Assert.StartsWith("data:image/png;base64,", w.txtSourceCode.Text)
+            w.btnBase64toImage.PerformClick()
+            Assert.Equal(New Size(3, 2), w.pbPreview.Image.Size)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BrokenImageDataAndBrokenFilesAreReported()
         Dim tgml = Path.Combine(Path.GetTempPath(), "imageextract-bad.tgml")
